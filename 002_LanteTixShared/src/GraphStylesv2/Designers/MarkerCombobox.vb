@@ -1,0 +1,15 @@
+Imports prilarix.jwGraph.Series
+Imports quasaNia.GeneralTools.CustomControls
+
+Namespace GraphStylesv2.Designers
+Public Class MarkerCombobox
+    Inherits EnumComboBox(Of prilarix.jwGraph.Series.enumMarkerStyle)
+
+    ''' <summary>
+    ''' Enum values compare by their underlying number.
+    ''' </summary>
+    Public Overrides Function AreEqual(v1 As enumMarkerStyle, v2 As enumMarkerStyle) As Boolean
+        Return v1 = v2
+    End Function
+End Class
+End Namespace

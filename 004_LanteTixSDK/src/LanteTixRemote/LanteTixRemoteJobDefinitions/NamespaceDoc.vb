@@ -1,0 +1,6 @@
+Namespace LanteTixRemote.LanteTixRemoteJobDefinitions
+
+    Public Class NamespaceDoc
+    End Class
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace LanteTixRemote.LanteTixRemoteWCF
+
+    Public Class NamespaceDoc
+    End Class
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace LanteTixRemote
+
+    Public Class NamespaceDoc
+    End Class
+
+End Namespace

@@ -1,0 +1,69 @@
+Namespace Plugins
+	''' <summary>
+	''' Information requested by the GUI.
+	''' </summary>
+	Public Class ButtonInformation
+
+		''' <summary>
+		''' Then text, the button will display.
+		''' </summary>
+		''' <remarks>
+		''' Includes a context menu in the GUI to hide/show the button.
+		''' </remarks>
+		Public Property ButtonTitle() As String
+
+		''' <summary>
+		''' No default is set, so this is Nothing until the plug-in assigns it.
+		''' </summary>
+		Public Property TabTitle() As String
+
+		''' <summary>
+		''' No default is set, so this is Nothing until the plug-in assigns it.
+		''' </summary>
+		Public Property PanelTitle() As String
+
+		''' <summary>
+		''' Indicates the default status of the Addin.
+		''' More specifically, this determines the default status of the associated GUI.
+		''' The user can override this state via the GUI's context menu.
+		''' <list type="bullet">
+		'''     <item>True, the GUI is shown initially.</item>
+		'''     <item>False, the GUI is initially collapsed.</item>
+		'''     <item>May be null, this is equivalent to true, the GUI is shown initially.</item>
+		''' </list>
+		''' </summary>
+		''' <remarks>The state is persisted for this plugin, so the active setting
+		'''          has only an effect, when the plug in is included the first time.</remarks>
+		Public Property Active() As Boolean?
+
+		''' <summary>
+		''' Returns a collection of bytes.
+		''' This image is what is displayed on the button.
+		''' </summary>
+		''' <remarks>
+		''' It is recommended to use the GIF format but not mandatory.
+		''' </remarks>
+		Public Property Image() As IEnumerable(Of Byte)
+
+		''' <summary>
+		''' This is Nothing unless assigned. Because it is a plain EventHandler, whatever invokes it
+		''' supplies the sender and EventArgs.
+		''' </summary>
+		Public Property Callback() As EventHandler
+
+		''' <summary>
+		''' This can serve as the value for Image when a plug-in has no picture of its own. It is
+		''' shared and read-only, so every button using it gets the same content.
+		''' </summary>
+		Public Shared ReadOnly Property DefaultImage() As IEnumerable(Of Byte)
+			Get
+				' Convert.FromBase64String creates a new byte array on each call. Every access
+				' therefore decodes again and returns a separate array, so changing one result
+				' does not affect later reads. Code that reads this often should keep a reference
+				' rather than call it repeatedly.
+				Return Convert.FromBase64String("iVBORw0KGgoAAAANSUhEUgAAAIAAAACACAYAAADDPmHLAAAABHNCSVQICAgIfAhkiAAAAAlwSFlzAAABxgAAAcYBF8H6RgAAABl0RVh0U29mdHdhcmUAd3d3Lmlua3NjYXBlLm9yZ5vuPBoAABmoSURBVHic7Z15dFxXfcc/995ZJI02S14SBzuxHW9xNpakSSEkZFiykEAocChtKZQWwekQoG16mC6ctlAELS20iLTTlhZySoCwNECAA1QkQCBhDTSEOLZsy7bkRbJsjSxptvfu7R9vZjTz5o00kmZkyXrfc3Rsvfv05s79/u7v/u7v97u/J4wx+Fi9kOe6Az7OLXwBWOXwBWCVwxeAVQ5fAFY5fAFY5fAFYBlBxBJhEUs0Leln+n6AcwMRS2wC7gB2ATuBHcBmnEmZBZLABHAK+D7wCPBd09eTrGs/fAFYOohYIgK8Cvhd4EXMXwPbwM9xhOER4HuLFQhfAJYAIpZoAf4CeDvQWsdHJ4EbTF/Pkwt9QKCOnfHhARFLvAr4MI56ryeOA7cvhnzwBaBhELHEOuA+4JZZ75MSFQyhwk0EQmGkCmCMxs5mSY2PVfuzp4DbTF/PkcX20xeABkDEEhcD38Qx7CrbhSDU2k5TRxfh1jYQEiFE/keirRxjh56p9vhHgLtMX894PfrqC0CdIWKJPcA3gIsq2oSguWsdzWvWIlWgSDp54oUQWJkUpw/tw7ZyXo//NPBG09eTrVd/fQGoI0Qs8Twc8rvcbcGWCJH1GwmEmkpmewn5UpCdnOD04QMYbXs9/u+Ad5u+nrpa7f4uoE4QsUQXzhZtk7stsu5Cmjq7y4gvqHuk8//U+BjjQ4NQyYcG7jZ9PR9rRL99DVA//Bdu8oWgbcNFhNo6ZyV/cuQ4Z08Oez0zBfym6ev5UqM67QtAHSBiiXcAd5Zdk5K2CzcTbGktJ17KGdUPJIcPM3161Ouxp4A7TF/P4w3tu78ELA4iltgBPAmESq+3bngWTe2d+TVeIOSMoSeEwBjDmSMHyJz1dOQdAG4xfT0Dje6/rwEWjzgu8sPtnTPku4gXQqBti9ODA+RSU17P+xHwctPX46kW6g1fAywC+f3+fiBYuKaCITovvhShVHGtLyXfzmYYG9yPnc14PfLLOGv+9BJ9BT8cvEjcQwn5AM1d65BK5YkvJz+XmubUgb3VyP8X4FVLST74GmDByG/7hoFi/F4GgnRv3QlSVVj9mYkkZ44exBjtfpQB/sz09XxgifotSn0JvgZYOF5ICfkALWvWIjzInz49yukjA17kZ4HfXkLy3wm8oPSabwQuHDe7LzR1ds9Y/SXrf3qiqtv+baav5/7GdhNELCGBfwTegZOHUISvARaOsoEMNDWjAoEK8oUUdG/ZTiDsmel1j4glOhrZSRFLNAOfwyG/Ar4ALAAillgP7Cm9FmppLQnqOL59kff0yUCIddt2I1WFwt0FPCBiCdWgfnYD/ThZSJ7wBWBhuAYQpRdCkTbHy1dCfKkmCDa3sHbbLhDC/ayX4iSM1BUiltgKPAZc72oqs/p9AVgYNrgvBFsiFb5+IWSZTdDSsYbuzdu8nvd2EUv01KtzIpa4Bof87R7NvgDUAd3uCyoQrJj1FQahlHRc+CzaN1SkCgD0iVjiRV4N84GIJW4HHgbWV7mlbCviC8DCUCYAQsqqzp9iAKhkWVi7dSfNHRUpAwHg8yKWuHShnRKxxFuALwGRWW4rSzbwBWBhKB83D5cvJbO+/LpESsnG3VcSam5xP7cL+MpCdgYilngfkADmMih9DVAHlGVrGtuZVGXku2a9WzuoYIiLLn8OKhB0P3sX8NladwYilgiKWOKTwJ9XNlYYnOBrgMUh71S50n3d2FaJuncvA942QTjSxkV7nu1F1MtwHDdz9aUN+BrwBndbU2s7W5/r3gAAvgZYOPIHPP4HeL27zWi7CvGz2wSt3eu4YMeeyg+Du2fbGYhYYiPwPeDF7rbW7nVc9dJXoFSFdgHH/VyELwA1QsQSG3BSsu90twWbWgiEwq5Z7mETeGgHhKR701a6nnWJ18d+1GtnkM88fgy4yt3WddFmrozeQai5hfETR93NU0BZvrkvADVAxBK7cAb8GndbU1sHF+y+EhUMlXsCS0mWwkM7lAvJxt1X0dq1zv34IK6dgYglbgQexeOk0QWX7mb3C1+GCgaxsxmSJ4+7b/mB6espyzf3g0FzQMQSLwQeBNa42yLd6+m+ZDuymOfnIjmfDUQV4t3XL3nOdex/7GEyU5OlH1PYGVwH3Ap8Agi7+3LxVdewac+zEUJgZ9JMnR4lm065b/uO+4KvAWaBiCVeD3wLD/I7LtzE2i078uTLcvLlPMgvaAcpCYTCbLvmBaig587gh8D9uMgXUrLj+hc55AN2JoWdTXPioOfJokfcF3wBqAIRS8SB/8aV7yeEoPuS7XRedHGRUDxmfaXx57omS++duS/c2sGW5z7fEZJy7MQVf1DBEHtuupX1W7YDpkh+dnKC0aOD7r8fwck3LIO/BLgg7/73gNH6XuAPKtqUYu3WXTR3rCmfzR7Bn6oGoZwx/tw2QeFax/oL2XTFcznyfz+p2s9QS4TLb7qVls4uMAadTWNnM87sP7QfbVecLvqIe/0HXwDKEPqT+9qkVA/YxtziPqGjQmHWX3oZoWLQx9nKzWr1e9oEXuRX2gQbtu0kPTnByMF9Ff2MdHax56ZbnBC01ti5DDqTxs6myUxOMFI5+5PAvV7f2ReAPFr+7LMbpVRfRZmrjTFo2yq2BZsjrN9+WX6rJ0uI9Ca/gmQ5c19NNkH+2iVX/xqZybMkR2as+c4NG9l9w0sIhMIYrbGzDvE6m8HOpDn01C+wLcv99e6tVknEtwGA9r968Aop1Q+lklcXAjtSOp7YpvZOLth1hUP+HO7dGZJnsoFKyZ+vTSClZPv1L6KptR2A9Zdcyp6bbiUQDmO0jZ1NYWdmyD92cB+TyYr0s7PMkm+w6rOCu97/tRdry/qCtq1227LQtoW2LGzbormjm67NW51ET1k5cz1ns/QIA89mExRtiOpaJH02ydjQIJuveA5CCLRlOaRnM/m1P834yAkG9z6FB5+/bfp6PlXt+69qAVj/of43actKaNsKusmPdK+ndd2FNfr1RfmZv6rkey0L3gZhmYCVaBFt5ZxZn8vkZ3+asWNDHD2wz4v8/zJ9Pb832xisWhtg4z8/+tdSqfdgDMYYpDJgDCYAnRdcRFP7mhodONJF5hw2gaxC8qw2QZ78XLZs1utshhODBzh+ZNDrKz4NxOYah1UnAFv+44mgbVkfl1L9DsZg5Az5BAWtXRsJNkdmV9muWT87+bLkjOA8yHfZDjpXUPnOzJ9KnmZo39NMTnjadseA36jllNGqEoDt9/2qQ0r1RSPNzajymU9I0tLRhQqG5ibfw69fVY17ED+rTeCxtXTUvbPHz01PcvzgPkaGjnipfIAB4CWmr2ewljFZNQKw+zMDm6WUXzNS7pFKAsoZQKMhFCIcac+ndc2ixqsYa/M1CAFODx+hpaOTlvY1FdqhVJjsbAY7k+LM8BFGhwYZHz2J0RUnjAr4BfAy09dzstZxWRUCcMUXjz5HSvWQUeZCaQyQn/1SQijs1O2R0pOAee3ha1gWjLY58ONHGT/hVARRgSCt3WuJdHYRCIadknHBEFY2w9SZU0wnz5CenPDa27vxBeD351s97LzfBTz7oZHbtWV91ratiLZmrHxtW1i2BlV+mqeczPkaa7OTb2XS7H/8EabGT9fzKw4CMdPX89WF/PF5rQGu+WbyrVKqPqOMksZQXPcxefKlN/kezpuqNsEce/jCT3pywgn1TnsWhVgIpoF/At5r+noq4r614rwUgOd/zxLatj4gpfpTowxl5CtDJpNBAxWzuU5BHbfGOHvqJAM/+h52btHl/TTwbZwo5RdMX8/kHPfPifNOAG74vg5LJe/DyNcapcrIF8JmejqF1rqc0FmCOp4kzyPRY2zoEINP/NDLcDPAR3FyDX4NJ/GjjZl4v8GpP/BM/udp4H9MX49nObGF4rwSgOu+k+1WSj0ohXyBVHkrX0mMkRhjODuRLCe/UUGd/H3Hn3mK4ad/4dXVDPAG09fzgLtBxBIhnIri6aWoFnLeGIHP65/apqT6mlRqh8oHdLRtYVsW6elJxkdOoo0pI77qDC8leT7LQn4ZwRgO//zHnDpywKurY8ArTF/P95d4iDxxXmiAq7+RvE5J9WUt9DqhBVoAWiCkIj2d5MzJExjwJL9uQZ38/dqyOfCj7zIxesKrqweAW01fz/4lHaBZsOIF4PKvjt2lpPyURjQjQCDyBy00U+OnGR89OWtGbgX5FUGdOdy9JQKVTafZ/9jDpLwrgjwO3LlU5d9qxYoWgF0PnninUuofNEiEwJn9GrQgOXqC6bNJhKw1K3dxQZ3piXH2P/YwucpMXIAv4oRlF7xdaxRWpABsfeCwlFJ9WEl5txYCEAih0QgMhuTICbLplAfRtQZ1avXrO9cnTp3k4E8excp4ln/7MPAnpq+nqv/2XGLFCcDmTx1okUp+SiBeWVzrhUBr0EYzPXoK27LmNtY8iJ8f+c59Z4aPMPSrJ0AbhJSl2z0NvNP09Xz03I3W3FhRArDxk3vXS6W+IjTXagoFlzVaOOVX0xPjmOI2r3piprd6n3+ix+jgfkYHB5zf8z4H7eQXTONU/PzyuR6zubBiBGD9x3+5U0r5dSHEFod8TcHi11mL3NRZAKrO5joGdcBwcmAvyZHjSKlweRtPGtu6w/T1/PjcjlhtWBEC0JV44gYp1YMI0SW0xlnzQSPQVg6dSVWqbNes9ybaa1mY3fI32mbk4DNMJ8e9yN8rlbnN/qc3HzrXY1Yrlr0AtPf9+HVSqU+ADgshnMPtQiA0YFtg5aqTX+egjrZyjB4eIJuaRuY9jNLIvLdRfUcqfVfm79945tyO2PywrAWg5SOPvVsq+X60EEKA1k4yhfOLDUZXkD9DZjXyaz2sUS5MVjbD+LEjaMui4GaWMj/zMfdLY9409bevr9vLnJYKy1IA1AcfVkqpe6VUbyk4dxzuHTIC2sax5VwkNyiok8ukmBw9kY8mKid5tJBEasz7pTF/kfybV6xIn/qyEwDR298qhHhAa31rQdVrIUALpNA0CYUSLCwxs2xZqIF86ZR4TyXPgJBl5EtjLCPN28biL/6Pcz1mi8GyEgDR278ReMgY8+xC1K5g8QekJBIMoEq3cQ0O6ljpFLnUNEKqmbRxh/yzRprXnPzjG75xrsdssVg2AiB6+y/HKXi0CcAYg9YahCAsA7Q3hZ0cPo9ZP+tsXmhQJ5tFWxbOUTEJRpLPLxhGmduPvO1azzjvSkNDBUD09itgC84rVMPABM5J1SQwZuLR0/n7ojhJjWX18bTWRJqa6Iy0FNX9XOu1ex9fdYZ7EF/4v+PNMxTOCZbM/CdR8raDb37uUCPHbSlR13wA0dvfDNyV/9kDbMNVYMGFAeCnONWsK8pidERaaI9E5llqZR5BHdcSIqVCSlnMIyg9KqYt61vatl699/U7Juo2YMsAdREA0dt/A/C7wGuA9kU/D1jT3kakuam29bqqQVh7UEcFggSDIbS2S0kv/Puf2rZ6fvnqi+fMzV5pWNQSIHr7dwMfw/XyhMVACkF3ZztNoVDNxtpiD2vIQIBguMmxMSyK3r38v+/5+V0b3luv77fcsCABEL39EeAvgT/CQ3UvFEpJ1nV2ECyrvN3goI50agForRFQDOoYZbLSmDf/5PbO/67X91uOmLcA5K31h4CLZ32wFASkROX/ldKpRWHyP7Y25GybrGVjjCEUCNDd2U6g7KCGhyqvY1CnsPhpo/NhZZBCIZUcN0a+6vGXtD083/FZaZiXAIje/ucDX8GjbBqAEoKwEgSVQlWpjFE2a/P35GybYCBYrLdXVY3XMaiTs22EEEjH1Zj3NgpAH1ZK3faDG9Wv6jC+yx41C4Do7b8D+CzQ7G6TAlqUJKhq3Hq5jLBwscpmldlca1Cn6rIwo0UAUpmMQ35hWzmTSvZTIXj5d69Xnhmd5yNqEgDR2/9K4PN41KIPS0FTQCKrqezS2Vwlq6Yq+XUO6mitmU6lEFLkawAJCqlkCB4SiNf94KZw3c5urQTMuQ0Uvf1bgCdwOWkE0BKQBGt1x9ZEfuMOa+RyOSanp5DC8exJqVDK2fdLpe5VUt79s5e2VxTXO98xqwYQvf1B4DN4kB8JSAJzBVbmqJtT1tbAoE4qneLs5CRKKqcumhCFVDID4k+fvL3zQ40b4uWNuZaADwDXll4QQGtAlhh55YMNkExniIRDhMsKLtRuE9QzqJM8O8Hk5KRT/KFg8DmpZGm0eMPTr9jwucYM7cpA1SVA9PZfhaP6Ren1SEAQLJutM+QbAcnpDFY+kre2rZVAQFWQMmPcNS6og4BTp04xnUohlUJJR+1LJVFSjUml7jzwmk0/WIIxXtaYTQO8Gxf5YVlKfslgS4FtDMmpDDovUMYYzkxNsbajo8xALKj72VS2l01QfVko0Rj5e7XWHD92nEw2W9xazqSSiQEt9G2HXnPJsjmedS7hqQFEb/82nCPJRatfCWgLqnLy8wOe1YaJVMazaFE4GGRtZwdyvg6cBQZ1crkcR48OYdm5vKEni0EepdRjUqo7h9+w41QjB3UloVqp2HtwbfnCSuYJKCc/bWmS0+lqFavI5HIkJyfL/7aMePd2TuIuyUqVv8V1XyqV4sCBAdJppwaA0RqtnbwCY8zntdY3++SXo0IDiN7+dpza8sUXE0gBHaFg5Xm4nMVUprY8yK72dtpbIw0L6iSTSQ4fHnT6W1jz8zV/lZT/IJW6Z+wtV63IvL1GwssGuAHXWymaAu5auZLJTJZUzjM6egbn1SSvLL14emKCUDBIc3Oza8bPZ1kQHltLyejoCEePHgEoWfMFCG0LxDvO/OHzPlaX0ToP4bUEVIR2C9s5ISQgSaYz1cgfBH4dJy/gf92NI2fOYBXO7c3ntSqlS4PrvqGho0XyAXQ+lUwbPW20vuvs26/1yZ8FXgJwc+kvSoq8AScxwHg6TdbydJj9DLjexKN7TTxq4QhB2dsOtNacOHUKjanNJigIiUeihzFw8OAAIyOumoiOAJw0Wt+Yetfzv7KIsVkVKBMA0du/Bte76IL5lyJpA+OptFNerRJfB2408WgxiGLi0XHg5ThLQhE5y+LEiFMjodoeXshSm8CLfMP+/c8wPu5ZiOFpY8x1uXturP6+FR9FuDXADve1UEBhacN4Ko2tPW2ojwN3mni0omSZiUf342iCsvUilU4zOjZWsrXz9u1X0w62bTE15RmzeQT4dROPDtY6AKsdbgGoWBJytiaZShcdPC68x8Sjv59X+Z4w8Wg/8Hb39fGJCcaTyUp1L1yvYPOwCRDC45P4PPCyvObxUSPchFeMbCpn4UF9DniTiUdrypUz8ei/4tTEK8PJ0VGmUtM1zfoyIansJsDnTDy64s7mnWvMKQAeOAvcbuLRT8zzs94FfNN9cXh4mGw252H5V/MTyGq99Pf4C8CcS4ALx4AbTDz6rfl+kIlHbeC1wN7S67bWHD56pHgKqMLb6PEypSoSsCxr8Cx3zEcDPAVcZ+LRBR+JMvFoErgDKCuXnc1mOXzkCOC2B7xtgird9DXAAlCrADwCvMDEoxXvI58vTDw6ALwax44oYnJqkuFjQzUlelSBrwEWgFoE4NPU2bo28ejDeLzQaGxsjNHR0TmdRKmU5xZwRVXmWC6Yywb4O+C3GmFdm3j033Dq3ZdheHiIiYkJb4MwvzQkkxUvSsrgvF3bxzzhDgYVBEADd5t4tNF+9D/GeSv2LYULxhgOHhxg92WX09IScS0Jzs9E5dsxHzfxaLrBfT0v4bUEpIDfWALyCzuDJ93XbdvmwMB+z8LO6UyWdLqC6+80uq/nK9waYBy42cSjjzf6g/MZx/+Oc6q4vFOBAFu2bvP0Bh4f9jya/0iDu3veokwATDy6JMUNRW9/G05BiJe428LhMDt3X+aof5dDKGdZnDh+zP0nQ8CjS9Dt8xJLXiImXwfoq8DV7rZIJMLOXZcRCocryEcIho8eRuuKUPSHTDyac1/0URuWVABEb/9lOKHjze62js5OduzYhQoEPLaAgqnJsxyrVP+ncJYRHwvEkgmA6O2/EXgQ6HS3rVu3nq3bLs0nflSe+bNzOfb+6peOu7gcHzHxaMPfq3M+Y0kEQPT2vw74JB71gi561iY2bdpcGQIu5PhbFgP7nmE6VfGuheNA3xJ0/7zGXMGfRUP09t8D3I+LfCEEW7deyqZNm71DvkKiLYuhw4OMjI64H6txHFSer872UTsapgFEb7/E8fRVuHyVUmzfvpPONV3lHr+SAJDOZTl4YD/HT3ge1X9f3p3sY5FoiADky8Xdjys1HCAYDLFz125aW9tmyHclhOTSU+zft4+x057v2P0u8DeN6PdqRN0FQPT2r8UpI3Odu625uZmdu/bQ1NRUnPFuf//JY0McOnSQXM5zZ/dT4NV5D6KPOqDehSK34Wzztrvb2tra2bFzN8GQuwKYY4Ykx89w9PAhr0BPAd8GXmni0bN167CP+mkA0dt/LU71sHXutq7utWy7dDuqeMAkX65leprTY6cYGTlJ1vuNWwV8Acfom/UmH/NHvSqF3oFTSaTFq721tRWlAqiAwrZtUtMpstmauJwC/gr4RxOP+gkfDcCiBUD09r8VZz9eUUBqkXgQJyS96CwkH9Wx2FKxVwJ/QG3ZxLXiUeCDJh59qI7P9FEF9VoCuoAbcc4V3gxcNs9HDAL3AfeZeNTzlds+GoOGvD5e9PavxzllfB3QDbSV/Ng4qeH7cKqQPAM8beJRP6v3HKAhAuBj5aDhsQAfyxu+AKxy+AKwyuELwCqHLwCrHL4ArHL8P0PjRMQZ5fAwAAAAAElFTkSuQmCC")
+			End Get
+		End Property
+	End Class
+
+End Namespace

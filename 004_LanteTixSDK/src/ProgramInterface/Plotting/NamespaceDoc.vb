@@ -1,0 +1,15 @@
+Imports LanteTix_SDK.Plugins
+
+Namespace ProgramInterface.Plotting
+''' <summary>
+''' This namespace is used to access the plotting functionality.
+''' </summary>
+''' <remarks>
+''' <para>
+''' To execute code at program start define a class and implement <see cref="IStartUp"/>, which has to be exported as <see cref="IStartUp"/>. The <see cref="IStartUp.Execute(ILanteTixProgramInterface)"/> method is called
+''' if the initialization is completed automatically.
+''' </para>
+''' </remarks>
+Public Class NamespaceDoc
+End Class
+End Namespace

@@ -1,0 +1,11 @@
+Namespace EquivalentCircuitv2.ModelLibrary
+''' <summary>
+''' Event data that carries the current model as a string.
+''' </summary>
+Public Class CurrentModelRequestedEventArgs
+    Inherits EventArgs
+
+    Public Property CurrentModel As String
+
+End Class
+End Namespace

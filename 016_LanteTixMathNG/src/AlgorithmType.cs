@@ -1,0 +1,11 @@
+namespace LanteTix.MathNG
+{
+    /// <summary>
+    /// Fit algorithms
+    /// </summary>
+    public enum AlgorithmType
+    {
+        LevenbergMarquardt,
+        NelderMead
+    }
+}

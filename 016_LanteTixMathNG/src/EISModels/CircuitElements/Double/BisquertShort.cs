@@ -1,0 +1,76 @@
+using System;
+using System.Collections.Generic;
+using quasaNia.telnoVan.ComplexNumbers;
+
+namespace LanteTix.MathNG.EISModels.CircuitElements.Double
+{
+    /// <summary>
+    /// Represents a Bisquert Equation element shorted at one end.
+    /// </summary>
+    /// <remarks>
+    /// Z_Bs(w) = sqrt(Z_L * R_ion) * tanh(T * sqrt(R_ion / Z_L))
+    /// </remarks>
+    public class BisquertShort : CircuitElement<double>
+    {
+        public const string ABBREVIATION = "Bs";
+
+        public BisquertShort(string arguments, IModelParser<double> parser, IElementFactory<double> factory) : base(arguments, parser, factory)
+        {
+        }
+
+        public override string Abbreviation => ABBREVIATION;
+
+        public override ElementParameterCollection<double> GetElementParameters()
+        {
+            // Parameter order must match the read order in Impedance: R_ion, R_ct, Q, alpha, L.
+            ElementParameter<double> R_ion = new ElementParameter<double>("R_ion", 50.0, 0.0, 1.0E15);
+            ElementParameter<double> R_ct = new ElementParameter<double>("R_ct", 50.0, 0.0, 1.0E15);
+            ElementParameter<double> Q_ct = new ElementParameter<double>("Q", 1E-06, 1E-15, 1.0E15);
+            ElementParameter<double> alpha = new ElementParameter<double>("alpha", 1.0, 0.1, 1.0);
+            ElementParameter<double> T = new ElementParameter<double>("L", 1, 1E-15, 1.0E15, true);
+
+            List<ElementParameter<double>> parameters = new List<ElementParameter<double>>()
+            {
+                R_ion, R_ct, Q_ct, alpha, T
+            };
+
+            return new ElementParameterCollection<double>(parameters);
+        }
+
+        public override Complex Impedance(double frequency, double[] parameters, ref int pIndex)
+        {
+            double angularFrequency = 2.0 * System.Math.PI * frequency;
+            Complex jw = new Complex(0.0, angularFrequency);
+
+            double R_ion = parameters[pIndex++];
+            double R_ct = parameters[pIndex++];
+            double Q = parameters[pIndex++];
+            double alpha = parameters[pIndex++];
+            double T = parameters[pIndex++];
+
+            // Z_L is R_ct in parallel with a constant-phase element of Q and alpha.
+            Complex Z_L = 1.0 / (1.0 / R_ct + Complex.Pow(jw, alpha) * Q);
+
+            Complex result = Complex.Sqrt(Z_L * R_ion) * Complex.Tanh(T * Complex.Sqrt(R_ion / Z_L));
+            return result;
+        }
+
+        public override Complex InverseImpedance(double frequency, double[] parameters, ref int pIndex)
+        {
+            double angularFrequency = 2.0 * System.Math.PI * frequency;
+            Complex jw = new Complex(0.0, angularFrequency);
+
+            double R_ion = parameters[pIndex++];
+            double R_ct = parameters[pIndex++];
+            double Q = parameters[pIndex++];
+            double alpha = parameters[pIndex++];
+            double T = parameters[pIndex++];
+
+            Complex Z_L = 1.0 / (1.0 / R_ct + Complex.Pow(jw, alpha) * Q);
+
+            // The reciprocal of the shorted impedance, with tanh replaced by coth.
+            Complex result = (1.0 / Complex.Sqrt(Z_L * R_ion)) * Complex.Coth(T * Complex.Sqrt(R_ion / Z_L));
+            return result;
+        }
+    }
+}

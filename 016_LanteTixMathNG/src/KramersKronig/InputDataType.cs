@@ -1,0 +1,11 @@
+namespace LanteTix.MathNG.KramersKronig
+{
+    /// <summary>
+    /// States whether input spectra hold impedance or admittance values.
+    /// </summary>
+    public enum InputDataType
+    {
+        Impedance,
+        Admittance
+    }
+}
