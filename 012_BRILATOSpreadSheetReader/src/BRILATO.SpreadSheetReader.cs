@@ -40,7 +40,7 @@ namespace BRILATO.SpreadSheetReader
                 }
 
                 //Start have a look what might be inside the zip
-                using var archive = new ZipArchive(stream, ZipArchiveMode.Read);
+                using var archive = new ZipArchive(stream, ZipArchiveMode.Read, leaveOpen: true);
                 if(ODSReader.Identify(archive))
                 {
                     return DocumentType.ODS;
@@ -373,5 +373,33 @@ namespace BRILATO.SpreadSheetReader
         /// Rows in the worksheet
         /// </summary>
         public IReadOnlyList<SpreadsheetRow> Rows { get; }
+    }
+
+    /// <summary>
+    /// Type of a workbook document
+    /// </summary>
+    public enum DocumentType
+    {
+        /// <summary>Not a known workbook</summary>
+        Unknown,
+        /// <summary>OpenDocument spreadsheet</summary>
+        ODS,
+        /// <summary>Office Open XML workbook</summary>
+        XLSX
+    }
+
+    /// <summary>
+    /// Type of the value allocated to a cell
+    /// </summary>
+    public enum CellValueType
+    {
+        /// <summary>No value</summary>
+        Empty,
+        /// <summary>Text value</summary>
+        Text,
+        /// <summary>Number value</summary>
+        Number,
+        /// <summary>Boolean value</summary>
+        Bool
     }
 }

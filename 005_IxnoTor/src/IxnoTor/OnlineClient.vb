@@ -220,7 +220,7 @@ Public Class OnlineClient
             Next
         End If
 
-        If settings.ProxySettings.Type = ProxyTypes.None Then
+        If settings.ProxySettings.Type = Proxy.ProxyType.None Then
             LogMessage("No proxy server is in use.")
         Else
             LogMessage($"Using proxy server {settings.ProxySettings.Address}:{settings.ProxySettings.Port}.")
@@ -394,7 +394,7 @@ Public Class OnlineClient
         End If
 
         LogMessage("Authenticating...")
-        Dim IPToOpen As String = If(settings.ProxySettings.Type = ProxyTypes.None, credentials.IPToOpen, proxyAddress.ToString)
+        Dim IPToOpen As String = If(settings.ProxySettings.Type = Proxy.ProxyType.None, credentials.IPToOpen, proxyAddress.ToString)
         ' The server reads these five lines in this order; the "::%%6" suffix is part of the
         ' username line.
         Using sw As New StreamWriter(ssl, encoding, 4096, True)
@@ -465,7 +465,7 @@ Public Class OnlineClient
 
     Private Function GetSocket(endpoint As IPEndPoint, settings As ConnectionSettings) As (sck As Socket, proxyAddress As IPAddress)
         ' Any proxy type other than None is rejected here.
-        If settings.ProxySettings.Type <> ProxyTypes.None Then
+        If settings.ProxySettings.Type <> Proxy.ProxyType.None Then
             Throw New InvalidOperationException("Proxy servers are not supported and should not be usable")
         End If
 

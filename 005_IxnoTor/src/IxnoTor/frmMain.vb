@@ -1243,7 +1243,7 @@ Public Class frmMain
         btnSearchIP.Enabled = False
         btnConnect.Enabled = False
         ConnectingWaitHandle.Reset()
-        Await Task.Run(Sub() ipToOpen = FindPublicIP.FindIP(settings.FindIPMode))
+        Await Task.Run(Sub() ipToOpen = FindPublicIP.GetPublicIP(settings.FindIPMode))
         btnConnect.Enabled = True
         tbIP.Enabled = True
         btnSearchIP.Enabled = True

@@ -89,7 +89,7 @@ Public Class frmResetCM
             Using Log = New EventLog("Application")
                 Environment.ExitCode = 3
                 Log.Source = "Application"
-                Log.WriteEntry("An exception occured while resetting the Codemeter service: " & ex.Message, EventLogEntryType.Error, 101, 1)
+                Log.WriteEntry("An exception occured while resetting the Codemeter service: " & ex.Message, EventLogEntryType.Error, 101, 1S)
             End Using
         End Try
     End Function

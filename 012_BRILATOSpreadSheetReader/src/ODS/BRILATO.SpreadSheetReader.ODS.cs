@@ -232,4 +232,69 @@ namespace BRILATO.SpreadSheetReader.ODS.SerializationObjects
         [XmlElement("spreadsheet", Namespace = "urn:oasis:names:tc:opendocument:xmlns:office:1.0", Form = XmlSchemaForm.Qualified)]
         public SerializationSpreadsheet Spreadsheet { get; set; } = new SerializationSpreadsheet();
     }
+
+    [XmlRoot("spreadsheet", Namespace = "urn:oasis:names:tc:opendocument:xmlns:office:1.0")]
+    public class SerializationSpreadsheet
+    {
+        [XmlElement("table", Namespace = "urn:oasis:names:tc:opendocument:xmlns:table:1.0", Form = XmlSchemaForm.Qualified)]
+        public SerializationTable[] Tables { get; set; } = Array.Empty<SerializationTable>();
+    }
+
+    [XmlRoot("table", Namespace = "urn:oasis:names:tc:opendocument:xmlns:table:1.0")]
+    public class SerializationTable
+    {
+        [XmlAttribute("name", Namespace = "urn:oasis:names:tc:opendocument:xmlns:table:1.0", Form = XmlSchemaForm.Qualified)]
+        public string SheetName { get; set; } = string.Empty;
+
+        [XmlElement("table-row", Namespace = "urn:oasis:names:tc:opendocument:xmlns:table:1.0", Form = XmlSchemaForm.Qualified)]
+        public SerializationTableRow[] Rows { get; set; } = Array.Empty<SerializationTableRow>();
+    }
+
+    [XmlRoot("table-row", Namespace = "urn:oasis:names:tc:opendocument:xmlns:table:1.0")]
+    public class SerializationTableRow
+    {
+        [XmlAttribute("number-rows-repeated", Namespace = "urn:oasis:names:tc:opendocument:xmlns:table:1.0", Form = XmlSchemaForm.Qualified)]
+        public int Repeat { get; set; } = 1;
+
+        [XmlElement("table-cell", Namespace = "urn:oasis:names:tc:opendocument:xmlns:table:1.0", Form = XmlSchemaForm.Qualified)]
+        public SerializationTableCell[] Cells { get; set; } = Array.Empty<SerializationTableCell>();
+    }
+
+    [XmlRoot("table-cell", Namespace = "urn:oasis:names:tc:opendocument:xmlns:table:1.0")]
+    public class SerializationTableCell
+    {
+        [XmlAttribute("value-type", Namespace = "urn:oasis:names:tc:opendocument:xmlns:office:1.0", Form = XmlSchemaForm.Qualified)]
+        public string Type { get; set; } = string.Empty;
+
+        [XmlAttribute("boolean-value", Namespace = "urn:oasis:names:tc:opendocument:xmlns:office:1.0", Form = XmlSchemaForm.Qualified)]
+        public string BoolValue { get; set; } = string.Empty;
+
+        [XmlAttribute("value", Namespace = "urn:oasis:names:tc:opendocument:xmlns:office:1.0", Form = XmlSchemaForm.Qualified)]
+        public string OtherValue { get; set; } = string.Empty;
+
+        [XmlAttribute("date-value", Namespace = "urn:oasis:names:tc:opendocument:xmlns:office:1.0", Form = XmlSchemaForm.Qualified)]
+        public string DateValue { get; set; } = string.Empty;
+
+        [XmlAttribute("number-columns-repeated", Namespace = "urn:oasis:names:tc:opendocument:xmlns:table:1.0", Form = XmlSchemaForm.Qualified)]
+        public int Repeat { get; set; } = 1;
+
+        // text:p holds text and child elements (text:span, text:s, ...), so it is kept as an element
+        [XmlAnyElement("p", Namespace = "urn:oasis:names:tc:opendocument:xmlns:text:1.0")]
+        public XmlElement[] Paragraphs { get; set; } = Array.Empty<XmlElement>();
+
+        [XmlIgnore]
+        public string ValueInnerText => string.Join("\n", Paragraphs.Select(ParagraphText));
+
+        static string ParagraphText(XmlNode node)
+        {
+            if (node is XmlCharacterData) return node.Value;
+            if (node.NamespaceURI == "urn:oasis:names:tc:opendocument:xmlns:text:1.0")
+            {
+                if (node.LocalName == "s") return new string(' ', int.TryParse(((XmlElement)node).GetAttribute("c", node.NamespaceURI), out var c) ? c : 1);
+                if (node.LocalName == "tab") return "\t";
+                if (node.LocalName == "line-break") return "\n";
+            }
+            return string.Concat(node.ChildNodes.Cast<XmlNode>().Select(ParagraphText));
+        }
+    }
 }

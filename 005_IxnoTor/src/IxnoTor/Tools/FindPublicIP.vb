@@ -40,7 +40,7 @@ Namespace IxnoTor.Tools
 
             ' Auto returns here, so the forced-family path below runs only for ForceIPv4 or
             ' ForceIPv6.
-            If ipPreference = FindIPMode.Auto Then
+            If ipPreference = FindIPMode.NoIPPreference Then
                 ' Let the OS pick a IP address to use for the web lookup
                 Using wr As HttpWebResponse = DirectCast(DirectCast(WebRequest.Create(url), HttpWebRequest).GetResponse(), HttpWebResponse)
                     Using sr As New IO.StreamReader(wr.GetResponseStream())
