@@ -159,7 +159,7 @@ Public Class BatteryWizard
         Dim n As Double = Math.Abs(dat(2).Skip(ri).Take(dat(2).Count - (dat(2).Count - izero) - ri).Min / (dat(1)(izero) - cut))
 
         Dim parVals As New List(Of Double)
-        Dim circuitBuilder As New Text.StringBuilder
+        Dim circuitBuilder As New System.Text.StringBuilder
         Dim names As New List(Of String)
 
         ' Parameter values and names must be appended in the same order as the elements in

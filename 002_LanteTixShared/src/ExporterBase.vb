@@ -199,7 +199,7 @@ Public MustInherit Class ExporterBase
         Label
     End Enum
 
-    Public MustOverride ReadOnly Property IsUsableFromInterface As Boolean Implements LanteTix_SDK.Interfaces.ITool.IsUsableFromInterface
+    Public MustOverride ReadOnly Property IsUsableFromInterface As Boolean
 
     Public Class ContentCollection
         Inherits ObjectModel.Collection(Of Content)
@@ -283,7 +283,7 @@ Public MustInherit Class ExporterBase
     ''' <summary>
     ''' Retrieves addtional information about the exported data
     ''' </summary>
-    Public Function GetAdditionalInformation() As Dictionary(Of String, String)
+    Public Function GetAdditionalInformation() As Dictionary(Of String, String) Implements LanteTix_SDK.Interfaces.ITool.GetAdditionalInformation
         ' Always returns a new, empty dictionary.
         Return New Dictionary(Of String, String)
     End Function

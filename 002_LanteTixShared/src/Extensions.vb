@@ -2,6 +2,7 @@ Public Module Extensions
     ''' <summary>
     ''' Returns the English words "Yes" or "No", not a localized text.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Function ToYesNo(ByVal [bool] As Boolean) As String
         If [bool] Then
             Return "Yes"

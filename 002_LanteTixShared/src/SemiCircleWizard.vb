@@ -340,7 +340,7 @@ Public Class SemiCircleWizard
         Dim dCapacities As List(Of Tuple(Of Double, Double)) = GetCircleCapacities(Spectrum, circles, dWidths, If(bInductivity, iHighFrequencyOffset, CType(Spectrum.Data, SortedEISDatapointList).Count - 1))
 
         ' Write everything together
-        Dim tFitString As New Text.StringBuilder
+        Dim tFitString As New System.Text.StringBuilder
         Dim tFitParams As New List(Of Double)
 
         If bOffset Then
@@ -474,7 +474,7 @@ Public Class SemiCircleWizard
         Dim dCapacities As List(Of Tuple(Of Double, Double)) = GetCircleTaus(data, circles, dWidths)
 
         ' Write everything together
-        Dim tFitString As New Text.StringBuilder
+        Dim tFitString As New System.Text.StringBuilder
         Dim tFitParams As New List(Of Double)
 
         If bOffset Then
@@ -601,7 +601,7 @@ Public Class SemiCircleWizard
         Dim dCapacities As List(Of Tuple(Of Double, Double)) = GetAdmittanceCapacities(data, circles, dWidths, data.Count - 1)
 
         ' Write everything together
-        Dim tFitString As New Text.StringBuilder
+        Dim tFitString As New System.Text.StringBuilder
         Dim tFitParams As New List(Of Double)
 
         If bOffset Then

@@ -182,7 +182,7 @@ Module modMain
         Try
             ' Opening the user configuration forces it to be parsed, so a corrupt file throws here
             ' rather than on first settings access.
-            Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.PerUserRoamingAndLocal)
+            System.Configuration.ConfigurationManager.OpenExeConfiguration(System.Configuration.ConfigurationUserLevel.PerUserRoamingAndLocal)
         Catch ex As System.Configuration.ConfigurationErrorsException
             'if we land here, the configuration is Corrupt and must be repaired!
 

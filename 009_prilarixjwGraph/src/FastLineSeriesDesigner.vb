@@ -1,6 +1,6 @@
 Imports System.Drawing.Drawing2D
 Imports prilarix.Tools
-Imports SvgNet = SvgNet.SvgGdi
+Imports SvgNet.SvgGdi
 
 ''' <summary>
 ''' Paints a series as one polyline per split segment. Unlike LineSeriesDesigner it keeps the last
@@ -8,7 +8,7 @@ Imports SvgNet = SvgNet.SvgGdi
 ''' </summary>
 Public Class FastLineSeriesDesigner
 
-    Public Shared Sub Paint(ByRef g As SvgNet.IGraphics, ByVal graph As jwGraphControl, ByVal Series As Series, ByVal XAxis As HorizontalAxis, ByVal YAxis As VerticalAxis, ByVal Bounds As Rectangle, ByVal ScalingFactor As Single)
+    Public Shared Sub Paint(ByRef g As IGraphics, ByVal graph As jwGraphControl, ByVal Series As Series, ByVal XAxis As HorizontalAxis, ByVal YAxis As VerticalAxis, ByVal Bounds As Rectangle, ByVal ScalingFactor As Single)
 
         If Series.DataCount = 0 Then Exit Sub
         ' The container scopes the smoothing mode change, and EndContainer restores the previous
@@ -108,7 +108,7 @@ Public Class FastLineSeriesDesigner
 
     End Sub
 
-    Public Shared Sub PaintLegend(ByRef g As SvgNet.IGraphics, ByVal Series As Series, ByVal Bounds As RectangleF, ByVal ScalingFactor As Single)
+    Public Shared Sub PaintLegend(ByRef g As IGraphics, ByVal Series As Series, ByVal Bounds As RectangleF, ByVal ScalingFactor As Single)
 
         Dim midY As Double = (Bounds.Top + Bounds.Bottom) / 2
         Using p = Series.GetLinePen(ScalingFactor)

@@ -1,4 +1,4 @@
-Imports SvgNet = SvgNet.SvgGdi
+Imports SvgNet.SvgGdi
 
 ''' <summary>
 ''' Passes the drawing surface, bounds, inner chart area and scale factor to paint handlers. The
@@ -7,7 +7,7 @@ Imports SvgNet = SvgNet.SvgGdi
 Public Class GraphPaintEventArgs
     Inherits EventArgs
 
-    Public ReadOnly Property Graphics As SvgNet.IGraphics
+    Public ReadOnly Property Graphics As IGraphics
     Public ReadOnly Property Bounds As Rectangle
     Public ReadOnly Property InnerChartArea As Rectangle
     Public ReadOnly Property ScalingFactor As Single
@@ -15,7 +15,7 @@ Public Class GraphPaintEventArgs
     ''' <summary>
     ''' Friend, so only this assembly can create instances.
     ''' </summary>
-    Friend Sub New(ByVal g As SvgNet.IGraphics, ByVal bounds As Rectangle, ByVal innerChartArea As Rectangle, ByVal scale As Single)
+    Friend Sub New(ByVal g As IGraphics, ByVal bounds As Rectangle, ByVal innerChartArea As Rectangle, ByVal scale As Single)
         _Graphics = g
         _Bounds = bounds
         _ScalingFactor = scale

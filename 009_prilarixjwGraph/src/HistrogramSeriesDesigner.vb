@@ -1,6 +1,6 @@
 Imports System.Drawing.Drawing2D
 Imports prilarix.Tools
-Imports SvgNet = SvgNet.SvgGdi
+Imports SvgNet.SvgGdi
 
 ''' <summary>
 ''' Draws each valid point as a bar from the zero line to its value, filled with the marker brush
@@ -8,7 +8,7 @@ Imports SvgNet = SvgNet.SvgGdi
 ''' </summary>
 Public Class HistrogramSeriesDesigner
 
-    Public Shared Sub Paint(ByRef g As SvgNet.IGraphics, ByVal graph As jwGraphControl, ByVal Series As Series, ByVal XAxis As HorizontalAxis, ByVal YAxis As VerticalAxis, ByVal Bounds As Rectangle, ByVal ScalingFactor As Single)
+    Public Shared Sub Paint(ByRef g As IGraphics, ByVal graph As jwGraphControl, ByVal Series As Series, ByVal XAxis As HorizontalAxis, ByVal YAxis As VerticalAxis, ByVal Bounds As Rectangle, ByVal ScalingFactor As Single)
 
         If Series.DataCount = 0 Then Exit Sub
         Dim state = g.BeginContainer()
@@ -70,7 +70,7 @@ Public Class HistrogramSeriesDesigner
         g.EndContainer(state)
     End Sub
 
-    Public Shared Sub PaintLegend(ByRef g As SvgNet.IGraphics, ByVal Series As Series, ByVal Bounds As RectangleF, ByVal ScalingFactor As Single)
+    Public Shared Sub PaintLegend(ByRef g As IGraphics, ByVal Series As Series, ByVal Bounds As RectangleF, ByVal ScalingFactor As Single)
 
         Dim midY As Double = (Bounds.Top + Bounds.Bottom) / 2
         Using p = Series.GetLinePen(ScalingFactor)

@@ -1,6 +1,6 @@
 Imports System.Drawing.Drawing2D
 Imports prilarix.Tools
-Imports SvgNet = SvgNet.SvgGdi
+Imports SvgNet.SvgGdi
 
 Public Class LineSeriesDesigner
 
@@ -8,7 +8,7 @@ Public Class LineSeriesDesigner
     ''' Paints one polyline per split segment after thinning. Invalid points, secondary-style points
     ''' when enabled, and points too close to the last kept one are left out.
     ''' </summary>
-    Public Shared Sub Paint(ByRef g As SvgNet.IGraphics, ByVal graph As jwGraphControl, ByVal Series As Series, ByVal XAxis As HorizontalAxis, ByVal YAxis As VerticalAxis, ByVal Bounds As Rectangle, ByVal ScalingFactor As Single)
+    Public Shared Sub Paint(ByRef g As IGraphics, ByVal graph As jwGraphControl, ByVal Series As Series, ByVal XAxis As HorizontalAxis, ByVal YAxis As VerticalAxis, ByVal Bounds As Rectangle, ByVal ScalingFactor As Single)
 
         If Series.DataCount = 0 Then Exit Sub
         Dim state = g.BeginContainer()
@@ -106,7 +106,7 @@ Public Class LineSeriesDesigner
     ''' Draws one segment of pixel points relative to the chart area, from 0 to Width and from 0 to
     ''' Height. Fewer than two points draw nothing.
     ''' </summary>
-    Public Shared Sub DoDrawPointList(ByVal points As IList(Of Tuple(Of Single, Single)), ByRef g As SvgNet.IGraphics, ByVal Series As Series, ByVal Bounds As Rectangle, ByVal ScalingFactor As Single)
+    Public Shared Sub DoDrawPointList(ByVal points As IList(Of Tuple(Of Single, Single)), ByRef g As IGraphics, ByVal Series As Series, ByVal Bounds As Rectangle, ByVal ScalingFactor As Single)
         If points.Count <= 1 Then Exit Sub
 
 
@@ -232,7 +232,7 @@ Public Class LineSeriesDesigner
     ''' The legend symbol is a horizontal line in the series pen through the vertical middle of the
     ''' bounds.
     ''' </summary>
-    Public Shared Sub PaintLegend(ByRef g As SvgNet.IGraphics, ByVal Series As Series, ByVal Bounds As RectangleF, ByVal ScalingFactor As Single)
+    Public Shared Sub PaintLegend(ByRef g As IGraphics, ByVal Series As Series, ByVal Bounds As RectangleF, ByVal ScalingFactor As Single)
 
         Dim midY As Double = (Bounds.Top + Bounds.Bottom) / 2
         Using p = Series.GetLinePen(ScalingFactor)

@@ -63,6 +63,23 @@ Public Class PointStyles
                 Case Series.enumMarkerStyle.Diamond
                     g.FillPolygon(FillBrush, {New System.Drawing.PointF(CSng(X - R), CSng(Y)), New System.Drawing.PointF(CSng(X), CSng(Y - R)), New System.Drawing.PointF(CSng(X + R), CSng(Y)), New System.Drawing.PointF(CSng(X), CSng(Y + R))})
                     g.DrawPolygon(PenBorder, {New System.Drawing.PointF(CSng(X - R), CSng(Y)), New System.Drawing.PointF(CSng(X), CSng(Y - R)), New System.Drawing.PointF(CSng(X + R), CSng(Y)), New System.Drawing.PointF(CSng(X), CSng(Y + R))})
+                Case Series.enumMarkerStyle.Triangle
+                    Dim tri = {New System.Drawing.PointF(CSng(X), CSng(Y - R)), New System.Drawing.PointF(CSng(X + R), CSng(Y + R)), New System.Drawing.PointF(CSng(X - R), CSng(Y + R))}
+                    g.FillPolygon(FillBrush, tri)
+                    g.DrawPolygon(PenBorder, tri)
+                Case Series.enumMarkerStyle.Plus
+                    g.DrawLine(PenBorder, CSng(X - R), CSng(Y), CSng(X + R), CSng(Y))
+                    g.DrawLine(PenBorder, CSng(X), CSng(Y - R), CSng(X), CSng(Y + R))
+                Case Series.enumMarkerStyle.Star
+                    ' Five outer points on radius R and five inner ones on R * 0.4, alternating.
+                    Dim star(9) As System.Drawing.PointF
+                    For k = 0 To 9
+                        Dim rr As Double = If(k Mod 2 = 0, R, R * 0.4)
+                        Dim a As Double = -PI / 2 + k * PI / 5
+                        star(k) = New System.Drawing.PointF(CSng(X + rr * Cos(a)), CSng(Y + rr * Sin(a)))
+                    Next
+                    g.FillPolygon(FillBrush, star)
+                    g.DrawPolygon(PenBorder, star)
                 Case Series.enumMarkerStyle.DotDiamond
                     g.FillPolygon(FillBrush, {New System.Drawing.PointF(CSng(X - R), CSng(Y)), New System.Drawing.PointF(CSng(X), CSng(Y - R)), New System.Drawing.PointF(CSng(X + R), CSng(Y)), New System.Drawing.PointF(CSng(X), CSng(Y + R))})
                     g.DrawPolygon(PenBorder, {New System.Drawing.PointF(CSng(X - R), CSng(Y)), New System.Drawing.PointF(CSng(X), CSng(Y - R)), New System.Drawing.PointF(CSng(X + R), CSng(Y)), New System.Drawing.PointF(CSng(X), CSng(Y + R))})

@@ -144,8 +144,9 @@ Public Class BrugComponent
 
     Public Sub SetFromPersistString(PersistString As String) Implements ECComponent.SetFromPersistString
         Dim vals = PersistString.Split(","c)
-        ' Any first field other than PARALLEL selects serial. A string with fewer than six fields
-        ' throws.
+        ' A string with fewer than six fields is ignored. Any first field other than PARALLEL
+        ' selects serial.
+        If vals.Count < 6 Then Exit Sub
         If vals(0) = "PARALLEL" Then
             rbParallel.Checked = True
         Else

@@ -149,11 +149,12 @@ Public Class ConcentrationComponent
         Dim splitPersistString() = PersistString.Split(","c)
         Dim PSDictionary As New Dictionary(Of String, String)
         For Each kv In splitPersistString
-            Dim splitkv() = kv.Split("="c)
+            ' Only the first "=" separates, so unit texts such as "mL=cm³" stay whole.
+            Dim splitkv() = kv.Split(New Char() {"="c}, 2)
             If splitkv.Count = 2 Then
-                ' Pairs that don't split into exactly two parts are ignored, including items whose
-                ' text contains '=' or ','. A repeated name makes Add throw.
-                PSDictionary.Add(splitkv(0), splitkv(1))
+                ' Pairs without "=" are ignored, and so are items whose text contains ','. A
+                ' repeated name keeps the last value.
+                PSDictionary(splitkv(0)) = splitkv(1)
             End If
         Next
         For Each tp As TabPage In tcMain.TabPages

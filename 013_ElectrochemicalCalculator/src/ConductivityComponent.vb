@@ -200,7 +200,7 @@ Public Class ConductivityComponent
 
     Public Sub SetFromPersistString(PersistString As String) Implements ECComponent.SetFromPersistString
         ' Input is comma-separated name=value pairs. A part without exactly one '=' is ignored,
-        ' and a repeated name throws from Dictionary.Add.
+        ' and a repeated name keeps the last value.
         Dim setParts As String() = PersistString.Split(","c)
 
         Dim values As New Dictionary(Of String, String)
@@ -208,7 +208,7 @@ Public Class ConductivityComponent
             Dim valueData As String() = setPart.Split("="c)
 
             If valueData.Count = 2 Then
-                values.Add(valueData(0), valueData(1))
+                values(valueData(0)) = valueData(1)
             End If
         Next
 

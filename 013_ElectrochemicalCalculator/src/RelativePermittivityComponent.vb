@@ -157,7 +157,7 @@ Public Class RelativePermittivityComponent
         For Each e In Elements
             Dim sPair = e.Split("=")
             If sPair.Count = 2 Then
-                LoadDict.Add(sPair(0), sPair(1))
+                LoadDict(sPair(0)) = sPair(1)
             End If
         Next
 

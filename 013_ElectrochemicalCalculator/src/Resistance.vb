@@ -217,9 +217,9 @@ Public Class Resistance
         For Each part In parts
             Dim split = part.Split("="c)
             If split.Count = 2 Then
-                ' Dictionary.Add throws ArgumentException if a key repeats. Entries without
-                ' exactly one "=" are skipped.
-                dic.Add(split(0), split(1))
+                ' A repeated key keeps the last value. Entries without exactly one "=" are
+                ' skipped.
+                dic(split(0)) = split(1)
             End If
         Next
 

@@ -95,8 +95,8 @@ Public Class ScaleComponent
         'Populate the dictionary of Name-values
         For Each Value As String In Values
             Dim NameValueString = Value.Split("="c)
-            ' Entries without exactly one "=" are skipped. A repeated name makes Dict.Add throw.
-            If NameValueString.Count = 2 Then Dict.Add(NameValueString(0), NameValueString(1))
+            ' Entries without exactly one "=" are skipped. A repeated name keeps the last value.
+            If NameValueString.Count = 2 Then Dict(NameValueString(0)) = NameValueString(1)
         Next
 
         'Iterate over all child controls of this component and set their values if a same named key in Dict was found

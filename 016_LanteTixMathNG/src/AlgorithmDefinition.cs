@@ -4,36 +4,6 @@ namespace LanteTix.MathNG
 {
 
     /// <summary>
-    /// The algorithm type used to solve the least squares.
-    /// </summary>
-    public enum AlgorithmType
-    {
-        /// <summary>
-        /// Use Levenberg-Marquardt Method to solve least squares.
-        /// </summary>
-        LevenbergMarquardt,
-        /// <summary>
-        /// Use Nelder-Mead Method to solve least squares.
-        /// </summary>
-        NelderMead
-    }
-
-    /// <summary>
-    /// The method for calculating the jacobian derivative at each step.
-    /// </summary>
-    public enum DerivativeType
-    {
-        /// <summary>
-        /// Do a two-point calculation for the derivative. This is the default.
-        /// </summary>
-        TwoPoint,
-        /// <summary>
-        /// Do a Ridders' derivative calculation. This is slow but should allow for faster convergence.
-        /// </summary>
-        Ridders
-    }
-
-    /// <summary>
     /// Solver settings for a least squares fit; use the LM and NM factories to get consistent
     /// values.
     /// </summary>

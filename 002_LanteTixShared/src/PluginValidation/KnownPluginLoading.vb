@@ -63,8 +63,8 @@ Public Class KnownPluginLoading
 
         For Each plug In allPlugins
             Try
-                Dim knownplugin = KnownPlugin.FromFile(plug)
-                result.Add(knownplugin)
+                Dim pluginEntry = KnownPlugin.FromFile(plug)
+                result.Add(pluginEntry)
             Catch ex As Exception
                 DoLog(String.Format("Exception loading file {0}, Reason: {1}", plug, ex.Message))
             End Try

@@ -72,6 +72,16 @@ Public Class Fitparameter : Implements IXmlSerializable
     End Sub
 
     ''' <summary>
+    ''' Keeps the default limits of -1e15 to 1e15.
+    ''' </summary>
+    Public Sub New(ByVal name As String,
+                   ByVal fixed As Boolean,
+                   ByVal value As Double,
+                   ByVal parameterError As Double)
+        Me.New(name, fixed, value, parameterError, New Limits(-1.0E+15, 1.0E+15))
+    End Sub
+
+    ''' <summary>
     ''' The limits are put in order whichever way they are given. For example, lower 5 and upper 1
     ''' give limits 1 to 5.
     ''' </summary>

@@ -10,7 +10,7 @@ Namespace Common
         Implements ICollection(Of EISDatapoint)
 
         Private ReadOnly comparer As New FrequencyComparer
-        Private ReadOnly baseList As New List(Of EISDatapoint)
+        Protected ReadOnly baseList As New List(Of EISDatapoint)
 
         Private NotInheritable Class FrequencyComparer
             Implements IComparer(Of EISDatapoint)

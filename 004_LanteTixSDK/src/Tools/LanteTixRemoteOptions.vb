@@ -24,7 +24,7 @@ Namespace Tools
 
         Public Sub SetJob(ByVal Job As Job)
             WorkingJob = Job
-            pgSettings.SelectedObject = Connection
+            pgSettings.SelectedObject = WorkingJob
         End Sub
 
         Public Sub SetConnection(ByVal Connection As ConnectionSettings)
@@ -43,7 +43,8 @@ Namespace Tools
             ' Child index 0 is the "Configuration" header. Added links therefore start right below
             ' it and above the built-in links, in dictionary enumeration order.
             Dim index As Integer = 1
-            ' AdditionalSettings must not be Nothing here, or the loop throws.
+            ' With no additional settings (Nothing or empty) the grid keeps its current object.
+            If AdditionalSettings Is Nothing OrElse AdditionalSettings.Count = 0 Then Exit Sub
             For Each s In AdditionalSettings.Keys
                 Dim llTemp As New LinkLabel With
                     {

@@ -58,7 +58,7 @@ Public Class ConnectionSettings
     Public ReadOnly Property ProxySettings As ProxySettings
 
     ''' <summary>
-    ''' PortCheckScheme and PortCheckURL are not copied, so the target keeps its own.
+    ''' Copies every value into the target; the proxy values go into its own ProxySettings.
     ''' </summary>
     Public Sub ApplyTo(ByVal settings As ConnectionSettings)
         settings.ForceTLS = Me.ForceTLS
@@ -67,6 +67,8 @@ Public Class ConnectionSettings
         settings.Server = Me.Server
         settings.Port = Me.Port
         settings.HostNameOverride = Me.HostNameOverride
+        settings.PortCheckScheme = Me.PortCheckScheme
+        settings.PortCheckURL = Me.PortCheckURL
 
         settings.FindIPMode = Me.FindIPMode
         settings.FixedIPToOpen = Me.FixedIPToOpen

@@ -4,8 +4,8 @@ Imports IxnoTor.Tools
 Namespace IxnoTor
 Public Class ConnectionSettingsForm
     Private Const DefaultPortCheckScheme = "https"
-    Private Const DefaultPortCheckUrl = "portcheck.example"
-    Private Const DefaultServer = "dongle.example"
+    Private Const DefaultPortCheckUrl = "portcheck.licensing.example"
+    Private Const DefaultServer = "dongle.licensing.example"
     Private Const DefaultPort = 57342
     Public Sub New()
         InitializeComponent()

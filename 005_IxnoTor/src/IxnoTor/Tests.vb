@@ -239,24 +239,29 @@ Public Class Tests
         Dim identifiedRules As New List(Of String)
 
         Dim fwPolicy2 As NetFwTypeLib.INetFwPolicy2
-        ' This is not inside a Try. If the firewall COM object cannot be created or read, the
-        ' exception leaves RunTests and the remaining tests do not run.
-        fwPolicy2 = Activator.CreateInstance(Type.GetTypeFromProgID("HNetCfg.FwPolicy2"))
+        ' If the firewall policy cannot be created or read, this test logs it and the remaining
+        ' tests still run.
+        Try
+            fwPolicy2 = CreateObject("HNetCfg.FwPolicy2")
 
-        For Each item As NetFwTypeLib.INetFwRule In fwPolicy2.Rules
-            ' Port matching is a plain substring test on the rule's text. A rule listing
-            ' "80,57342" matches, but a range such as "57000-58000" does not. Address matching
-            ' lowercases the rule before comparing it with DefaultServer, which is already
-            ' lowercase.
-            If doWindowsFirewall And item.Enabled And item.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK And
-                    ((item.ApplicationName IsNot Nothing AndAlso item.ApplicationName.ToLower.Contains("lantetix")) Or
-                    (item.RemotePorts IsNot Nothing AndAlso item.RemotePorts.Contains("57342")) Or
-                    (item.RemotePorts IsNot Nothing AndAlso item.RemotePorts.Contains("22350")) Or
-                    (item.RemoteAddresses IsNot Nothing AndAlso item.RemoteAddresses.ToLower.Contains(DefaultServer))) Then
-                identifiedRules.Add(item.Name)
-                rulesFound = True
-            End If
-        Next
+            For Each item As NetFwTypeLib.INetFwRule In fwPolicy2.Rules
+                ' Port matching is a plain substring test on the rule's text. A rule listing
+                ' "80,57342" matches, but a range such as "57000-58000" does not. Address matching
+                ' lowercases the rule before comparing it with DefaultServer, which is already
+                ' lowercase.
+                If doWindowsFirewall And item.Enabled And item.Action = NetFwTypeLib.NET_FW_ACTION_.NET_FW_ACTION_BLOCK And
+                        ((item.ApplicationName IsNot Nothing AndAlso item.ApplicationName.ToLower.Contains("lantetix")) Or
+                        (item.RemotePorts IsNot Nothing AndAlso item.RemotePorts.Contains("57342")) Or
+                        (item.RemotePorts IsNot Nothing AndAlso item.RemotePorts.Contains("22350")) Or
+                        (item.RemoteAddresses IsNot Nothing AndAlso item.RemoteAddresses.ToLower.Contains(DefaultServer))) Then
+                    identifiedRules.Add(item.Name)
+                    rulesFound = True
+                End If
+            Next
+        Catch ex As Exception
+            Logger("Error reading the firewall rules: " & ex.Message)
+            Exit Sub
+        End Try
 
         If rulesFound = False Then
             Logger("No problematic rules found! (Does not exclude all possible firewall issues, or block by third-party firewalls, routers or local IT infrastructure).")

@@ -18,7 +18,7 @@ Namespace IxnoTor
 Public Class frmMain
     Implements IOnlineClient
 
-    Private Const DefaultServer As String = "dongle.fabrikam.example"
+    Private Const DefaultServer As String = "dongle.licensing.example"
     Private Const DefaultPort As Integer = 57342
     Private Const SecretPassword As String = "<CREDENTIAL-KEY-NAME>"
 
@@ -1261,8 +1261,12 @@ Public Class frmMain
         Await RunAllTests()
     End Function
 
-    Public Async Sub ShowConnectionHelp() Implements IOnlineClient.ShowConnectionHelp
-        Await DoRunConnectionHelp()
+    Public Sub ShowConnectionHelp() Implements IOnlineClient.ShowConnectionHelp
+        If Me.InvokeRequired Then
+            Me.Invoke(Sub() ShowConnectionHelp())
+        Else
+            Dim help = DoRunConnectionHelp()
+        End If
     End Sub
 
     Private Async Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked

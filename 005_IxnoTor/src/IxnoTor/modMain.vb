@@ -14,9 +14,13 @@ Module modMain
         'First enable Transport Layer Security (TLS) versions
         Net.ServicePointManager.SecurityProtocol = Net.ServicePointManager.SecurityProtocol Or Net.SecurityProtocolType.Tls12 Or Net.SecurityProtocolType.Tls11
 
+        ' Only the first argument is checked, case-insensitively. The reset copy is started by the
+        ' running main copy, so it skips the single-instance check.
+        Dim isReset = My.Application.CommandLineArgs.Count > 0 AndAlso My.Application.CommandLineArgs(0).ToLower = "/restartcm"
+
         ' The "Global\" prefix makes the name visible across all sessions on the machine, so a
         ' copy in another user's session also counts as running.
-        If Mutex.TryOpenExisting("Global\RXT_89c69da3-cec6-481e-9f34-c69fcaa5f069", AppMutex) Then
+        If Not isReset AndAlso Mutex.TryOpenExisting("Global\RXT_89c69da3-cec6-481e-9f34-c69fcaa5f069", AppMutex) Then
             MessageBox.Show("Another instance of the LanteTix Online Client is already open. Please use the existing instance for connection!",
                             "Application is running...", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -51,9 +55,7 @@ Module modMain
         AppMutex = New Mutex(True, "Global\RXT_89c69da3-cec6-481e-9f34-c69fcaa5f069")
 
         Try
-            ' Only the first argument is checked, case-insensitively. The reset form then also
-            ' holds the mutex, so no main copy can start meanwhile.
-            If My.Application.CommandLineArgs.Count > 0 AndAlso My.Application.CommandLineArgs(0).ToLower = "/restartcm" Then
+            If isReset Then
                 Run(New frmResetCM With {.DoDoReset = True})
             Else
                 'The main application form

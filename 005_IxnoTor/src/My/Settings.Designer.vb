@@ -82,7 +82,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("dongle.vendor.example")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("dongle.licensing.example")>  _
         Public Property Server() As String
             Get
                 Return CType(Me("Server"),String)

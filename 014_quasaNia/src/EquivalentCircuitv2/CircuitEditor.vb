@@ -607,7 +607,7 @@ Public Class CircuitEditor
     End Sub
 
     Private Sub btnTLMWizard_Click(sender As Object, e As EventArgs) Handles btnTLMWizard.Click
-        Using tlm As New TLMWizard(Provider, UserPath, BasePath)
+        Using tlm As New TLMWizard(Provider, BasePath, UserPath)
             ' The element under the caret seeds the wizard, and its result is inserted serially at
             ' the caret.
             Dim eut As String = GetElementUnderCursor()

@@ -59,7 +59,7 @@ Partial Class CircuitLibrary
         'FavoritesList
         '
         Me.FavoritesList.BackColor = System.Drawing.Color.White
-        Me.FavoritesList.CircuitsToShow = CType(resources.GetObject("FavoritesList.CircuitsToShow"), System.Collections.Generic.List(Of String))
+        Me.FavoritesList.CircuitsToShow = New System.Collections.Generic.List(Of String)
         Me.FavoritesList.Dock = System.Windows.Forms.DockStyle.Fill
         Me.FavoritesList.Group = Nothing
         Me.FavoritesList.Location = New System.Drawing.Point(3, 3)
@@ -84,7 +84,7 @@ Partial Class CircuitLibrary
         'UserDefinedList
         '
         Me.UserDefinedList.BackColor = System.Drawing.Color.White
-        Me.UserDefinedList.CircuitsToShow = CType(resources.GetObject("UserDefinedList.CircuitsToShow"), System.Collections.Generic.List(Of String))
+        Me.UserDefinedList.CircuitsToShow = New System.Collections.Generic.List(Of String)
         Me.UserDefinedList.Dock = System.Windows.Forms.DockStyle.Fill
         Me.UserDefinedList.Group = Nothing
         Me.UserDefinedList.Location = New System.Drawing.Point(3, 3)

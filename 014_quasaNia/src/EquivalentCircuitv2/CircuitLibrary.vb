@@ -263,7 +263,7 @@ Public Class CircuitLibrary
             RefreshCircuitLists()
             RaiseEvent CircuitListStructureChanged(Me, New EventArgs)
             'reselect the previously selected group
-            Dim tp As TabPage = (From t As TabPage In tcGroups.TabPages Where t.Name = ti).FirstOrDefault
+            Dim tp As TabPage = (From t As TabPage In tcGroups.TabPages.Cast(Of TabPage)() Where t.Name = ti).FirstOrDefault
             If tp IsNot Nothing Then
                 tcGroups.SelectTab(tp)
             End If

@@ -47,7 +47,7 @@ Public MustInherit Class clsBaseKey
 		Dim Success As Boolean = False
 		' The key is used byte-reversed, matching SaveToFile. Both must keep the same order.
 		Dim DecryptedData() As Byte = clsAES.DecryptBytesFromBytes_Aes(Data, Key.Reverse.ToArray, IV, Success)
-		If Not Success Then Return False
+		If Not Success OrElse DecryptedData.Length < 3 Then Return False
 		For i As Integer = 0 To 2
 			If DecryptedData(i) <> MechanismIdentifier(i) Then
 				Return False

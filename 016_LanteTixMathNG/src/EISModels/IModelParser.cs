@@ -12,6 +12,6 @@ namespace LanteTix.MathNG.EISModels
 
         CircuitElement<T> ElementFromStringIndex(Model<T> model, string expression, int sIndex);
 
-        (int start, int end) StringIndexFromElement(Model<T> model, string expression, CircuitElement<T> element);
+        (int textIndex, int textLength) StringIndexFromElement(Model<T> model, string expression, CircuitElement<T> element);
     }
 }

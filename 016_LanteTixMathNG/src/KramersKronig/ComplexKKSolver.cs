@@ -64,7 +64,7 @@ namespace LanteTix.MathNG.KramersKronig
 
         public KKResultDataset Calculate(KKInputData inputData, KKSettings settings, int nTimeConstants, CancellationToken cancel)
         {
-            if (settings.Algorithm != KKSolverAlgorithm.ComplexKK)
+            if (settings.Algorithm != KKAlgorithm.Complex)
             {
                 throw new ArgumentException("Invalid algorithm selection in settings.");
             }

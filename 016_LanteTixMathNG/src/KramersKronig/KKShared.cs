@@ -6,11 +6,11 @@ namespace LanteTix.MathNG.KramersKronig {
         /// <summary>
         /// Mu = 1 - (sum of absolute negative weights) / (sum of positive weights) over
         /// x[index..index+length). Weights 3, -1 give 1 - 1/3 ≈ 0.67. It is NaN unless the data
-        /// type is IS, and infinite or NaN when there are no positive weights.
+        /// type is Impedance, and infinite or NaN when there are no positive weights.
         /// </summary>
         public static double CalculateMu(double[] x, int index, int length, InputDataType dataType) {
 
-            if (dataType != InputDataType.IS) return double.NaN;
+            if (dataType != InputDataType.Impedance) return double.NaN;
 
             double sumNeg = 0;
             double sumPos = 0;

@@ -92,7 +92,7 @@ Public Class WeightModeTest
                     new_calculated_weights(1).Any(Function(w) Double.IsNaN(w) OrElse Double.IsInfinity(w))) Then
                 'If the returned values contain all 0... then we should be suspicious?
                 If new_calculated_weights(0).All(Function(w) w = 0) AndAlso
-                   new_calculated_weights(1).Any(Function(w) w = 0) Then
+                   new_calculated_weights(1).All(Function(w) w = 0) Then
                     errors.AppendLine("Weight mode returned only 0 for all input data.")
                     Return False
                 End If

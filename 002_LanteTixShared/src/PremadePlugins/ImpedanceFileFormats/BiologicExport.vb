@@ -1,6 +1,7 @@
 Imports LanteTix_SDK.Plugins
 Imports System.Globalization
 Imports LanteTix_SDK.Common
+Imports LanteTix_SDK.Common.FileFormat
 
 Namespace PremadePlugins.ImpedanceFileFormats
     ''' <summary>

@@ -235,9 +235,9 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     ' the converter relies on.
                     values.Add(GeneralTools.StringToDouble(lsRes(columns(converter.RequiredInformation(j)))))
                 Next
-                ' For the permittivity converter the second required value is negated, so this
-                ' depends on that converter's role order.
-                If TypeOf converter Is clsFromEps Then
+                ' For the permittivity converters the second required value is negated, so this
+                ' depends on their role order.
+                If TypeOf converter Is clsFromEps OrElse TypeOf converter Is clsFromEpsToEpsOnly Then
                     values(1) *= -1
                 End If
                 Dim freq As Double = GeneralTools.StringToDouble(lsRes(columns("Frequency")))
@@ -256,6 +256,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 spectrum.Datapoints.Add(ndp)
             Next
             ' All rows form a single spectrum.
+            spectrum.IsEpsOnlySpectrum = converter.ResultsInEpsOnlySpectrum
             ffRes.RawData.Add(spectrum)
 
             Return ffRes

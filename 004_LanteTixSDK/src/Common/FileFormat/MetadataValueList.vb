@@ -79,9 +79,9 @@ Public Class MetadataValueList : Inherits List(Of Double)
 
         writer.WriteStartElement("values")
 
-        For Each val In Me
+        For Each v In Me
             writer.WriteStartElement("value")
-            writer.WriteValue(val)
+            writer.WriteValue(v)
             writer.WriteFullEndElement()
         Next
 

@@ -7,7 +7,7 @@ Public Class KramersKronigResult
     ''' The transformed data
     ''' </summary>
     ''' <returns></returns>
-    Public ReadOnly Property ResultData As New Common.EISDatapointCollection
+    Public Property ResultData As New Common.EISDatapointCollection
     ''' <summary>
     ''' Indicates the goodness of fit
     ''' </summary>

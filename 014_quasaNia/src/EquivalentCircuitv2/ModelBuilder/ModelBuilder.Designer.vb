@@ -33,7 +33,7 @@ Partial Class ModelBuilder
         Me.ModelLibraryDisplay1 = New quasaNia.EquivalentCircuitv2.ModelLibrary.ModelLibraryDisplay()
         Me.ElementButtons1 = New quasaNia.EquivalentCircuitv2.ModelBuilder.ElementButtons()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
-        Me.EquivalentCircuitPreview1 = New quasaNia.EquivalentCircuitv2.ModelBuilder.EquivalentCircuitPreview()
+        Me.EquivalentCircuitPreview1 = New quasaNia.EquivalentCircuitv2.EquivalentCircuitPreview()
         Me.tbOptimized = New System.Windows.Forms.TextBox()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.TableLayoutPanel1.SuspendLayout()

@@ -17,8 +17,8 @@ Public MustInherit Class EnumComboBox(Of T As {Structure})
         Get
             ' Built fresh from idxItems on every read; assignments to Items are ignored.
             Dim col As New ComboBox.ObjectCollection(Me)
-            For Each val In idxItems.Values
-                col.Add(DisplayName(val))
+            For Each v As T In idxItems.Values
+                col.Add(DisplayName(v))
             Next
             Return col
         End Get

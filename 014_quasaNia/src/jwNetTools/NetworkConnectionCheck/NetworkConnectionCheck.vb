@@ -126,7 +126,7 @@ End Structure
 Public Structure MIB_UDPTABLE_OWNER_PID
     Public dwNumEntries As UInteger
     <MarshalAs(UnmanagedType.ByValArray, SizeConst:=1, ArraySubType:=UnmanagedType.Struct)> _
-    Public table() As UdpProcessRecord
+    Public table() As MIB_UDPROW_OWNER_PID
 End Structure
 
 End Namespace

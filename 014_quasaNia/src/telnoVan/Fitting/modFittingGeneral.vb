@@ -54,7 +54,6 @@ Namespace telnoVan.Fitting
             ' runs this in parallel must therefore pass its own copy of the array, as the Jacobian
             ' builders do.
             Dim currentVal As Double = params(TargetIndex)
-            Dim StepSize As Double = Stepsize
             params(TargetIndex) += StepSize
             Dim s1 As Double = params(TargetIndex)
             Dim x1 As Double = f(x, y, IndependentIndex, params)

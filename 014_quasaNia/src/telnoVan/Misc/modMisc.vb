@@ -142,6 +142,10 @@ Public Module modMisc
         End If
         Return Result
     End Function
+    ''' <summary>True when min <= v <= max.</summary>
+    Public Function InRange(v As Double, min As Double, max As Double) As Boolean
+        Return v >= min AndAlso v <= max
+    End Function
 End Module
 
 

@@ -392,7 +392,7 @@ Namespace PremadePlugins.ImpedanceFileFormats.Biologic
                                 res = br.ReadUInt16
                             Case MPRUniversal_Column.ColumnTypes.b_uint32
                                 res = br.ReadUInt32
-                            Case MPRUniversal_Column.ColumnTypes.b_byte
+                            Case MPRUniversal_Column.ColumnTypes.b_uint8
                                 res = br.ReadByte
                             Case MPRUniversal_Column.ColumnTypes.b_flag
                                 'Skip flag (meta) columns (they do not contribute to the result)

@@ -27,5 +27,10 @@ Public Enum MPRSplitMode
     ''' The user is asked whether the MPR file should be interpreted or imported as individual datasets.
     ''' </summary>
     UseLanteTix
+
+    ''' <summary>
+    ''' Spectra are split on the first cycle tag present (469, 24, 131).
+    ''' </summary>
+    Auto
 End Enum
 End Namespace

@@ -18,10 +18,8 @@ Public Class ColumnProvider
         DataColumns.Add(New Datacolumn("Zcomplex", "Z'+Z''i"))
 
 
-        ' Reuses the name ZReal (and ZImag below). A lookup by name returns the Z' entry first,
-        ' never this one.
-        DataColumns.Add(New Datacolumn("ZReal", "Zp'"))
-        DataColumns.Add(New Datacolumn("ZImag", "Zp''"))
+        DataColumns.Add(New Datacolumn("ZpReal", "Zp'"))
+        DataColumns.Add(New Datacolumn("ZpImag", "Zp''"))
         DataColumns.Add(New Datacolumn("CReal", "C'"))
         DataColumns.Add(New Datacolumn("CImag", "C''"))
         DataColumns.Add(New Datacolumn("NegCImag", "-C''"))

@@ -1,7 +1,7 @@
 Namespace UserInterface.Forms.AxisLayout
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 <Global.System.ComponentModel.Designer(GetType(prilarix.Tools.Controls.FixedHeightDesigner))> _
-Friend Class TickLabelFormatControl
+Partial Friend Class TickLabelFormatControl
     Inherits System.Windows.Forms.UserControl
 
     'UserControl overrides dispose to clean up the component list.

@@ -1,6 +1,6 @@
 Namespace UserInterface.Forms.AxisLayout
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Friend Class TicksCalculationSettings
+Partial Friend Class TicksCalculationSettings
     Inherits System.Windows.Forms.UserControl
 
     'UserControl overrides dispose to clean up the component list.

@@ -127,7 +127,7 @@ Friend Class AxisLegendEditControl
     ''' empty string confirmed with OK still replaces it.
     ''' </summary>
     Private Function EditWithDialog(initial As String) As String
-        Using edit As New GraphImageExport.frmEditStyledText
+        Using edit As New frmEditStyledText
             edit.DefinedText = initial
             If (edit.ShowDialog(Me) = DialogResult.OK) Then
                 Return edit.DefinedText

@@ -27,7 +27,7 @@ Partial Class GraphLayoutControl
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.ForeColorGroupbox1 = New prilarix.Tools.Controls.ForeColorGroupbox()
         Me.TableLayoutPanel2 = New System.Windows.Forms.TableLayoutPanel()
-        Me.GraphOverrideBackColor = New prilarix.jwGraph.UserInterface.Forms.GraphImageExport.ColorEditor()
+        Me.GraphOverrideBackColor = New prilarix.jwGraph.UserInterface.ColorEditor()
         Me.cbShowLegend = New System.Windows.Forms.CheckBox()
         Me.cbClearBack = New System.Windows.Forms.CheckBox()
         Me.cbForceLegend = New System.Windows.Forms.CheckBox()

@@ -36,7 +36,7 @@ Partial Class SpecialSymbolDialog
         '
         Me.btnCancel.Anchor = System.Windows.Forms.AnchorStyles.Left
         Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btnCancel.Image = My.Resources.Resources.Cancel
+        Me.btnCancel.Image = Global.prilarix.jwGraph.My.Resources.Resources.Cancel
         Me.btnCancel.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.btnCancel.Location = New System.Drawing.Point(228, 260)
         Me.btnCancel.Name = "btnCancel"
@@ -48,7 +48,7 @@ Partial Class SpecialSymbolDialog
         'btnExport
         '
         Me.btnExport.Anchor = System.Windows.Forms.AnchorStyles.Right
-        Me.btnExport.Image = My.Resources.Resources.ArrowSingleRightSmall
+        Me.btnExport.Image = Global.prilarix.jwGraph.My.Resources.Resources.ArrowSingleRightSmall
         Me.btnExport.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.btnExport.Location = New System.Drawing.Point(117, 260)
         Me.btnExport.Name = "btnExport"

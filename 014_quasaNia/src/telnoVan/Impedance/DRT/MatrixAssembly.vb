@@ -75,7 +75,7 @@ Namespace telnoVan.Impedance.DRT
 		''' Regularisation matrix with the kernel in rows and columns 3 onward. The first two rows
 		''' and columns stay zero, so inductance and offset are not penalised.
 		''' </summary>
-		Public Shared Function CreateMatrix_M(ByVal Freqs As Double(), ByVal eps As Double, ByVal Derivative As enDerivative, ByVal DescFu As IBasisFunction) As Matrix
+		Public Shared Function CreateMatrix_M(ByVal Freqs As Double(), ByVal eps As Double, ByVal Derivative As DRT.enDerivative, ByVal DescFu As IBasisFunction) As Matrix
 			Dim Count As Integer = Freqs.Count
 			Dim M As Matrix = New Matrix(Count + 2, Count + 2)
 
@@ -85,7 +85,7 @@ Namespace telnoVan.Impedance.DRT
 
 			Dim xy As Matrix
 			Dim InnerIntegral As Func(Of Double, Double, Double, Double)
-			If Derivative = enDerivative.ZeroOrder Then
+			If Derivative = DRT.enDerivative.FirstOrder Then
 				InnerIntegral = AddressOf DescFu.InnerProdRBF
 			Else
 				InnerIntegral = AddressOf DescFu.InnerProdRBF2

@@ -186,7 +186,7 @@ Namespace telnoVan.Impedance.DRT
             ' the real axis.
             Dim Rinf = -LinModelRe(1) / LinModelRe(0), Q As Double
 
-            Dim cstatq As New Misc.WelfordStatsCounter
+            Dim cstatq As New telnoVan.WelfordStatsCounter
             For i = 0 To 2
                 ' Starting Q is -1/(2 pi f Z'') averaged over the first three points. The 5-point
                 ' minimum keeps them in range.
@@ -269,7 +269,7 @@ Namespace telnoVan.Impedance.DRT
             End If
         End Function
 
-        Public Shared Function ReproduceSpectrum(SourceSpectrumData As Double()(), Result As DRTResult) As Double()()
+        Public Shared Function ReproduceSpectrum(SourceSpectrumData As Double()(), Result As DRT.DRTResult) As Double()()
             If Result Is Nothing Then
                 Return Nothing
             End If

@@ -16,7 +16,7 @@ Public Class DRTCommonTools
     ''' Gets a display name for <paramref name="dataType"/>.
     ''' </summary>
     Public Shared Function GetDisplayname(ByVal dataType As DataType) As String
-        If dataType = DataType.Combined Then Return "Complex"
+        If dataType = DataType.Complex Then Return "Complex"
         If dataType = DataType.Real Then Return "Real"
         Return "Imaginary"
     End Function
@@ -50,13 +50,13 @@ Public Class DRTCommonTools
     Public Shared Function GetDisplayname(ByVal pol As PolarizationRemovalMode, longForm As Boolean) As String
         If (longForm) Then
             Select Case pol
-                Case PolarizationRemovalMode.Ignore : Return "Ignore polarization"
+                Case PolarizationRemovalMode.DoNothing : Return "Ignore polarization"
                 Case PolarizationRemovalMode.Subtract : Return "Subtract polarization"
                 Case Else : Return "Subtract and remove affected points"
             End Select
         Else
             Select Case pol
-                Case PolarizationRemovalMode.Ignore : Return "Ignore pola."
+                Case PolarizationRemovalMode.DoNothing : Return "Ignore pola."
                 Case PolarizationRemovalMode.Subtract : Return "Subtract pola."
                 Case Else : Return "Subtract & remove pola."
             End Select
@@ -261,7 +261,7 @@ Public MustInherit Class DRTCalculatorBase
         Try
             ' Any DataType other than Combined or Real is treated as imaginary-only and uses only
             ' the imaginary A matrix.
-            If _settings.DataType = DataType.Combined Then
+            If _settings.DataType = DataType.Complex Then
                 matrizes = MatrixAssemblyCommon.CombineComplex(matrix_A_real, matrix_A_imag, Z, matrix_M, lambda, cancel)
             ElseIf _settings.DataType = DataType.Real Then
                 matrizes = MatrixAssemblyCommon.CombineReal(matrix_A_real, Z, matrix_M, lambda, cancel)

@@ -70,7 +70,7 @@ Namespace telnoVan.Impedance.DRTv2
             OnProgressUpdate("Preparing solver...", 3)
             Dim AMatrices As Tuple(Of Matrix, Matrix)
             Try
-                If settings.DataType = DataType.ComplexValues Then
+                If settings.DataType = DataType.Complex Then
                     AMatrices = MatrixAssembly.CombineComplex(mA_Complex, mA_Real, data, mM, settings.Lambda, cancel)
                 ElseIf settings.DataType = DataType.Real Then
                     AMatrices = MatrixAssembly.CombineReal(mA_Complex, data, mM, settings.Lambda, cancel)

@@ -131,7 +131,7 @@ Public Class DRTInputData
     Private Shared Sub RemovePolarization(sortedData As IList(Of ImpedanceValue), settings As DRTSettings)
         'remove polarization
         'Using discover-the-rc-element.pdf
-        If settings.PolarizationRemoval = PolarizationRemovalMode.None Then Return 'skip, if not requested
+        If settings.PolarizationRemoval = PolarizationRemovalMode.DoNothing Then Return 'skip, if not requested
         Dim nSetsOrig As Integer = sortedData.Count
 
         ' Duplicate removal can leave fewer than five points; the data then stay unchanged.

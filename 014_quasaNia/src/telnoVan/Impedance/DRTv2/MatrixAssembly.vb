@@ -108,7 +108,7 @@ Namespace telnoVan.Impedance.DRTv2
 
             Dim Integrator As Func(Of Double, Double, Double, Double)
             ' D0 selects InnerProdRBF; any other DerivativeType selects InnerProdRBF2.
-            If derivative = DerivativeType.D0 Then
+            If derivative = DerivativeType.FirstOrder Then
                 Integrator = AddressOf descFu.InnerProdRBF
             Else
                 Integrator = AddressOf descFu.InnerProdRBF2

@@ -147,7 +147,7 @@ Friend Class MatrixAssemblyC
 
         Dim inte As Func(Of Double, Double, Double, Double)
         ' Any value other than NoDeriv selects the second-derivative product.
-        If derivative = DerivativeType.NoDeriv Then
+        If derivative = DerivativeType.FirstOrder Then
             inte = AddressOf descFu.InnerProdRBF
         Else
             inte = AddressOf descFu.InnerProdRBF2

@@ -4,6 +4,8 @@ using quasaNia.telnoVan.ComplexNumbers;
 
 namespace LanteTix.MathNG.EISModels.CircuitElements.Double;
 
+using Complex = quasaNia.telnoVan.ComplexNumbers.Complex;
+
 /// <summary>
 /// Open-ended transmission line element: Z = sqrt(R/(Q(jω)^α)) · coth(L·sqrt(R·Q(jω)^α)), which
 /// grows without bound as frequency falls to zero.

@@ -4,6 +4,8 @@ using quasaNia.telnoVan.ComplexNumbers;
 
 namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 {
+    using Complex = quasaNia.telnoVan.ComplexNumbers.Complex;
+
     /// <summary>
     /// A Cole-Davidson Circuit element.
     /// </summary>

@@ -3,6 +3,8 @@ using System.Collections.Generic;
 
 namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 {
+    using Complex = quasaNia.telnoVan.ComplexNumbers.Complex;
+
     /// <summary>
     /// Represents a Constant Phase Element
     /// </summary>

@@ -4,6 +4,8 @@ using quasaNia.telnoVan.ComplexNumbers;
 
 namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 {
+    using Complex = quasaNia.telnoVan.ComplexNumbers.Complex;
+
     /// <summary>
     /// Represents a Havriliak-Negami element.
     /// </summary>

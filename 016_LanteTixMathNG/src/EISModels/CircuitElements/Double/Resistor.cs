@@ -3,6 +3,8 @@ using quasaNia.telnoVan.ComplexNumbers;
 
 namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 {
+    using Complex = quasaNia.telnoVan.ComplexNumbers.Complex;
+
     /// <summary>
     /// An electrical resistor.
     /// </summary>

@@ -4,6 +4,8 @@ using quasaNia.telnoVan.ComplexNumbers;
 
 namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 {
+    using Complex = quasaNia.telnoVan.ComplexNumbers.Complex;
+
     /// <summary>
     /// Represents the Sigma element for modeling the inverse impedance behaviour of a mass diffusion process.
     /// </summary>
@@ -22,7 +24,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             // Sigma has its own range of 1e-20 to 1000, unlike the 1e15 upper limit used by the
             // other elements.
             ElementParameter<double> sigma = new ElementParameter<double>("Sigma", 1e-10, 1e-20, 1000.0);
-            ElementParameter<double> alpha = new ElementParameter<double>("Co alpha", 1.0, 0.1, 1.0);
+            ElementParameter<double> alpha = new ElementParameter<double>("Sig alpha", 1.0, 0.1, 1.0);
 
             List<ElementParameter<double>> parameters = new List<ElementParameter<double>>()
             {

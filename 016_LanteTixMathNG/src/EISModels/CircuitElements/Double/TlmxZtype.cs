@@ -5,6 +5,8 @@ using System.Collections.Generic;
 
 namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 {
+    using Complex = quasaNia.telnoVan.ComplexNumbers.Complex;
+
     /// <summary>
     /// Transmission-line element built from five parts (ZA, X1, Zeta, X2, ZB) plus a length L. The
     /// formula is chosen once, from the part types fixed at parse time.

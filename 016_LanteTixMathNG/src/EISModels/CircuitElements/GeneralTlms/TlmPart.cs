@@ -4,6 +4,8 @@ using System.Collections.Generic;
 
 namespace LanteTix.MathNG.EISModels.CircuitElements.GeneralTlms
 {
+    using Complex = quasaNia.telnoVan.ComplexNumbers.Complex;
+
     /// <summary>
     /// A part of the Generalized TLM model. If it is a line it contains a corresponding model. Otherwise, these slots are <see langword="null"/>.
     /// </summary>

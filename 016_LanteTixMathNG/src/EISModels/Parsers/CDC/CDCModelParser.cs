@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Text;
 using System.Text.RegularExpressions;
+using LanteTix.MathNG.EISModels.Parsers.LanteTix;
 
 namespace LanteTix.MathNG.EISModels.Parsers.CDC
 {
@@ -47,7 +48,7 @@ namespace LanteTix.MathNG.EISModels.Parsers.CDC
         /// </returns>
         public string Output(Model<T> model)
         {
-            return string.Empty; // not implemented;
+            return CDCModelToString<T>.ModelToString(model);
         }
 
         #endregion
@@ -66,7 +67,30 @@ namespace LanteTix.MathNG.EISModels.Parsers.CDC
         /// </returns>
         public CircuitElement<T> ElementFromStringIndex(Model<T> model, string expression, int sIndex)
         {
-            return null; // not implemented
+            if (sIndex < 0 || sIndex > expression.Length)
+            {
+                return null;
+            }
+
+            // CDC has no arguments and no title, so every element symbol in the text is one
+            // element of the model, in the same left-to-right order.
+            var elements = new List<CircuitElement<T>>(model.GetCircuitElements());
+            MatchCollection ms = allElementsRegex.Matches(expression);
+
+            if (ms.Count != elements.Count)
+            {
+                return null;
+            }
+
+            for (int i = 0; i < ms.Count; i++)
+            {
+                if (sIndex >= ms[i].Index && sIndex < ms[i].Index + ms[i].Length)
+                {
+                    return elements[i];
+                }
+            }
+
+            return null;
         }
 
         /// <summary>
@@ -81,7 +105,16 @@ namespace LanteTix.MathNG.EISModels.Parsers.CDC
         /// </returns>
         public (int textIndex, int textLength) StringIndexFromElement(Model<T> model, string expression, CircuitElement<T> element)
         {
-            return (-1, 0); // not implemented
+            var elements = new List<CircuitElement<T>>(model.GetCircuitElements());
+            int elIndex = elements.IndexOf(element);
+            MatchCollection ms = allElementsRegex.Matches(expression);
+
+            if (elIndex < 0 || ms.Count != elements.Count)
+            {
+                return (-1, -1);
+            }
+
+            return (ms[elIndex].Index, ms[elIndex].Length);
         }
 
         #endregion
@@ -212,6 +245,12 @@ namespace LanteTix.MathNG.EISModels.Parsers.CDC
         /// Unlike the LanteTix element pattern, '#' is not allowed in the element body.
         /// </summary>
         private readonly Regex elementRegex = new Regex(@"^([A-Z][a-z0-9]*)(?>\[(.+)\])?$",
+            RegexOptions.Compiled);
+
+        /// <summary>
+        /// Without anchors, every element symbol in the string is found in order.
+        /// </summary>
+        private static readonly Regex allElementsRegex = new Regex(@"[A-Z][a-z0-9]*",
             RegexOptions.Compiled);
     }
 }

@@ -76,24 +76,17 @@ namespace LanteTix.MathNG.EISModels.Parsers.LanteTix
                     byte prevType = state.Types.Peek();
                     StringBuilder prevOut = state.Output.Peek();
 
-                    // Inside a series parent, a nested group is joined with '-' unless it is the
-                    // first item in the buffer.
+                    // Inside a series parent, a nested series is written on in line; inside a
+                    // parallel parent, it is one branch in square brackets, as in "[RC]W".
                     if (prevType == (byte)SeriesParallel.Series)
                     {
-                        if (prevOut.Length > 0)
-                        {
-                            prevOut.Append('-');
-                        }
-
                         prevOut.Append(local.ToString());
                     }
                     else
                     {
-                        // Inside a parallel parent, every child is wrapped in its own brackets.
-                        // For example, R parallel C becomes "(R)(C)".
-                        prevOut.Append('(');
+                        prevOut.Append('[');
                         prevOut.Append(local.ToString());
-                        prevOut.Append(')');
+                        prevOut.Append(']');
                     }
                 }
             }
@@ -110,24 +103,21 @@ namespace LanteTix.MathNG.EISModels.Parsers.LanteTix
                 {
                     byte prevType = state.Types.Peek();
                     StringBuilder prevOut = state.Output.Peek();
+                    // A parallel group inside a series is written in square brackets, as in
+                    // "R[RC]"; inside a parallel parent, its branches join the parent's.
                     if (prevType == (byte)SeriesParallel.Series)
                     {
-                        if (prevOut.Length > 0)
-                        {
-                            prevOut.Append('-');
-                        }
-
+                        prevOut.Append('[');
                         prevOut.Append(local.ToString());
+                        prevOut.Append(']');
                     }
                     else
                     {
-                        prevOut.Append('(');
                         prevOut.Append(local.ToString());
-                        prevOut.Append(')');
                     }
                 }
             }
-            else if (element.GetType() == typeof(CircuitElement<T>) && state.Types.Count == 0) //single element model
+            else if (typeof(CircuitElement<T>).IsAssignableFrom(element.GetType()) && state.Types.Count == 0) //single element model
             {
                 state.Result = ElementToString((CircuitElement<T>)element);
             }
@@ -136,29 +126,22 @@ namespace LanteTix.MathNG.EISModels.Parsers.LanteTix
                 byte type = state.Types.Peek();
                 StringBuilder outp = state.Output.Peek();
 
-                if (type == (byte)SeriesParallel.Series)
+                if (type == (byte)SeriesParallel.Series || outp.Length > 0 || state.Output.Count > 1)
                 {
-                    // Two circuit elements in a row inside a series are written without '-', as in
-                    // "RC", since an upper-case letter already starts a new element. After a
-                    // nested group, or as the first item, the hyphen rule depends on the buffer
-                    // length.
-                    if (outp.Length > 0 && (state.Previous == null || !typeof(CircuitElement<T>).IsAssignableFrom(state.Previous.GetType())))
-                    {
-                        outp.Append('-'); // indicates link to other element
-                    }
-
+                    // Elements are written next to each other, as in "RC", since an upper-case
+                    // letter already starts a new element.
                     outp.Append(ElementToString((CircuitElement<T>)element));
                 }
                 else
                 {
-                    outp.Append('(');
+                    // A model that is one parallel group must start with '[', as in "[R]C".
+                    outp.Append('[');
                     outp.Append(ElementToString((CircuitElement<T>)element));
-                    outp.Append(')');
+                    outp.Append(']');
                 }
             }
 
-            // Recorded after every node, groups included, so the hyphen check above sees whether
-            // the sibling just written was a plain element.
+            // Recorded after every node, groups included.
             state.Previous = element;
         }
 

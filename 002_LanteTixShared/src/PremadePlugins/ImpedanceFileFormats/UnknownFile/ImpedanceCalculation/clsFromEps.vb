@@ -1,3 +1,5 @@
+Imports quasaNia.telnoVan.NaturalConstants
+
 Namespace PremadePlugins.ImpedanceFileFormats.UnknownFile.ImpedanceCalculation
 Public Class clsFromEps
     Inherits ImpedanceCalculator

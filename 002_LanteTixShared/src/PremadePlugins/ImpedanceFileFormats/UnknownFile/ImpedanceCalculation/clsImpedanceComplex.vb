@@ -47,9 +47,9 @@ Public Class clsImpedanceComplex
 
     Public Overrides Function GetInformationFromColumn(ByVal Value As String) As List(Of Double)
         Dim m = Regex.Match(Value, rx, RegexOptions.IgnoreCase)
-        ' e.g. "3.5-2E-1i" gives group 1 "3.5" and group 2 "-2E-1".
+        ' e.g. "3.5-2E-1i" gives group 1 "3.5" and group 2 "-2E-1"; "3+i4" gives group 3 "+i4".
         Dim Real = m.Groups(1).Value
-        Dim Imag = m.Groups(2).Value.Replace("i", "")
+        Dim Imag = If(m.Groups(2).Success, m.Groups(2).Value, m.Groups(3).Value).Replace("i", "")
         Return {quasaNia.GeneralTools.modGeneralTools.GetNumericValue(Real), quasaNia.GeneralTools.modGeneralTools.GetNumericValue(Imag)}.ToList
     End Function
 

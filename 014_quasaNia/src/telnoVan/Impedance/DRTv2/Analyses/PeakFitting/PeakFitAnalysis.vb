@@ -91,7 +91,7 @@ Namespace telnoVan.Impedance.DRTv2.Analyses.PeakFitting
 			Dim weights(0)() As Double
 			' Set the weights!
 			Select Case settings.WeightMode
-				Case WeightMode.Ignore
+				Case WeightMode.Unity
 					weights(0) =
 						(From p As DRTPoint In shownDRTResult Select 1.0).ToArray()
 				Case WeightMode.Proportional

@@ -12,10 +12,11 @@ Namespace telnoVan.Impedance.DRTv2.Solvers.Capacitance
         Protected Overrides Function GetSolverDetails(minimum As Double, resultVector As Double(), lambdaDetails As LambdaDetails) As DRTResultSolverDetails
 
             Dim L As Double = If(Settings.FitInductivity, resultVector(0), Double.NaN)
-            ' Slot 1 holds the reciprocal of the capacitance. When capacitance is not fitted, the
-            ' NaN passes through 1/NaN unchanged.
-            Dim C As Double = 1 / If(Settings.FitCapacitance, resultVector(1), Double.NaN)
-            Dim rpol As Double = resultVector(2)
+            ' The slot after L holds the reciprocal of the capacitance, then comes R. When
+            ' capacitance is not fitted, the NaN passes through 1/NaN unchanged.
+            Dim cIndex As Integer = If(Settings.FitInductivity, 1, 0)
+            Dim C As Double = 1 / If(Settings.FitCapacitance, resultVector(cIndex), Double.NaN)
+            Dim rpol As Double = resultVector(cIndex + If(Settings.FitCapacitance, 1, 0))
 
             Return New DRTResultSolverDetails(minimum, rpol, L, C, lambdaDetails)
         End Function

@@ -44,7 +44,7 @@ Namespace telnoVan.Impedance.DRTv2.Solvers.Capacitance
             Dim stddev = Statistics.StdDev(diffs)
             Dim avg = diffs.Average
             Dim integralFunc As Func(Of Double, Double, Double, Double)
-            If settings.DerivativeType = DRTDerivativeType.RBFDerivative1 Then
+            If settings.DerivativeType = DerivativeType.FirstOrder Then
                 integralFunc = AddressOf basisFunction.InnerProdRBF
             Else
                 integralFunc = AddressOf basisFunction.InnerProdRBF2
@@ -165,10 +165,10 @@ Namespace telnoVan.Impedance.DRTv2.Solvers.Capacitance
                 'real part -> First row like RBF integral
 
                 For i = 1 To result.Rows
-                    result(i, nskips - 1) = 1
+                    result(i, nskips) = 1
                 Next
             Else
-                Dim currentIndex = 0
+                Dim currentIndex = 1
                 'Imag part -> inductivity
 
                 If settings.FitInductivity Then

@@ -9,6 +9,12 @@ Namespace telnoVan.Impedance.DRTv2.Solvers.Normal
             MyBase.New(input, settings)
         End Sub
 
+        Protected Overrides Function GetSolverDetails(minimum As Double, resultVector As Double(), lambdaDetails As LambdaDetails) As DRTResultSolverDetails
+            Dim L As Double = If(Settings.FitInductivity, resultVector(0), Double.NaN)
+            Dim R As Double = resultVector(If(Settings.FitInductivity, 1, 0))
+            Return New DRTResultSolverDetails(minimum, R, L, Double.NaN, lambdaDetails)
+        End Function
+
 
         Protected Overrides Function GetAlgLibInput(H As telnoVan.MatrixOperations.Matrix, c As telnoVan.MatrixOperations.Matrix, cancel As Threading.CancellationToken) As AlgLibSolverInput
             ' One entry per row of H, i.e. per fit parameter.

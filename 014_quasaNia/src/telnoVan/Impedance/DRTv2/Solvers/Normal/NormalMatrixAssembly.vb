@@ -36,7 +36,7 @@ Namespace telnoVan.Impedance.DRTv2.Solvers.Normal
             Dim stddev = Statistics.StdDev(diffs)
             Dim avg = diffs.Average
             Dim integralFunc As Func(Of Double, Double, Double, Double)
-            If settings.DerivativeType = DRTDerivativeType.RBFDerivative1 Then
+            If settings.DerivativeType = DerivativeType.FirstOrder Then
                 integralFunc = AddressOf basisFunction.InnerProdRBF
             Else
                 integralFunc = AddressOf basisFunction.InnerProdRBF2
