@@ -167,7 +167,7 @@ Public Class frmMain
 			Dim conn As LanteTixRemoteOptions.ConnectionSettings = LanteTixRemoteOptions1.GetConnection
 			'Read Data
 			If Settings.Filehandling = FileWatcherSettings.enumFilehandlingType.KnownFormat Then
-				Job.Data.Type = LanteTix_SDK.LanteTixRemote.LanteTixRemoteJobDefinitions.Data.enumDataType.Base64
+				Job.Data.Type = LanteTix_SDK.LanteTixRemote.LanteTixRemoteJobDefinitions.Data.enumDataType.Base64String
 				Job.Data.ImpedanceSpectra.Clear()
 				Job.Data.Base64Data = Convert.ToBase64String(File.ReadAllBytes(Path))
 			Else
@@ -200,7 +200,7 @@ Public Class frmMain
 					Job.Data.ImpedanceSpectra.Add(newEIS)
 				Else
 					Dim S As String = File.ReadAllText(Path)
-					Job.Data.Type = LanteTix_SDK.LanteTixRemote.LanteTixRemoteJobDefinitions.Data.enumDataType.TextFile
+					Job.Data.Type = LanteTix_SDK.LanteTixRemote.LanteTixRemoteJobDefinitions.Data.enumDataType.TextData
 					Job.Data.ImpedanceSpectra.Clear()
 					Job.Data.Base64Data = String.Empty
 					Job.Data.TextData = S

@@ -50,7 +50,7 @@ internal static class Program
 
         Console.WriteLine("Fit " + (result.Success ? "converged" : "did not converge") + ", SSR = " + result.SSR.ToString("G4"));
         for (int i = 0; i < parameters.Count; i++)
-            Console.WriteLine($"  {parameters[i].Name,-12} fitted {result.Result[i],12:G5}   true {truth[i],12:G5}");
+            Console.WriteLine($"  {parameters[i].Name,-16} fitted {result.Result[i],12:G5}   true {truth[i],12:G5}");
         return result.Success ? 0 : 2;
     }
 }

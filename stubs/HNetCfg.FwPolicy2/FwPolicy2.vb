@@ -12,11 +12,11 @@ Public Class FwPolicy2
     Implements INetFwPolicy2
 
     ''' <summary>The rules this machine's firewall holds.</summary>
-    Public Shared ReadOnly HeldRules As New List(Of INetFwRule)
+    Public Shared ReadOnly HeldRules As New List(Of FwRule)
 
     Public ReadOnly Property Rules As INetFwRules Implements INetFwPolicy2.Rules
         Get
-            Return New FwRules(HeldRules.ToList())
+            Return New FwRules(HeldRules.Cast(Of INetFwRule).ToList())
         End Get
     End Property
 

@@ -1,30 +1,58 @@
 Imports System.Threading
+Imports quasaNia.telnoVan.Impedance
 Imports quasaNia.telnoVan.Impedance.DRTv2
+Imports quasaNia.telnoVan.Impedance.DRTv2.Analyses
 Imports Xunit
 
 Public Class DrtTests
-    ''' <summary>Spectrum of R0 + (R1 || C1): tau = R1·C1 = 1e-3 s.</summary>
+    ''' <summary>Spectrum of R0 + (R1 || C1) with R0 = 10, R1 = 100, tau = R1·C1 = 1e-3 s: {f, Z', Z''}.</summary>
     Friend Shared Function RcSpectrum() As Double()()
         Dim f = quasaNia.telnoVan.Misc.modMisc.GetFreqs(0.1, 100000.0, 50).ToArray()
         Dim re(f.Length - 1) As Double, im(f.Length - 1) As Double
         For i = 0 To f.Length - 1
-            Dim w = 2 * Math.PI * f(i)
-            Dim z = 10.0 + New Numerics.Complex(100.0, 0) / New Numerics.Complex(1, w * 100.0 * 0.00001)
+            Dim z = 10.0 + New Numerics.Complex(100.0, 0) / New Numerics.Complex(1, 2 * Math.PI * f(i) * 0.001)
             re(i) = z.Real : im(i) = z.Imaginary
         Next
         Return {f, re, im}
     End Function
 
     <Fact>
-    Public Sub DrtV2OfRcElementHasOnePeakAtItsTimeConstant()
+    Public Sub DrtV2OfRcElementHasOnePeakAtItsTimeConstantAndAnalysesFindIt()
         Dim settings As New DRTSettings With {.Lambda = 0.001}
         Dim input = DRTInputData.Create(RcSpectrum(), settings)
-        Dim calc = DRTCalculatorBase.CreateCalculator(input, settings)
-        Dim result = calc.Calculate(CancellationToken.None)
+        Dim result = DRTCalculatorBase.CreateCalculator(input, settings).Calculate(CancellationToken.None)
         Dim pts = result.Data
         Dim peaks = Enumerable.Range(1, pts.Count - 2).Where(Function(i) pts(i).Gamma > pts(i - 1).Gamma AndAlso pts(i).Gamma >= pts(i + 1).Gamma AndAlso pts(i).Gamma > 0.05 * pts.MaxGamma).ToList()
         Assert.Equal(1, peaks.Count)
-        Assert.InRange(Math.Log10(pts(peaks(0)).Tau), -3.3, -2.7)
+        Assert.InRange(Math.Log10(pts(peaks(0)).Tau), -3.2, -2.8)
         Assert.InRange(result.SolverDetails.R, 9.0, 11.0)
+
+        Dim picked = New PeakPicking.PeakPickingAnalysis().Calculate(input, result, New PeakPicking.PeakPickingSettings(0.05, 1, True, False, True), CancellationToken.None)
+        Assert.Equal(1, picked.Peaks.Count)
+        Assert.InRange(picked.Peaks(0).LnTau, Math.Log(0.001) - 0.5, Math.Log(0.001) + 0.5)
+
+        Dim lnTaus = pts.Select(Function(p) p.LnTau)
+        Dim area = New Integration.IntegrationAnalysis().Calculate(input, result, New Integration.IntegrationSettings({New Integration.IntegrationArea(lnTaus.Min, lnTaus.Max)}, False), CancellationToken.None)
+        Assert.InRange(area.Areas(0).Area, 90, 110)
+
+        Dim fit = New PeakFitting.PeakFitAnalysis().Calculate(input, result, New PeakFitting.PeakFitSettings(PeakFitting.PeakFitFunctionType.Gaussian, PeakFitting.WeightMode.Unity, PeakFitting.PeakPositionCollection.Generate(1, result)), CancellationToken.None)
+        Assert.InRange(fit.FittedPeaks(0).CenterLnTau, Math.Log(0.001) - 0.5, Math.Log(0.001) + 0.5)
+    End Sub
+
+    <Fact>
+    Public Sub DrtV1AndKramersKronigOnRcSpectrum()
+        Dim d = RcSpectrum()
+        Dim drt As New DRT.DRT(d, 0)
+        drt.CalculateDRT()
+        Assert.True(drt.Success)
+        Dim g = drt.ResultDRT_SmoothFreqs
+        Dim iMax = Array.IndexOf(g(1), g(1).Max())
+        Assert.InRange(Math.Log10(g(0)(iMax)), -3.5, -1.8)
+        Assert.InRange(drt.Result_R, 9.0, 11.0)
+
+        Dim kk = ImpedanceKramersKronigTransformation.GetRealToImagTransformation(d, 25, False)
+        Assert.True(kk.Success)
+        Dim relToZ = Enumerable.Range(0, d(0).Length).Select(Function(i) Math.Abs(kk.ImagResiduals(i)) / Math.Sqrt(d(1)(i) ^ 2 + d(2)(i) ^ 2))
+        Assert.True(relToZ.Max() < 0.002, String.Join(" ", relToZ))
     End Sub
 End Class

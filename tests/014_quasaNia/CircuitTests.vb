@@ -1,0 +1,103 @@
+Imports System.CodeDom.Compiler
+Imports quasaNia.EquivalentCircuitv2
+Imports quasaNia.EquivalentCircuitv2.ExpressionGenerator
+Imports Xunit
+
+Public Class CircuitTests
+    Private ReadOnly provider As New clsChainProvider()
+
+    <Fact>
+    Public Sub ParsesCircuitStringIntoTree()
+        Dim c = provider.ChainFromString("R-(R)(C)")
+        Assert.Equal({"R", "R", "C"}, c.GetAllElements().Select(Function(e) e.Abbreviation).ToArray())
+        Assert.Equal(3, c.GetParameterNames().Length)
+        Assert.Equal("", provider.CheckForErrors("R-(R)(C)"))
+        Assert.NotEqual("", provider.CheckForErrors("R-(R)(C"))
+    End Sub
+
+    <Fact>
+    Public Sub ComputesImpedanceOfModel()
+        Dim c = provider.ChainFromString("R-(R)(C)")
+        Dim p = {10.0, 100.0, 0.00001}
+        Dim w = 2 * Math.PI * 159.1549
+        Dim expected = 10.0 + New Numerics.Complex(100, 0) / New Numerics.Complex(1, w * 100 * 0.00001)
+        Dim z = c.Impedance(159.1549, p)
+        Assert.Equal(expected.Real, z.Real, 6)
+        Assert.Equal(expected.Imaginary, z.Imaginary, 6)
+    End Sub
+
+    <Fact>
+    Public Sub GeneratedCSharpCodeComputesTheSameImpedance()
+        Dim c = provider.ChainFromString("R-(R)(C)-P")
+        Dim p = {10.0, 100.0, 0.00001, 0.001, 0.8}
+        Dim code = New ChainExpressionGenerator(New ExpressionFactoryCS()).ChainToExpression(c)
+        Using cs = CodeDomProvider.CreateProvider("CSharp")
+            Dim opts As New CompilerParameters({"System.dll", "System.Numerics.dll"}) With {.GenerateInMemory = True}
+            Dim res = cs.CompileAssemblyFromSource(opts, "using System; public class M {" & code & "}")
+            Assert.False(res.Errors.HasErrors, String.Join(vbLf, res.Errors.Cast(Of CompilerError).Select(Function(e) e.ErrorText)))
+            Dim m = res.CompiledAssembly.CreateInstance("M")
+            Dim z = CType(m.GetType().GetMethod("Impedance").Invoke(m, {1000.0, p}), Numerics.Complex)
+            Dim zq = c.Impedance(1000.0, p)
+            Assert.Equal(zq.Real, z.Real, 6)
+            Assert.Equal(zq.Imaginary, z.Imaginary, 6)
+        End Using
+        Assert.Contains("function", New ChainExpressionGenerator(New ExpressionFactoryOctave()).ChainToExpression(c))
+        Assert.Contains("Function", New ChainExpressionGenerator(New ExpressionFactoryVB()).ChainToExpression(c))
+    End Sub
+
+    <Fact>
+    Public Sub DrawsCircuitImage()
+        Dim img = provider.GetChainImage(provider.ChainFromString("R-(R)(C)"), 1.0, Color.White, True)
+        Assert.True(img.Width > 50 AndAlso img.Height > 10)
+        Dim dark = 0
+        For x = 0 To img.Width - 1 Step 2
+            For y = 0 To img.Height - 1 Step 2
+                If img.GetPixel(x, y).GetBrightness() < 0.5 Then dark += 1
+            Next
+        Next
+        Assert.True(dark > 20)
+        Dim preview As New EquivalentCircuitPreview With {.Provider = provider, .Circuit = "R-(R)(C)"}
+        Using big = preview.GetImage(2.0, Color.Transparent, True)
+            Assert.True(big.Width > img.Width)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportDialogPutsPngOnClipboard()
+        Dim preview As New EquivalentCircuitPreview With {.Provider = provider, .Circuit = "R-C"}
+        Using dlg As New frmEquiCircuitImageExportSettings(preview, True, 1.5)
+            Dim field = Function(n As String) dlg.GetType().GetField("_" & n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg)
+            dlg.Show()
+            CType(field("rbToClip"), RadioButton).Checked = True
+            CType(field("btnExport"), Button).PerformClick()
+            Assert.True(Clipboard.GetDataObject().GetDataPresent("PNG"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelBuilderAndWizardsBuildCircuits()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "q014lib")
+        IO.Directory.CreateDirectory(dir)
+        Dim builtIn = IO.Path.Combine(dir, "builtin.xml"), user = IO.Path.Combine(dir, "user.xml")
+        Using f As New Form()
+            Dim mb As New ModelBuilder.ModelBuilder()
+            f.Controls.Add(mb)
+            mb.Setup(provider, builtIn, user)
+            f.Show()
+            mb.Model = "R-(R)(C)"
+            Assert.Equal("R-(R)(C)", mb.Model)
+            Assert.True(mb.OKButton.Enabled)
+            mb.Model = "R-(Q)(C)"
+            Assert.False(mb.OKButton.Enabled)
+        End Using
+        Using w As New TLMWizard(provider, builtIn, user)
+            w.Show()
+            Assert.False(String.IsNullOrEmpty(w.Circuit))
+            Assert.Equal("", provider.CheckForErrors(w.Circuit))
+        End Using
+        Using d As New frmBuildDebye()
+            d.Show()
+            Assert.Equal("", provider.CheckForErrors(d.SelectedModel))
+        End Using
+    End Sub
+End Class
