@@ -39,7 +39,7 @@ Public Class BatteryWizard
 
     Public Overrides Function RetrieveFitSetup(InputSpectrum As ImpedanceSpectrum, OptionValues As Dictionary(Of String, WizardOptionResults.OptionResultBase)) As WizardResult
 
-        Dim imps = InputSpectrum.Data.GetPart(EISDataPart.Impedance)
+        Dim imps = InputSpectrum.Data.GetPart(EISDataPart.Active)
         Dim f = imps.Select(Function(d) d.Impedance.Frequency).ToArray
         Dim r = imps.Select(Function(d) d.Impedance.Real).ToArray
         Dim i = imps.Select(Function(d) d.Impedance.Imaginary).ToArray

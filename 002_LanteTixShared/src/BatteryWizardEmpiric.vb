@@ -70,7 +70,7 @@ Public Class BatteryWizardEmpiric : Inherits LanteTixPlugin_Wizard
         '---------------------------------------------------------------------------------------------------
 
         'only use the Z part of the spectrum (no weid noise)
-        Dim spec As IEnumerable(Of EISDatapoint) = InputSpectrum.Data.GetPart(EISDataPart.Impedance)
+        Dim spec As IEnumerable(Of EISDatapoint) = InputSpectrum.Data.GetPart(EISDataPart.Active)
 
 
         'collecting data as an array (three resulting columns)

@@ -43,7 +43,7 @@ Public Class ConductivityWizardNoInteraction
 	End Property
 	Public Overrides Function RetrieveFitSetup(InputSpectrum As ImpedanceSpectrum, OptionValues As Dictionary(Of String, OptionResultBase)) As WizardResult
 
-		Dim TempDat As IEnumerable(Of EISDatapoint) = InputSpectrum.Data.GetPart(EISDataPart.Admittance)
+		Dim TempDat As IEnumerable(Of EISDatapoint) = InputSpectrum.Data.GetPart(EISDataPart.Active)
 		' Data(0) holds frequency, Data(1) the real part and Data(2) the imaginary part.
 		Dim Data = {TempDat.Select(Function(d) d.Impedance.Frequency).ToArray(), TempDat.Select(Function(d) d.Impedance.Real).ToArray(), TempDat.Select(Function(d) d.Impedance.Imaginary).ToArray()}
 

@@ -487,7 +487,7 @@ Partial Class ExportInterface
         '
         'ExportContentList1
         '
-        Me.ExportContentList1.AllowedEditors = CType(200, LanteTix_Shared.UserInterface.Exporting.AllowedEditors)
+        Me.ExportContentList1.AllowedEditors = 200
         Me.ExportContentList1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ExportContentList1.Location = New System.Drawing.Point(3, 44)
         Me.ExportContentList1.Name = "ExportContentList1"

@@ -42,8 +42,8 @@ Public Class frmMain
         End Using
 
         ' The factories are set in the constructor, before Load shows the first panes.
-        DockPanel1.Extender.FloatWindowFactory = New LanteTix_Shared.MyFloatWindowFactory
-        DockPanel1.Extender.DockPaneCaptionFactory = New LanteTix_Shared.MyDockpaneCaptionFactory
+        DockPanel1.Theme.Extender.FloatWindowFactory = New LanteTix_Shared.MyFloatWindowFactory
+        DockPanel1.Theme.Extender.DockPaneCaptionFactory = New LanteTix_Shared.MyDockpaneCaptionFactory
 
         ' scale the ribbon for the current DPI
         Ribbon1.PanelCaptionHeight = CInt(15 * DPIScaling)
@@ -254,7 +254,7 @@ Public Class frmMain
                     'do nothing
             End Select
         End If
-        LaunchProgram("LanteTix", "LanteTix.exe", "LanteTix")
+        LaunchProgram("LanteTix3", "LanteTix.exe", "LanteTix")
     End Sub
 
     ''' <summary>
@@ -276,7 +276,7 @@ Public Class frmMain
                     'do nothing
             End Select
         End If
-        LaunchProgram("CircuitSimulator3", "CircuitSimulator3.exe", "the Circuit Simulator")
+        LaunchProgram("CircuitSimulator3b", "CircuitSimulator3.exe", "the Circuit Simulator")
     End Sub
 
     Private Sub rbbBasicTutorial_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbbBasicTutorial.Click

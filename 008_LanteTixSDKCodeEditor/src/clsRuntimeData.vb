@@ -49,7 +49,7 @@ Public Class clsRuntimeData
             End If
         End If
         _isPortable = False
-        Dim AppdataAppfolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\LanteTix\3.0"
+        Dim AppdataAppfolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "LanteTix", "3.0")
         ' GetValue returns the third argument when the value is missing, but Nothing when the key
         ' itself is absent, hence both checks below.
         clsRuntimeData.APPDATA = CStr(Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\LanteTix", "User_Dir_3_0", "%%%KEYNOTFOUND%%%"))

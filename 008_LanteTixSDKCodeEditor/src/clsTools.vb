@@ -44,8 +44,8 @@ Public Class clsTools
             If Directory.Exists(clsRuntimeData.APPDATA) = False Then
                 Directory.CreateDirectory(clsRuntimeData.APPDATA)
             End If
-            File.WriteAllText(clsRuntimeData.APPDATA & "\AccTest.txt", "test")
-            File.Delete(clsRuntimeData.APPDATA & "\AccTest.txt")
+            File.WriteAllText(Path.Combine(clsRuntimeData.APPDATA, "AccTest.txt"), "test")
+            File.Delete(Path.Combine(clsRuntimeData.APPDATA, "AccTest.txt"))
         Catch ex As Exception
             ret = False
         End Try

@@ -193,8 +193,11 @@ Public MustInherit Class Axis
     End Function
 
     Private Function FormatPlain(v As Double, stepSize As Double) As String
-        Dim decimals = If(stepSize > 0, Math.Max(0, CInt(-Math.Floor(Math.Log10(stepSize) + 0.000000001))), 3)
-        decimals = Math.Min(decimals, 12)
+        ' The fewest decimals that show the step exactly, e.g. 2 for 0.25 and 1 for 2.5.
+        Dim decimals = 0
+        While decimals < 12 AndAlso stepSize > 0 AndAlso Math.Abs(Math.Round(stepSize, decimals) - stepSize) > stepSize * 0.000001
+            decimals += 1
+        End While
         If Not String.IsNullOrEmpty(LabelFormat) Then
             If LabelFormat.StartsWith("shortprec", StringComparison.OrdinalIgnoreCase) Then
                 Dim n As Integer

@@ -52,6 +52,7 @@ Public Class FastLineSeriesDesigner
 
         For Each dplist In dplists
             Dim points As New List(Of Tuple(Of Single, Single))
+            Dim pointData As New List(Of Datapoint)
 
 
             Dim lastpoint As Tuple(Of Single, Single) = Nothing
@@ -87,6 +88,7 @@ Public Class FastLineSeriesDesigner
                     'always draw the first point
                     Dim t As Tuple(Of Single, Single) = Tuple.Create(Of Single, Single)(XPos, YPos)
                     points.Add(t)
+                    pointData.Add(dplist(i))
                     lastpoint = t
                 Else
 
@@ -96,13 +98,14 @@ Public Class FastLineSeriesDesigner
                     If DistanceLimitHelper.IncludePoint(graph.DistanceLimitMode, graph.DistanceLimit, CType(lastX, Double?), CType(lastY, Double?), XPos, YPos) Then
                         Dim t As Tuple(Of Single, Single) = Tuple.Create(Of Single, Single)(XPos, YPos)
                         points.Add(t)
+                        pointData.Add(dplist(i))
                         lastpoint = t
                     Else
                         Continue For
                     End If
                 End If
             Next
-            LineSeriesDesigner.DoDrawPointList(points, g, Series, Bounds, ScalingFactor)
+            LineSeriesDesigner.DoDrawPointList(points, g, Series, Bounds, ScalingFactor, pointData)
         Next
         g.EndContainer(state)
 

@@ -47,6 +47,7 @@ Public Class LineSeriesDesigner
 
         For Each dplist In dplists
             Dim points As New List(Of Tuple(Of Single, Single))
+            Dim pointData As New List(Of Datapoint)
 
             ' Reset for each segment, so the first valid point of every segment is always kept.
             Dim lastX As Double? = Nothing
@@ -88,6 +89,7 @@ Public Class LineSeriesDesigner
                 'draw only if distance to previous point is > gain
                 If DistanceLimitHelper.IncludePoint(graph.DistanceLimitMode, graph.DistanceLimit, lastX, lastY, XPos, YPos) Then
                     points.Add(Tuple.Create(Of Single, Single)(XPos, YPos))
+                    pointData.Add(dplist(i))
                     ' Only kept points update the reference, so a run of small steps is dropped
                     ' until the offset from the last kept point exceeds the limit.
                     lastX = XPos
@@ -96,7 +98,7 @@ Public Class LineSeriesDesigner
                     Continue For
                 End If
             Next
-            DoDrawPointList(points, g, Series, Bounds, ScalingFactor)
+            DoDrawPointList(points, g, Series, Bounds, ScalingFactor, pointData)
         Next
         g.EndContainer(state)
 
@@ -104,9 +106,10 @@ Public Class LineSeriesDesigner
 
     ''' <summary>
     ''' Draws one segment of pixel points relative to the chart area, from 0 to Width and from 0 to
-    ''' Height. Fewer than two points draw nothing.
+    ''' Height. Fewer than two points draw nothing. pointData holds the datapoint of each pixel
+    ''' point, for the marked rings.
     ''' </summary>
-    Public Shared Sub DoDrawPointList(ByVal points As IList(Of Tuple(Of Single, Single)), ByRef g As IGraphics, ByVal Series As Series, ByVal Bounds As Rectangle, ByVal ScalingFactor As Single)
+    Public Shared Sub DoDrawPointList(ByVal points As IList(Of Tuple(Of Single, Single)), ByRef g As IGraphics, ByVal Series As Series, ByVal Bounds As Rectangle, ByVal ScalingFactor As Single, ByVal pointData As IList(Of Datapoint))
         If points.Count <= 1 Then Exit Sub
 
 
@@ -128,7 +131,7 @@ Public Class LineSeriesDesigner
                     Dim PixelX1 As Single = points(i).Item1
                     Dim PixelY1 As Single = points(i).Item2
                     PointList.Add(New PointF(PixelX1, PixelY1))
-                    If Series.Data(i).IsMarked Then
+                    If pointData(i).IsMarked Then
                         ' The marker is a circle 6 units across, scaled and centred on the point.
                         marks.AddEllipse(PixelX1 - 3 * ScalingFactor, PixelY1 - 3 * ScalingFactor, 6 * ScalingFactor, 6 * ScalingFactor)
                     End If
@@ -192,7 +195,7 @@ Public Class LineSeriesDesigner
                         GeneralTools.IntersectsRectangle(PixelX1, PixelY1, PixelX2, PixelY2, sectionBounds, FirstIntersectX, FirstIntersectY)
                         g.DrawLine(p, FirstIntersectX, FirstIntersectY, PixelX1, PixelY1)
                         'Marker
-                        If Series.Data(i).IsMarked Then
+                        If pointData(i).IsMarked Then
                             Using pen = New Pen(Brushes.Red, ScalingFactor)
                                 g.DrawEllipse(pen, PixelX1 - 3 * ScalingFactor, PixelY1 - 3 * ScalingFactor, 6 * ScalingFactor, 6 * ScalingFactor)
                             End Using
@@ -216,7 +219,7 @@ Public Class LineSeriesDesigner
 
                         g.DrawLine(p, PixelX1, PixelY1, PixelX2, PixelY2)
                         'Marker
-                        If Series.Data(i).IsMarked Then
+                        If pointData(i).IsMarked Then
                             Using pen = New Pen(Brushes.Red, ScalingFactor)
                                 g.DrawEllipse(pen, PixelX1 - 3 * ScalingFactor, PixelY1 - 3 * ScalingFactor, 6 * ScalingFactor, 6 * ScalingFactor)
                             End Using

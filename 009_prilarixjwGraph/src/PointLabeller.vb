@@ -55,7 +55,7 @@ Public Class PointLabeller
                         xt = Math.Min(Math.Max(xt, -1.0E+9F), 1.0E+9F)
                         yt = Math.Min(Math.Max(yt, -1.0E+9F), 1.0E+9F)
 
-                        DistanceLimitHelper.IncludePoint(graph.DistanceLimitMode, graph.DistanceLimit, prevX, prevY, xt, yt)
+                        If Not DistanceLimitHelper.IncludePoint(graph.DistanceLimitMode, graph.DistanceLimit, prevX, prevY, xt, yt) Then Continue For
 
                         Dim dist As Double = Double.PositiveInfinity
                         If prevX.HasValue AndAlso prevY.HasValue Then

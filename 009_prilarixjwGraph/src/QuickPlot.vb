@@ -87,20 +87,13 @@ Public Class QuickPlot
         If PointXData Is Nothing Then PointXData = New List(Of Double)
         If PointYData Is Nothing Then PointYData = New List(Of Double)
 
-        ' The stored lists are negated in place, so every call made with InvertY set flips
-        ' their sign again.
-        If InvertY Then
-            For i = 0 To LineYData.Count - 1
-                LineYData(i) *= -1
-            Next
-            For i = 0 To PointYData.Count - 1
-                PointYData(i) *= -1
-            Next
-        End If
+        ' With InvertY the Y values are drawn negated; the stored lists stay as they are.
+        Dim lineY = If(InvertY, LineYData.Select(Function(v) -v).ToList(), LineYData)
+        Dim pointY = If(InvertY, PointYData.Select(Function(v) -v).ToList(), PointYData)
 
         ' With no values, the range falls back to 0 to 1 on that axis.
         Dim AllX As List(Of Double) = If(AlsoScaleLines, PointXData.Concat(LineXData).ToList, PointXData.ToList)
-        Dim AllY As List(Of Double) = If(AlsoScaleLines, PointYData.Concat(LineYData).ToList, PointYData.ToList)
+        Dim AllY As List(Of Double) = If(AlsoScaleLines, pointY.Concat(lineY).ToList, pointY.ToList)
         Dim mX As Double = If(AllX.Count > 0, AllX.Max, 1)
         Dim mY As Double = If(AllY.Count > 0, AllY.Max, 1)
         Dim mnX As Double = If(AllX.Count > 0, AllX.Min, 0)
@@ -149,9 +142,9 @@ Public Class QuickPlot
             Using Brush As SolidBrush = New SolidBrush(Color.Red)
                 ' Only pairs present in both lists are drawn; extra entries in the longer list
                 ' are ignored.
-                For i = 0 To Math.Min(PointXData.Count, PointYData.Count) - 1
+                For i = 0 To Math.Min(PointXData.Count, pointY.Count) - 1
                     Dim pX = PointXData(i)
-                    Dim pY = PointYData(i)
+                    Dim pY = pointY(i)
 
                     Dim X = (pX - mnX) / W * (BM.Width - 2 * Border) + Border
                     Dim Y = BM.Height - Border - (pY - mnY) / H * (BM.Height - 2 * Border)
@@ -166,9 +159,9 @@ Public Class QuickPlot
             ' second point on.
             Dim PreviousX As Single = -1, PreviousY As Single = -1
             Using LinePen As New Pen(Color.Green, 2)
-                For i = 0 To Math.Min(LineXData.Count, LineYData.Count) - 1
+                For i = 0 To Math.Min(LineXData.Count, lineY.Count) - 1
                     Dim pX = LineXData(i)
-                    Dim pY = LineYData(i)
+                    Dim pY = lineY(i)
 
                     Dim X As Single = (pX - mnX) / W * (BM.Width - 2 * Border) + Border
                     Dim Y As Single = BM.Height - Border - (pY - mnY) / H * (BM.Height - 2 * Border)

@@ -212,7 +212,7 @@ Public Class SeriesCollection
     End Function
 
     Public Function AddSeries(type As Series.enumSeriesType, yAxis As Axis.enumAxisLocation) As Series
-        Dim onAxis = Me.Where(Function(s) s.YAxisType = yAxis).Count()
+        Dim onAxis = Me.Where(Function(x) x.YAxisType = yAxis).Count()
         Dim s As New Series("Series " & (Count + 1), yAxis, type)
         Dim colors = GetDefaultColorList()
         Dim c = colors(If(SyncColorCycles, Count, onAxis) Mod colors.Count)

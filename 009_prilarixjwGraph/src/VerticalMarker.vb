@@ -28,7 +28,7 @@ Public Class VerticalMarker
     Public Sub New(X As Double)
         MyBase.New()
         Me.X = X
-        Me.Color = Drawing.Color.Green
+        Me.Color = Drawing.Color.Blue
     End Sub
 
     Public Overrides Sub Paint(ByRef g As IGraphics, XAxis As HorizontalAxis, YAxis As VerticalAxis, MarkerPen As Pen, Bounds As Rectangle, ScalingFactorD As Double)

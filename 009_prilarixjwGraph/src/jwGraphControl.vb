@@ -456,14 +456,14 @@ Public Class jwGraphControl
 
         ' Series, markers and objects work in plot-relative pixels, clipped to the plot.
         Dim gc = g.BeginContainer()
-        g.SetClip(plot)
         g.TranslateTransform(plot.X, plot.Y)
+        g.SetClip(New Rectangle(0, 0, plot.Width, plot.Height))
         For Each s In Series.ToList()
             If Not s.SeriesActive OrElse s.DataCount = 0 Then Continue For
             Dim yAx = If(s.YAxisType = Axis.enumAxisLocation.Secondary, Y2Axis, Y1Axis)
             Select Case s.ErrorBarStyle
-                Case Series.enumErrorBarStyle.Box : BoxErrorBars.Paint(g, s, XAxis, yAx, scale)
-                Case Series.enumErrorBarStyle.Blob : BlobErrorBars.Paint(g, s, XAxis, yAx, scale)
+                Case Global.prilarix.jwGraph.Series.enumErrorBarStyle.Box : BoxErrorBars.Paint(g, s, XAxis, yAx, scale)
+                Case Global.prilarix.jwGraph.Series.enumErrorBarStyle.Blob : BlobErrorBars.Paint(g, s, XAxis, yAx, scale)
             End Select
             s.Paint(g, Me, XAxis, yAx, plot, scale)
             If s.PointLabelFunction IsNot Nothing Then
@@ -612,7 +612,7 @@ Public Class jwGraphControl
         Create
         ObjectHandle
         Marker
-        Erase
+        Eraser
     End Enum
 
     Private drag As DragKind = DragKind.None
@@ -723,7 +723,7 @@ Public Class jwGraphControl
                     zoomHistory.Push(dragLimits)
                     autoScaleActive = False
                 Case enLeftMouseAction.ErasePoint
-                    drag = DragKind.Erase
+                    drag = DragKind.Eraser
                     ErasePointsAt(e.Location)
                 Case Else
                     If Not EnableGraphObjects Then Return
@@ -785,7 +785,7 @@ Public Class jwGraphControl
                 Dim yAx = If(dragMarker.YAxisType = Axis.enumAxisLocation.Secondary, Y2Axis, Y1Axis)
                 If Not TypeOf dragMarker Is HorizontalMarker Then dragMarker.X = XAxis.PixelPositionToValue(p.X)
                 If Not TypeOf dragMarker Is VerticalMarker Then dragMarker.Y = yAx.PixelPositionToValue(p.Y)
-            Case DragKind.Erase
+            Case DragKind.Eraser
                 ErasePointsAt(e.Location)
             Case Else
                 If DatapointShowDelay > 0 Then

@@ -1,5 +1,7 @@
 // Stand-in for SvgNet's SvgNet.SvgGdi.GdiGraphics: forwards every IGraphics call to a
-// System.Drawing.Graphics (screen or bitmap).
+// System.Drawing.Graphics (screen or bitmap). Containers are kept as Save/Restore states, which
+// draw the same, because Mono's libgdiplus shifts the clip a second time inside nested containers.
+using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Text;
@@ -9,15 +11,46 @@ namespace SvgNet.SvgGdi
     public class GdiGraphics : IGraphics
     {
         private readonly Graphics g;
-        public GdiGraphics(Graphics g) { this.g = g; }
+        private readonly Bitmap tokenBitmap = new Bitmap(1, 1);
+        private readonly Graphics tokens;
+        private readonly Dictionary<GraphicsContainer, GraphicsState> states = new Dictionary<GraphicsContainer, GraphicsState>();
+
+        public GdiGraphics(Graphics g)
+        {
+            this.g = g;
+            tokens = Graphics.FromImage(tokenBitmap);
+        }
 
         public SmoothingMode SmoothingMode { get => g.SmoothingMode; set => g.SmoothingMode = value; }
         public TextRenderingHint TextRenderingHint { get => g.TextRenderingHint; set => g.TextRenderingHint = value; }
 
-        public GraphicsContainer BeginContainer() => g.BeginContainer();
-        public GraphicsContainer BeginContainer(Rectangle dstrect, Rectangle srcrect, GraphicsUnit unit) => g.BeginContainer(dstrect, srcrect, unit);
-        public GraphicsContainer BeginContainer(RectangleF dstrect, RectangleF srcrect, GraphicsUnit unit) => g.BeginContainer(dstrect, srcrect, unit);
-        public void EndContainer(GraphicsContainer container) => g.EndContainer(container);
+        public GraphicsContainer BeginContainer()
+        {
+            var state = g.Save();
+            var token = tokens.BeginContainer();
+            states[token] = state;
+            return token;
+        }
+
+        public GraphicsContainer BeginContainer(Rectangle dstrect, Rectangle srcrect, GraphicsUnit unit)
+            => BeginContainer((RectangleF)dstrect, (RectangleF)srcrect, unit);
+
+        public GraphicsContainer BeginContainer(RectangleF dstrect, RectangleF srcrect, GraphicsUnit unit)
+        {
+            var token = BeginContainer();
+            g.TranslateTransform(dstrect.X, dstrect.Y);
+            g.ScaleTransform(dstrect.Width / srcrect.Width, dstrect.Height / srcrect.Height);
+            g.TranslateTransform(-srcrect.X, -srcrect.Y);
+            return token;
+        }
+
+        public void EndContainer(GraphicsContainer container)
+        {
+            if (!states.TryGetValue(container, out GraphicsState state)) return;
+            states.Remove(container);
+            tokens.EndContainer(container);
+            g.Restore(state);
+        }
 
         public void TranslateTransform(float dx, float dy) => g.TranslateTransform(dx, dy);
         public void TranslateTransform(float dx, float dy, MatrixOrder order) => g.TranslateTransform(dx, dy, order);

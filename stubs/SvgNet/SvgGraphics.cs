@@ -30,6 +30,7 @@ namespace SvgNet.SvgGdi
         private readonly Dictionary<GraphicsContainer, State> containers = new Dictionary<GraphicsContainer, State>();
         private Matrix transform = new Matrix();
         private List<string> clips = new List<string>();
+        private readonly Dictionary<string, RectangleF> clipBounds = new Dictionary<string, RectangleF>();
         private int nextId;
         private float maxX, maxY;
 
@@ -102,6 +103,7 @@ namespace SvgNet.SvgGdi
             {
                 p.Transform(transform);
                 string id = "clip" + (nextId++);
+                clipBounds[id] = p.GetBounds();
                 defs.Append("<clipPath id=\"").Append(id).Append("\"><path d=\"").Append(PathData(p)).Append("\"")
                     .Append(p.FillMode == FillMode.Alternate ? " clip-rule=\"evenodd\"" : "").Append("/></clipPath>\n");
                 if (mode == CombineMode.Replace) clips = new List<string>();
@@ -146,6 +148,13 @@ namespace SvgNet.SvgGdi
         {
             var a = (PointF[])pts.Clone();
             transform.TransformPoints(a);
+            foreach (var c in clips)
+            {
+                // What lies outside the clip is not seen, so it does not grow the document.
+                var r = clipBounds[c];
+                for (int i = 0; i < a.Length; i++)
+                    a[i] = new PointF(Math.Max(r.Left, Math.Min(r.Right, a[i].X)), Math.Max(r.Top, Math.Min(r.Bottom, a[i].Y)));
+            }
             foreach (var p in a)
             {
                 if (!float.IsNaN(p.X) && !float.IsInfinity(p.X)) maxX = Math.Max(maxX, Math.Min(p.X, 100000));

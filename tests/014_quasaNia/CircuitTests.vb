@@ -89,6 +89,12 @@ Public Class CircuitTests
             Assert.True(mb.OKButton.Enabled)
             mb.Model = "R-(Q)(C)"
             Assert.False(mb.OKButton.Enabled)
+            mb.Model = "R"
+            Dim buttons = mb.Controls.Find("flpMainButtons", True)(0).Controls.Cast(Of Control)().ToList()
+            Assert.Equal(buttons.Count, buttons.Select(Function(b) b.Location).Distinct().Count())
+            Dim capButton = buttons.First(Function(b) b.Tag IsNot Nothing AndAlso b.Tag.TextToEnter = "C")
+            capButton.GetType().GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(capButton, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+            Assert.Equal("RC", mb.Model)
         End Using
         Using w As New TLMWizard(provider, builtIn, user)
             w.Show()

@@ -40,6 +40,14 @@ Public Class DrtTests
     End Sub
 
     <Fact>
+    Public Sub DrtInputRejectsTooFewOrInvalidPoints()
+        Dim d = RcSpectrum()
+        Assert.Throws(Of InvalidOperationException)(Function() DRTInputData.Create(d.Select(Function(c) c.Take(4).ToArray()).ToArray(), New DRTSettings()))
+        d(1)(3) = Double.NaN
+        Assert.Throws(Of InvalidOperationException)(Function() DRTInputData.Create(d, New DRTSettings()))
+    End Sub
+
+    <Fact>
     Public Sub DrtV1AndKramersKronigOnRcSpectrum()
         Dim d = RcSpectrum()
         Dim drt As New DRT.DRT(d, 0)

@@ -92,7 +92,7 @@ Partial Class ElementTestInterface
         Me.Graph.Cursor = System.Windows.Forms.Cursors.Cross
         Me.Graph.DisabledColor = System.Drawing.Color.FromArgb(CType(CType(75, Byte), Integer), CType(CType(200, Byte), Integer), CType(CType(200, Byte), Integer), CType(CType(200, Byte), Integer))
         Me.Graph.DistanceLimit = 1.0R
-        Me.Graph.DistanceLimitMode = prilarix.jwGraph.DistanceLimitMode.CustomDistance
+        Me.Graph.DistanceLimitMode = prilarix.jwGraph.DistanceLimitMode.Euclidian
         Me.Graph.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Graph.DrawInactiveAxisTitles = False
         Me.Graph.EnableAutoscaling = True
@@ -107,7 +107,7 @@ Partial Class ElementTestInterface
         Me.Graph.HighQuality = True
         Me.Graph.HorizontalMarkerCount = 0
         Me.Graph.IncludeMarkersInScaling = True
-        Me.Graph.LeftMouseAction = prilarix.jwGraph.jwGraphControl.enLeftMouseAction.Zoom
+        Me.Graph.LeftMouseAction = prilarix.jwGraph.jwGraphControl.enLeftMouseAction.ZoomIn
         Me.Graph.LeftMouseFunctionalityEnabled = True
         Me.Graph.Legend.BorderColor = System.Drawing.Color.Black
         Me.Graph.Legend.EnableLegend = False
@@ -116,7 +116,7 @@ Partial Class ElementTestInterface
         Me.Graph.Legend.isExpanded = False
         Me.Graph.Legend.LegendAlwaysVisible = False
         Me.Graph.Legend.LegendBackColor = System.Drawing.Color.White
-        Me.Graph.Legend.LegendPosition = prilarix.jwGraph.Legend.enumLegendPosition.topleftOutside
+        Me.Graph.Legend.LegendPosition = prilarix.jwGraph.Legend.enumLegendPosition.TopLeft
         Me.Graph.Legend.LegendTitle = "Legend"
         Me.Graph.Legend.MaximumLegendTextLength = 50
         Me.Graph.Legend.MaximumLineCount = 10
@@ -153,8 +153,8 @@ Partial Class ElementTestInterface
         Me.Graph.XAxis.AutoPositionTitle = True
         Me.Graph.XAxis.AutoPositionTitleDistance = 2
         Me.Graph.XAxis.AxisColor = System.Drawing.Color.Black
-        Me.Graph.XAxis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.SmartXbaseline
-        Me.Graph.XAxis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Normal
+        Me.Graph.XAxis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Primary
+        Me.Graph.XAxis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.Graph.XAxis.DivideByFactor = 1.0R
         Me.Graph.XAxis.DoOverrideTitle = False
         Me.Graph.XAxis.DrawAsArrow = False
@@ -179,8 +179,8 @@ Partial Class ElementTestInterface
         Me.Graph.XAxis.ShowLogarithmic = True
         Me.Graph.XAxis.ShowOrigin = True
         Me.Graph.XAxis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.Graph.XAxis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.nTicks
-        Me.Graph.XAxis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Bottom_or_Right
+        Me.Graph.XAxis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
+        Me.Graph.XAxis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.Graph.XAxis.TickDistance = 10.0R
         Me.Graph.XAxis.TickDistanceStart = 0.0R
         Me.Graph.XAxis.TickWidth = 5
@@ -192,8 +192,8 @@ Partial Class ElementTestInterface
         Me.Graph.Y1Axis.AutoPositionTitle = True
         Me.Graph.Y1Axis.AutoPositionTitleDistance = 2
         Me.Graph.Y1Axis.AxisColor = System.Drawing.Color.Black
-        Me.Graph.Y1Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.SmartXbaseline
-        Me.Graph.Y1Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Normal
+        Me.Graph.Y1Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Primary
+        Me.Graph.Y1Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.Graph.Y1Axis.DivideByFactor = 1.0R
         Me.Graph.Y1Axis.DoOverrideTitle = False
         Me.Graph.Y1Axis.DrawAsArrow = False
@@ -218,8 +218,8 @@ Partial Class ElementTestInterface
         Me.Graph.Y1Axis.ShowLogarithmic = False
         Me.Graph.Y1Axis.ShowOrigin = True
         Me.Graph.Y1Axis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.Graph.Y1Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.nTicks
-        Me.Graph.Y1Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Bottom_or_Right
+        Me.Graph.Y1Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
+        Me.Graph.Y1Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.Graph.Y1Axis.TickDistance = 10.0R
         Me.Graph.Y1Axis.TickDistanceStart = 0.0R
         Me.Graph.Y1Axis.TickWidth = 5
@@ -231,8 +231,8 @@ Partial Class ElementTestInterface
         Me.Graph.Y2Axis.AutoPositionTitle = True
         Me.Graph.Y2Axis.AutoPositionTitleDistance = 2
         Me.Graph.Y2Axis.AxisColor = System.Drawing.Color.Black
-        Me.Graph.Y2Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.SmartNegZBaseline
-        Me.Graph.Y2Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Normal
+        Me.Graph.Y2Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Secondary
+        Me.Graph.Y2Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.Graph.Y2Axis.DivideByFactor = 1.0R
         Me.Graph.Y2Axis.DoOverrideTitle = False
         Me.Graph.Y2Axis.DrawAsArrow = False
@@ -257,8 +257,8 @@ Partial Class ElementTestInterface
         Me.Graph.Y2Axis.ShowLogarithmic = False
         Me.Graph.Y2Axis.ShowOrigin = True
         Me.Graph.Y2Axis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.Graph.Y2Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.nTicks
-        Me.Graph.Y2Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Bottom_or_Right
+        Me.Graph.Y2Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
+        Me.Graph.Y2Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.Graph.Y2Axis.TickDistance = 10.0R
         Me.Graph.Y2Axis.TickDistanceStart = 0.0R
         Me.Graph.Y2Axis.TickWidth = 5

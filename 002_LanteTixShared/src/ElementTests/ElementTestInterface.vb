@@ -311,10 +311,10 @@ Public Class ElementTestInterface
 
         ' Real errors go on the Y1 axis and imaginary errors on the Y2 axis, matching their axis
         ' titles.
-        Graph.Series.AddSeries(Series.enumSeriesType.Scatterplot, Axis.enumAxisLocation.SmartXbaseline, freqx,
+        Graph.Series.AddSeries(Series.enumSeriesType.Point, Axis.enumAxisLocation.Primary, freqx,
                                (From c In selectedResult.Result Select c.Real))
 
-        Graph.Series.AddSeries(Series.enumSeriesType.Scatterplot, Axis.enumAxisLocation.SmartNegZBaseline, freqx,
+        Graph.Series.AddSeries(Series.enumSeriesType.Point, Axis.enumAxisLocation.Secondary, freqx,
                                (From c In selectedResult.Result Select c.Imaginary))
 
         Dim statusString As StringBuilder = New StringBuilder()

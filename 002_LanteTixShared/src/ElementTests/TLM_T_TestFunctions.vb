@@ -1,5 +1,6 @@
 Imports quasaNia.EquivalentCircuitv2
 Imports quasaNia.telnoVan.ComplexNumbers
+Imports LanteTix_Shared.PrimitiveModels.Mathematica
 
 Namespace ElementTests
     ''' <summary>

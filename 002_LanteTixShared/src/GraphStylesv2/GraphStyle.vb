@@ -105,7 +105,7 @@ Namespace GraphStylesv2
             a.GridlineThickness = GridLineStyle.Thickness
 
             a.TextRenderinghint =
-                If(Me.TextRenderingStyle = TextRenderStyle.AntiAliasGridFit, TextRenderingHint.AntiAlias, TextRenderingHint.AntiAliasGridFit)
+                If(Me.TextRenderingStyle = TextRenderStyle.AntiAlias, TextRenderingHint.AntiAlias, TextRenderingHint.AntiAliasGridFit)
 
         End Sub
 
@@ -172,7 +172,7 @@ Namespace GraphStylesv2
             a.nMinorTicks = Me.MinorTickCount
             a.nTicks = Me.MajorTickCount
             ' Always switches the axis to MinMax mode, whatever mode it had before.
-            a.TickCalculationMode = Axis.TickCalculationModes.MinMax
+            a.TickCalculationMode = Axis.TickCalculationModes.NumberOfTicks
         End Sub
 
         Public Function Duplicate() As AxisTickStyle

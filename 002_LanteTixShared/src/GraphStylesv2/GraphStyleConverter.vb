@@ -68,7 +68,7 @@ Public Class GraphStyleConverter
         ' fixed defaults.
         Return New LegendStyle(GetFontStyle(style.LegendFont)) With {
             .LegendAlwaysOpen = False,
-            .LegendPosition = prilarix.jwGraph.Legend.enumLegendPosition.RIGHTTOP,
+            .LegendPosition = prilarix.jwGraph.Legend.enumLegendPosition.TopRight,
             .LegendVisible = True,
             .Title = String.Empty,
             .TitleVisible = True}
@@ -138,7 +138,7 @@ Public Class GraphStyleConverter
             .MarkerFillColor = RxColor.FromGDI(pointStyle.MarkerFillColor),
             .MarkerSize = pointStyle.MarkerSize,
             .MarkerStyle = pointStyle.MarkerStyle,
-            .SeriesType = prilarix.jwGraph.Series.enumSeriesType.LINE_SYMBOL
+            .SeriesType = prilarix.jwGraph.Series.enumSeriesType.PointLine
         }
     End Function
     Private Function DuplicateWithColor(ByVal style As SeriesStyle, ByVal colorindex As Integer, ByVal stackCols As IList(Of RxColor)) As SeriesStyle
@@ -328,10 +328,10 @@ Public Class GraphStyleConverter
         Dim aR = GetMultiLineScatterPlot(style, areaStyle)
 
         For Each i In aR.SeriesStylesY1
-            i.SeriesType = prilarix.jwGraph.Series.enumSeriesType.SCATTER
+            i.SeriesType = prilarix.jwGraph.Series.enumSeriesType.Point
         Next
         For Each i In aR.SeriesStylesY2
-            i.SeriesType = prilarix.jwGraph.Series.enumSeriesType.SCATTER
+            i.SeriesType = prilarix.jwGraph.Series.enumSeriesType.Point
         Next
 
         aR.Identifier = "Multi-Scatter Plot"
@@ -351,7 +351,7 @@ Public Class GraphStyleConverter
             aR.SeriesStylesY1.Add(New SeriesStyle() With {.Comment = String.Format("Series {0}", (aIdx + 1)),
                                                           .LineColor = c,
                                                           .LineWidth = 2,
-                                                          .SeriesType = prilarix.jwGraph.Series.enumSeriesType.LINE_SYMBOL,
+                                                          .SeriesType = prilarix.jwGraph.Series.enumSeriesType.PointLine,
                                                           .LineStyle = LineDashStyle.Solid,
                                                           .MarkerBorderColor = aBorderColor,
                                                           .MarkerBorderWidth = 1,
@@ -363,7 +363,7 @@ Public Class GraphStyleConverter
             aR.SeriesStylesY2.Add(New SeriesStyle() With {.Comment = String.Format("Series {0}", (aIdx + 1)),
                                                           .LineColor = c,
                                                           .LineWidth = 2,
-                                                          .SeriesType = prilarix.jwGraph.Series.enumSeriesType.LINE_SYMBOL,
+                                                          .SeriesType = prilarix.jwGraph.Series.enumSeriesType.PointLine,
                                                           .LineStyle = LineDashStyle.Dash,
                                                           .MarkerBorderColor = aBorderColor,
                                                           .MarkerBorderWidth = 1,
@@ -401,7 +401,7 @@ Public Class GraphStyleConverter
                                                           .MarkerSize = 7,
                                                           .MarkerBorderColor = aBorderColor,
                                                           .MarkerStyle = prilarix.jwGraph.Series.enumMarkerStyle.CIRCLE,
-                                                          .SeriesType = prilarix.jwGraph.Series.enumSeriesType.SYMBOL
+                                                          .SeriesType = prilarix.jwGraph.Series.enumSeriesType.Point
                                                           })
 
             aR.SeriesStylesY2.Add(New SeriesStyle() With {.Comment = String.Format("Series {0}", (aIdx + 1)),
@@ -415,7 +415,7 @@ Public Class GraphStyleConverter
                                                           .MarkerSize = 7,
                                                           .MarkerBorderColor = aBorderColor,
                                                           .MarkerStyle = prilarix.jwGraph.Series.enumMarkerStyle.RECTANGLE,
-                                                          .SeriesType = prilarix.jwGraph.Series.enumSeriesType.SYMBOL
+                                                          .SeriesType = prilarix.jwGraph.Series.enumSeriesType.Point
                                                           })
             aIdx += 1
         Next
@@ -478,7 +478,7 @@ Public Class GraphStyleConverter
         Dim aHistogramStyle = GetSeriesStyle(style.LeftDataCurveStyle, "Histogram Data")
         ' Copies the left data look but forces the type to stacked bars, whatever series type the
         ' old style had.
-        aHistogramStyle.SeriesType = prilarix.jwGraph.Series.enumSeriesType.BAR_STACKED
+        aHistogramStyle.SeriesType = prilarix.jwGraph.Series.enumSeriesType.Histogram
         aR.SeriesStylesY1.Add(aHistogramStyle)
 
         aR.SeriesStylesY1.Add(New SeriesStyle() With {.Comment = "Histogram Normal Distribution",

@@ -8,7 +8,7 @@ Namespace GraphStylesv2
     Public Class SeriesStyle
         Public Sub New()
             Comment = "New series type"
-            SeriesType = Series.enumSeriesType.StandardLine
+            SeriesType = Series.enumSeriesType.Line
             MarkerStyle = Series.enumMarkerStyle.Circle
             LineColor = RxColor.FromGDI(Color.Black)
             LineStyle = LineDashStyle.Solid

@@ -19,7 +19,7 @@ Public Class JwGraphGS
         ' Not selectable, so the graph does not take keyboard focus.
         MyBase.SetStyle(ControlStyles.Selectable, False)
 
-        Dim analysisObject As New AnalysisLineObject(Me, MyBase.XAxis, MyBase.Y1Axis, 0, 0, 1, 1, clsClippedGraphObject.enClipArea.FullPlot)
+        Dim analysisObject As New AnalysisLineObject(Me, MyBase.XAxis, MyBase.Y1Axis, 0, 0, 1, 1, clsClippedGraphObject.enClipArea.Both)
         analysisObject.ShowSlope = True
         MyBase.SetStyleObject(analysisObject)
 

@@ -49,9 +49,9 @@ Namespace PremadePlugins
         Public Overrides ReadOnly Property SpectraSelectionMethod As LanteTix_SDK.Plugins.SpectraSelectionMethod
             Get
                 If Me.plugin.AlwaysUseSelectedSpectra Then
-                    Return LanteTix_SDK.Plugins.SpectraSelectionMethod.SelectedSpectra
+                    Return LanteTix_SDK.Plugins.SpectraSelectionMethod.CurrentlySelected
                 Else
-                    Return LanteTix_SDK.Plugins.SpectraSelectionMethod.AllSpectra
+                    Return LanteTix_SDK.Plugins.SpectraSelectionMethod.LanteTixDefault
                 End If
             End Get
         End Property

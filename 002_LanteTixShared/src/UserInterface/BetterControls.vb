@@ -69,23 +69,23 @@ Public Class BetterLabelWithImage
 
         Dim pnt As Point
         Select Case imgAlign
-            Case ContentAlignment.BottomCenter
+            Case Drawing.ContentAlignment.BottomCenter
                 pnt = New Point(outerLeft, outertBottomFixed)
-            Case ContentAlignment.BottomLeft
+            Case Drawing.ContentAlignment.BottomLeft
                 pnt = New Point(outerRight, outertBottomFixed)
-            Case ContentAlignment.BottomRight
+            Case Drawing.ContentAlignment.BottomRight
                 pnt = New Point(outerLeftFixed, outertBottomFixed)
-            Case ContentAlignment.MiddleCenter
+            Case Drawing.ContentAlignment.MiddleCenter
                 pnt = New Point(outerLeft, outertTop)
-            Case ContentAlignment.MiddleLeft
+            Case Drawing.ContentAlignment.MiddleLeft
                 pnt = New Point(outerRight, outertTop)
-            Case ContentAlignment.MiddleRight
+            Case Drawing.ContentAlignment.MiddleRight
                 pnt = New Point(outerLeftFixed, outertTop)
-            Case ContentAlignment.TopCenter
+            Case Drawing.ContentAlignment.TopCenter
                 pnt = New Point(outerLeft, outertTopFixed)
-            Case ContentAlignment.TopLeft
+            Case Drawing.ContentAlignment.TopLeft
                 pnt = New Point(outerRight, outertTopFixed)
-            Case ContentAlignment.TopRight
+            Case Drawing.ContentAlignment.TopRight
                 pnt = New Point(outerLeftFixed, outertTopFixed)
             ' Any other alignment leaves the label without an image.
             Case Else

@@ -429,14 +429,15 @@ Public Class frmMain
 
     ''' <summary>
     ''' Although declared as CancelEventArgs, the legacy Closing event is raised with
-    ''' FormClosingEventArgs, which carries CloseReason. The question is asked only for a user close
-    ''' or the tray menu. Shutdown sets DontWarnOnClose, so a close requested over the pipe never
-    ''' asks.
+    ''' FormClosingEventArgs, which carries CloseReason, on .NET; Mono raises it with plain
+    ''' CancelEventArgs, and such a close counts as the user's. The question is asked only for a user
+    ''' close or the tray menu. Shutdown sets DontWarnOnClose, so a close requested over the pipe
+    ''' never asks.
     ''' </summary>
     Private Sub frmMain_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
-        Dim closingArgs = CType(e, FormClosingEventArgs)
+        Dim closingArgs = TryCast(e, FormClosingEventArgs)
 
-        If Not Me.DontWarnOnClose AndAlso Not Me.client.Connected = OnlineClient.ConnectionStatus.Disconnected AndAlso (closingArgs.CloseReason = CloseReason.UserClosing Or TrayShutdown) Then
+        If Not Me.DontWarnOnClose AndAlso Not Me.client.Connected = OnlineClient.ConnectionStatus.Disconnected AndAlso (closingArgs Is Nothing OrElse closingArgs.CloseReason = CloseReason.UserClosing Or TrayShutdown) Then
             If MessageBox.Show(Me, "You are currently connected to the server. Are you sure you want to close the client? You will not be able to start LanteTix!", "Confirm", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.No Then
                 ' Reset the flag so that a later close not started from the tray menu is not
                 ' treated as one.

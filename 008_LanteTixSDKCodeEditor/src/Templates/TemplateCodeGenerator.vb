@@ -39,10 +39,16 @@ Public Class TemplateCodeGenerator
             code = a + className.ToString() + b
         End If
 
-        code = code.Replace("<PLUGINNAME>", pluginName)
-        code = code.Replace("<PLUGINDESCRIPTION>", pluginDescription)
+        ' Both sit inside string literals, so they are escaped for the language.
+        code = code.Replace("<PLUGINNAME>", EscapeLiteral(pluginName, language))
+        code = code.Replace("<PLUGINDESCRIPTION>", EscapeLiteral(pluginDescription, language))
 
         Return code
+    End Function
+
+    Private Function EscapeLiteral(text As String, language As eLanguage) As String
+        If language = eLanguage.VB Then Return text.Replace("""", """""")
+        Return text.Replace("\", "\\").Replace("""", "\""")
     End Function
 
 End Class

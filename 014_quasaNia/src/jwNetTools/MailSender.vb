@@ -160,7 +160,7 @@ Namespace jwNetTools
             smtp.EnableSsl = ssl
             smtp.Credentials = New NetworkCredential(LogIn, LogInPW)
             smtp.Timeout = timeout
-            smtp.ServicePoint.MaxIdleTime = 1
+            If Type.GetType("Mono.Runtime") Is Nothing Then smtp.ServicePoint.MaxIdleTime = 1 ' Mono's SmtpClient has no ServicePoint (it throws) and keeps no idle connection
 
             AddHandler smtp.SendCompleted, AddressOf SendCompleted
 
@@ -187,7 +187,7 @@ Namespace jwNetTools
          smtp.EnableSsl = ssl
          smtp.Credentials = New NetworkCredential(LogIn, LoginPW)
          smtp.Timeout = timeout
-         smtp.ServicePoint.MaxIdleTime = 1
+         If Type.GetType("Mono.Runtime") Is Nothing Then smtp.ServicePoint.MaxIdleTime = 1 ' Mono's SmtpClient has no ServicePoint (it throws) and keeps no idle connection
          Dim address As MailAddress = New MailAddress(SenderMail)
          Dim address2 As MailAddress = New MailAddress(Receipient)
          msg = New MailMessage(address, address2)

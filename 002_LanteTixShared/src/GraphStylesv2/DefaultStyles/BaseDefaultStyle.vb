@@ -118,11 +118,11 @@ Namespace GraphStylesv2.DefaultStyles
         ''' Returns a new list on each call, so callers may change it freely.
         ''' </summary>
         Protected Function GetMarkerStyles() As List(Of Series.enumMarkerStyle)
-            Return New List(Of Series.enumMarkerStyle) From {Series.enumMarkerStyle.Circle_Filled,
-                                                             Series.enumMarkerStyle.Square_Filled,
+            Return New List(Of Series.enumMarkerStyle) From {Series.enumMarkerStyle.Circle,
+                                                             Series.enumMarkerStyle.Rectangle,
                                                              Series.enumMarkerStyle.TriangleLeft_Filled,
                                                              Series.enumMarkerStyle.TriangleDown_Filled,
-                                                             Series.enumMarkerStyle.Diamond_Filled,
+                                                             Series.enumMarkerStyle.Diamond,
                                                              Series.enumMarkerStyle.TriangleRight_Filled,
                                                              Series.enumMarkerStyle.TriangleUp_Filled}
         End Function

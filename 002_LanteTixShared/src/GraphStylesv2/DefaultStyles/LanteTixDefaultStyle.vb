@@ -43,7 +43,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Drawing.Color.MediumSlateBlue),
                 .MarkerSize = 9,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                .SeriesType = jwGraph.Series.enumSeriesType.Point
             })
             ' GetInactiveStyle builds a new instance on every call, so the Y1 and Y2 lists never
             ' hold the same object.
@@ -51,14 +51,14 @@ Namespace GraphStylesv2.DefaultStyles
             plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                 .Comment = "Fit",
                 .LineColor = RxColor.FromGDI(Drawing.Color.Blue),
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2,
                 .MarkerBorderColor = RxColor.Transparent,
                 .MarkerBorderWidth = 0,
                 .MarkerFillColor = RxColor.FromGDI(Drawing.Color.Red),
                 .MarkerSize = 4,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_LinePoint
+                .SeriesType = jwGraph.Series.enumSeriesType.PointLine
             })
 
             ' Add test stype
@@ -73,20 +73,20 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Drawing.Color.Orange),
                 .MarkerSize = 9,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                .SeriesType = jwGraph.Series.enumSeriesType.Point
             })
             plotStyle.SeriesStylesY2.Add(GetInactiveStyle())
             plotStyle.SeriesStylesY2.Add(New SeriesStyle With {
                 .Comment = "Fit",
                 .LineColor = RxColor.FromGDI(Drawing.Color.Orange),
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2,
                 .MarkerBorderColor = RxColor.Transparent,
                 .MarkerBorderWidth = 0,
                 .MarkerFillColor = RxColor.FromGDI(Drawing.Color.Brown),
                 .MarkerSize = 4,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_LinePoint
+                .SeriesType = jwGraph.Series.enumSeriesType.PointLine
             })
             ' Add test stype
             plotStyle.SeriesStylesY2.Add(GetTestStyle())
@@ -108,7 +108,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .LineWidth = 2,
                 .MarkerSize = 9,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                .SeriesType = jwGraph.Series.enumSeriesType.Point
                   }
             ' This one template is duplicated once per colour, so every colour's inactive slot
             ' looks the same on Y1.
@@ -116,12 +116,12 @@ Namespace GraphStylesv2.DefaultStyles
             ' Add fit style
             Dim FitStyleY2 As New SeriesStyle With {
                 .Comment = "Fit",
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2,
                 .MarkerBorderWidth = 0,
                 .MarkerSize = 4,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                .SeriesType = jwGraph.Series.enumSeriesType.Line
                  }
 
             Dim dataStyleY2 As New SeriesStyle With {
@@ -130,22 +130,22 @@ Namespace GraphStylesv2.DefaultStyles
                     .LineWidth = 2,
                     .MarkerSize = 9,
                     .MarkerStyle = jwGraph.Series.enumMarkerStyle.CircleOpen,
-                    .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                    .SeriesType = jwGraph.Series.enumSeriesType.Point
                 }
             ' The Y2 inactive variant uses open circles and a dashed line to match the
             ' open-marker, dashed look of the Y2 data and fit below.
             Dim inActiveY2 As SeriesStyle = GetInactiveStyle()
             inActiveY2.MarkerStyle = jwGraph.Series.enumMarkerStyle.CircleOpen
-            inActiveY2.LineStyle = jwGraph.LineDashStyle.Dash
+            inActiveY2.LineStyle = LineDashStyle.Dash
             ' Add fit style
             Dim FitStyleY1 As New SeriesStyle With {
                 .Comment = "Fit",
-                .LineStyle = jwGraph.LineDashStyle.Dash,
+                .LineStyle = LineDashStyle.Dash,
                 .LineWidth = 2,
                 .MarkerBorderWidth = 0,
                 .MarkerSize = 4,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.CircleOpen,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                .SeriesType = jwGraph.Series.enumSeriesType.Line
              }
 
             'Iterate for every color and add it to the series styles
@@ -199,7 +199,7 @@ Namespace GraphStylesv2.DefaultStyles
                     .Comment = $"Object {idx + 1}",
                     .LineColor = col,
                     .LineWidth = 2,
-                    .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                    .SeriesType = jwGraph.Series.enumSeriesType.Line
                 })
                 idx += 1
             Next
@@ -222,15 +222,15 @@ Namespace GraphStylesv2.DefaultStyles
                             .Comment = $"Series {index + 1}",
                             .LineColor = col,
                             .LineWidth = 2,
-                            .LineStyle = jwGraph.LineDashStyle.Solid,
-                            .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                            .LineStyle = LineDashStyle.Solid,
+                            .SeriesType = jwGraph.Series.enumSeriesType.Line
                         })
                 plotStyle.SeriesStylesY2.Add(New SeriesStyle With {
                             .Comment = $"Series {index + 1}",
                             .LineColor = col,
                             .LineWidth = 2,
-                            .LineStyle = jwGraph.LineDashStyle.Dash,
-                            .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                            .LineStyle = LineDashStyle.Dash,
+                            .SeriesType = jwGraph.Series.enumSeriesType.Line
                         })
                 index += 1
             Next
@@ -249,10 +249,10 @@ Namespace GraphStylesv2.DefaultStyles
             ' The styles are modified in place. In this class GetMultiLineScatterPlot builds new
             ' SeriesStyle objects on every call, so no other plot's styles are touched.
             For Each ss In plotStyle.SeriesStylesY1
-                ss.SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                ss.SeriesType = jwGraph.Series.enumSeriesType.Point
             Next
             For Each ss In plotStyle.SeriesStylesY2
-                ss.SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                ss.SeriesType = jwGraph.Series.enumSeriesType.Point
             Next
 
             ' The identifier is set after the copy because the source method names its result
@@ -280,8 +280,8 @@ Namespace GraphStylesv2.DefaultStyles
                             .Comment = $"Series {index + 1}",
                             .LineColor = dataColor,
                             .LineWidth = 2,
-                            .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_LinePoint,
-                            .LineStyle = jwGraph.LineDashStyle.Solid,
+                            .SeriesType = jwGraph.Series.enumSeriesType.PointLine,
+                            .LineStyle = LineDashStyle.Solid,
                             .MarkerBorderColor = markerBorderColor,
                             .MarkerBorderWidth = 1,
                             .MarkerFillColor = dataColor,
@@ -292,8 +292,8 @@ Namespace GraphStylesv2.DefaultStyles
                             .Comment = $"Series {index + 1}",
                             .LineColor = dataColor,
                             .LineWidth = 2,
-                            .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_LinePoint,
-                            .LineStyle = jwGraph.LineDashStyle.Dash,
+                            .SeriesType = jwGraph.Series.enumSeriesType.PointLine,
+                            .LineStyle = LineDashStyle.Dash,
                             .MarkerBorderColor = markerBorderColor,
                             .MarkerBorderWidth = 1,
                             .MarkerFillColor = dataColor,
@@ -325,7 +325,7 @@ Namespace GraphStylesv2.DefaultStyles
                             .Comment = $"Series {index + 1}",
                             .LineColor = dataColor,
                             .LineWidth = 2,
-                            .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                            .SeriesType = jwGraph.Series.enumSeriesType.Line
                         })
                 plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                             .Comment = $"Series {index + 1}",
@@ -334,13 +334,13 @@ Namespace GraphStylesv2.DefaultStyles
                             .MarkerSize = 7,
                             .MarkerBorderColor = markerBorderColor,
                             .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                            .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                            .SeriesType = jwGraph.Series.enumSeriesType.Point
                         })
                 plotStyle.SeriesStylesY2.Add(New SeriesStyle With {
                             .Comment = $"Series {index + 1}",
                             .LineColor = dataColor,
                             .LineWidth = 2,
-                            .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                            .SeriesType = jwGraph.Series.enumSeriesType.Line
                         })
                 plotStyle.SeriesStylesY2.Add(New SeriesStyle With {
                             .Comment = $"Series {index + 1}",
@@ -349,7 +349,7 @@ Namespace GraphStylesv2.DefaultStyles
                             .MarkerSize = 7,
                             .MarkerBorderColor = markerBorderColor,
                             .MarkerStyle = jwGraph.Series.enumMarkerStyle.CircleOpen,
-                            .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                            .SeriesType = jwGraph.Series.enumSeriesType.Point
                         })
                 index += 1
             Next
@@ -367,7 +367,7 @@ Namespace GraphStylesv2.DefaultStyles
             plotStyle.SeriesStylesY1.Add(
                 New SeriesStyle() With {
               .Comment = "Residuals",
-              .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point,
+              .SeriesType = jwGraph.Series.enumSeriesType.Point,
               .MarkerBorderColor = RxColor.FromGDI(Drawing.Color.Black),
               .MarkerBorderWidth = 2,
               .MarkerFillColor = RxColor.Transparent,
@@ -377,7 +377,7 @@ Namespace GraphStylesv2.DefaultStyles
             plotStyle.SeriesStylesY2.Add(
                 New SeriesStyle() With {
               .Comment = "Residuals",
-              .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point,
+              .SeriesType = jwGraph.Series.enumSeriesType.Point,
               .MarkerBorderColor = RxColor.FromGDI(Drawing.Color.Orange),
               .MarkerBorderWidth = 2,
               .MarkerFillColor = RxColor.Transparent,
@@ -395,7 +395,7 @@ Namespace GraphStylesv2.DefaultStyles
             'Add CDF data series
             plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                 .Comment = "CDF Data",
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point,
+                .SeriesType = jwGraph.Series.enumSeriesType.Point,
                 .MarkerBorderColor = RxColor.FromGDI(Drawing.Color.Black),
                 .MarkerBorderWidth = 1,
                 .MarkerFillColor = RxColor.Transparent,
@@ -406,9 +406,9 @@ Namespace GraphStylesv2.DefaultStyles
             'Add normal distribution series
             plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                 .Comment = "CDF Normal Distribution",
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line,
+                .SeriesType = jwGraph.Series.enumSeriesType.Line,
                 .LineColor = RxColor.FromGDI(Drawing.Color.Red),
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2
              })
 
@@ -425,7 +425,7 @@ Namespace GraphStylesv2.DefaultStyles
             'Add histogram data series as bar series
             plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                 .Comment = "Histogram Data",
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Bars,
+                .SeriesType = jwGraph.Series.enumSeriesType.Histogram,
                 .MarkerBorderColor = RxColor.FromGDI(Drawing.Color.Black),
                 .MarkerBorderWidth = 1,
                 .MarkerFillColor = RxColor.FromGDI(Drawing.Color.MediumSlateBlue),
@@ -435,9 +435,9 @@ Namespace GraphStylesv2.DefaultStyles
             'Add normal distribution series
             plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                 .Comment = "CDF Normal Distribution",
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line,
+                .SeriesType = jwGraph.Series.enumSeriesType.Line,
                 .LineColor = RxColor.FromGDI(Drawing.Color.Red),
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2
              })
 
@@ -460,22 +460,22 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Drawing.Color.MediumSlateBlue),
                 .MarkerSize = 9,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                .SeriesType = jwGraph.Series.enumSeriesType.Point
             })
             plotStyle.SeriesStylesY1.Add(GetInactiveStyle())
             plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                 .Comment = "Used Data",
                 .LineColor = RxColor.FromGDI(Color.Magenta),
-                .LineStyle = jwGraph.LineDashStyle.Dash,
+                .LineStyle = LineDashStyle.Dash,
                 .LineWidth = 2,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                .SeriesType = jwGraph.Series.enumSeriesType.Line
             })
             plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                 .Comment = "Reproduction",
                 .LineColor = RxColor.FromGDI(Drawing.Color.Red),
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                .SeriesType = jwGraph.Series.enumSeriesType.Line
             })
 
             'Add reconstruction data series styles
@@ -486,22 +486,22 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Drawing.Color.Orange),
                 .MarkerSize = 9,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                .SeriesType = jwGraph.Series.enumSeriesType.Point
             })
             plotStyle.SeriesStylesY2.Add(GetInactiveStyle())
             plotStyle.SeriesStylesY2.Add(New SeriesStyle With {
                 .Comment = "Used Data",
                 .LineColor = RxColor.FromGDI(Color.ForestGreen),
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                .SeriesType = jwGraph.Series.enumSeriesType.Line
             })
             plotStyle.SeriesStylesY2.Add(New SeriesStyle With {
                 .Comment = "Reproduction",
                 .LineColor = RxColor.FromGDI(Drawing.Color.Red),
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line
+                .SeriesType = jwGraph.Series.enumSeriesType.Line
             })
 
             Return plotStyle
@@ -523,15 +523,15 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Drawing.Color.MediumSlateBlue),
                 .MarkerSize = 9,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                .SeriesType = jwGraph.Series.enumSeriesType.Point
             })
 
             'Add simulated magnitude series style
             plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                 .Comment = "Simulated |Z|",
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line,
+                .SeriesType = jwGraph.Series.enumSeriesType.Line,
                 .LineColor = RxColor.FromGDI(Drawing.Color.Blue),
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2
             })
 
@@ -543,7 +543,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Drawing.Color.Orange),
                 .MarkerSize = 5,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                .SeriesType = jwGraph.Series.enumSeriesType.Point
             })
 
             'Add smoothed phase data series style
@@ -554,13 +554,13 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.Transparent,
                 .MarkerSize = 9,
                 .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                .SeriesType = jwGraph.Series.enumSeriesType.Point
             })
             plotStyle.SeriesStylesY2.Add(New SeriesStyle With {
                 .Comment = "Interpolated PA",
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line,
+                .SeriesType = jwGraph.Series.enumSeriesType.Line,
                 .LineColor = RxColor.FromGDI(Drawing.Color.Orange),
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2
             })
 
@@ -577,9 +577,9 @@ Namespace GraphStylesv2.DefaultStyles
             'Add voltage data series style
             plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                 .Comment = "AC Voltage",
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line,
+                .SeriesType = jwGraph.Series.enumSeriesType.Line,
                 .LineColor = RxColor.FromGDI(Drawing.Color.Black),
-                .LineStyle = jwGraph.LineDashStyle.Dot,
+                .LineStyle = LineDashStyle.Dot,
                 .LineWidth = 2
             })
 
@@ -591,9 +591,9 @@ Namespace GraphStylesv2.DefaultStyles
             For Each col As RxColor In colorList
                 plotStyle.SeriesStylesY1.Add(New SeriesStyle With {
                     .Comment = $"AC Current {index}",
-                    .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line,
+                    .SeriesType = jwGraph.Series.enumSeriesType.Line,
                     .LineColor = col,
-                    .LineStyle = jwGraph.LineDashStyle.Solid,
+                    .LineStyle = LineDashStyle.Solid,
                     .LineWidth = 2
                 })
                 index += 1
@@ -646,7 +646,7 @@ Namespace GraphStylesv2.DefaultStyles
                             .MarkerFillColor = RxColor.FromGDI(Drawing.Color.LightGray),
                             .MarkerSize = 9,
                             .MarkerStyle = jwGraph.Series.enumMarkerStyle.Circle,
-                            .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Point
+                            .SeriesType = jwGraph.Series.enumSeriesType.Point
                 }
         End Function
         ''' <summary>
@@ -656,9 +656,9 @@ Namespace GraphStylesv2.DefaultStyles
         Private Shared Function GetTestStyle() As SeriesStyle
             Return New SeriesStyle With {
                 .Comment = "Test Fit",
-                .SeriesType = jwGraph.Series.enumSeriesType.jwStyle_Line,
+                .SeriesType = jwGraph.Series.enumSeriesType.Line,
                 .LineColor = RxColor.FromGDI(Drawing.Color.Lime),
-                .LineStyle = jwGraph.LineDashStyle.Solid,
+                .LineStyle = LineDashStyle.Solid,
                 .LineWidth = 2,
                 .MarkerBorderColor = RxColor.Transparent,
                 .MarkerBorderWidth = 0,
@@ -716,7 +716,7 @@ Namespace GraphStylesv2.DefaultStyles
                     .LineColor = usedColorList(iterator).SetAlpha(128),
                     .LineWidth = 3,
                     .LineStyle = LineDashStyle.Dash,
-                    .SeriesType = Series.enumSeriesType.jwStyle_Line
+                    .SeriesType = Series.enumSeriesType.Line
                 }
             )
 
@@ -731,7 +731,7 @@ Namespace GraphStylesv2.DefaultStyles
                     .LineColor = usedColorList(i),
                     .LineWidth = 1,
                     .LineStyle = LineDashStyle.Dash,
-                    .SeriesType = Series.enumSeriesType.jwStyle_Line
+                    .SeriesType = Series.enumSeriesType.Line
                     }
                 )
                 iterator += 1
@@ -756,7 +756,7 @@ Namespace GraphStylesv2.DefaultStyles
                     .LineColor = col.SetAlpha(128),
                     .LineWidth = 3,
                     .LineStyle = LineDashStyle.Dash,
-                    .SeriesType = Series.enumSeriesType.jwStyle_Line
+                    .SeriesType = Series.enumSeriesType.Line
                 }
                     )
                 iterator += 1

@@ -39,7 +39,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Color.DarkGray),
                 .MarkerSize = 9,
                 .MarkerStyle = Series.enumMarkerStyle.Circle,
-                .SeriesType = Series.enumSeriesType.Markers
+                .SeriesType = Series.enumSeriesType.Point
             })
             ' A new inactive style is built for each axis, so Y1 and Y2 never share one
             ' SeriesStyle object.
@@ -54,7 +54,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Color.Black),
                 .MarkerSize = 4,
                 .MarkerStyle = Series.enumMarkerStyle.Circle,
-                .SeriesType = Series.enumSeriesType.Points
+                .SeriesType = Series.enumSeriesType.Point
             })
 
             PlotStyle.SeriesStylesY1.Add(GetTestStyle)
@@ -68,7 +68,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Color.Silver),
                 .MarkerSize = 9,
                 .MarkerStyle = Series.enumMarkerStyle.Circle,
-                .SeriesType = Series.enumSeriesType.Markers
+                .SeriesType = Series.enumSeriesType.Point
             })
             PlotStyle.SeriesStylesY2.Add(GetInactiveStyle)
             PlotStyle.SeriesStylesY2.Add(New SeriesStyle() With {
@@ -81,7 +81,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Color.DarkGray),
                 .MarkerSize = 4,
                 .MarkerStyle = Series.enumMarkerStyle.Diamond,
-                .SeriesType = Series.enumSeriesType.Points
+                .SeriesType = Series.enumSeriesType.Point
             })
             PlotStyle.SeriesStylesY2.Add(GetTestStyle)
             Return PlotStyle
@@ -96,7 +96,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .LineWidth = 2,
                 .MarkerSize = 9,
                 .MarkerStyle = Series.enumMarkerStyle.Circle,
-                .SeriesType = Series.enumSeriesType.Markers
+                .SeriesType = Series.enumSeriesType.Point
             }
             Dim dii As SeriesStyle = GetInactiveStyle()
 
@@ -116,7 +116,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .LineWidth = 2,
                 .MarkerSize = 9,
                 .MarkerStyle = Series.enumMarkerStyle.Diamond,
-                .SeriesType = Series.enumSeriesType.Markers
+                .SeriesType = Series.enumSeriesType.Point
             }
 
             Dim dri = GetInactiveStyle()
@@ -229,11 +229,11 @@ Namespace GraphStylesv2.DefaultStyles
             ' Palette or marker changes made there carry over here.
             Dim pl As PlotStyle = GetMultiLineScatterPlot()
             For Each itm In pl.SeriesStylesY1
-                itm.SeriesType = Series.enumSeriesType.Markers
+                itm.SeriesType = Series.enumSeriesType.Point
             Next
 
             For Each itm In pl.SeriesStylesY2
-                itm.SeriesType = Series.enumSeriesType.Markers
+                itm.SeriesType = Series.enumSeriesType.Point
             Next
             ' The identifier is reset after the copy. Otherwise it would keep the
             ' "Multi-Line-Scatter Plot" name set by GetMultiLineScatterPlot.
@@ -255,14 +255,14 @@ Namespace GraphStylesv2.DefaultStyles
                 plotStyle.SeriesStylesY1.Add(New SeriesStyle With {.Comment = $"Series {i + 1}",
                     .LineColor = color,
                     .LineWidth = 2,
-                    .SeriesType = Series.enumSeriesType.Points,
+                    .SeriesType = Series.enumSeriesType.Point,
                     .LineStyle = lineStyles(i Mod lineStyles.Count),
                     .MarkerBorderColor = borderColor, .MarkerBorderWidth = 1, .MarkerFillColor = color, .MarkerSize = 9, .MarkerStyle = markerStyles(i Mod markerStyles.Count)})
 
                 plotStyle.SeriesStylesY2.Add(New SeriesStyle With {.Comment = $"Series {i + 1}",
                     .LineColor = color,
                     .LineWidth = 2,
-                    .SeriesType = Series.enumSeriesType.Points,
+                    .SeriesType = Series.enumSeriesType.Point,
                     .LineStyle = lineStyles((i + 1) Mod lineStyles.Count),
                     .MarkerBorderColor = borderColor, .MarkerBorderWidth = 1, .MarkerFillColor = color, .MarkerSize = 9, .MarkerStyle = markerStyles((i + 1) Mod markerStyles.Count)})
 
@@ -292,7 +292,7 @@ Namespace GraphStylesv2.DefaultStyles
 
                 plotStyle.SeriesStylesY1.Add(New SeriesStyle With {.Comment = $"Series {i + 1}",
                     .MarkerFillColor = color, .MarkerBorderWidth = 1, .MarkerSize = 7, .MarkerBorderColor = borderColor, .MarkerStyle = markerStyles(i Mod markerStyles.Count),
-                        .SeriesType = Series.enumSeriesType.Markers})
+                        .SeriesType = Series.enumSeriesType.Point})
 
                 plotStyle.SeriesStylesY2.Add(New SeriesStyle With {.Comment = $"Series {i + 1}",
                     .LineColor = color,
@@ -302,7 +302,7 @@ Namespace GraphStylesv2.DefaultStyles
 
                 plotStyle.SeriesStylesY2.Add(New SeriesStyle With {.Comment = $"Series {i + 1}",
                     .MarkerFillColor = color, .MarkerBorderWidth = 1, .MarkerSize = 7, .MarkerBorderColor = borderColor, .MarkerStyle = markerStyles((i + 1) Mod markerStyles.Count),
-                        .SeriesType = Series.enumSeriesType.Markers})
+                        .SeriesType = Series.enumSeriesType.Point})
 
                 i += 1
             Next
@@ -314,7 +314,7 @@ Namespace GraphStylesv2.DefaultStyles
         Protected Overrides Function GetResidualPlot() As PlotStyle
             Dim pl = GetPlotStyle("Residual Plot")
             pl.SeriesStylesY1.Add(New SeriesStyle With {.Comment = "Residuals",
-                .SeriesType = Series.enumSeriesType.Markers,
+                .SeriesType = Series.enumSeriesType.Point,
                 .MarkerBorderColor = RxColor.FromGDI(Color.Black),
                 .MarkerBorderWidth = 2,
                 .MarkerFillColor = RxColor.Transparent,
@@ -323,7 +323,7 @@ Namespace GraphStylesv2.DefaultStyles
             ' Hollow circles with a black border on Y1 and a silver border on Y2. The border shade
             ' is what separates the two residual sets.
             pl.SeriesStylesY2.Add(New SeriesStyle With {.Comment = "Residuals",
-                .SeriesType = Series.enumSeriesType.Markers,
+                .SeriesType = Series.enumSeriesType.Point,
                 .MarkerBorderColor = RxColor.FromGDI(Color.Silver),
                 .MarkerBorderWidth = 2,
                 .MarkerFillColor = RxColor.Transparent,
@@ -335,7 +335,7 @@ Namespace GraphStylesv2.DefaultStyles
         Protected Overrides Function GetCDFPlot() As PlotStyle
             Dim pl = GetPlotStyle("CDF Plot")
             pl.SeriesStylesY1.Add(New SeriesStyle With {.Comment = "CDF Data",
-                .SeriesType = Series.enumSeriesType.Markers,
+                .SeriesType = Series.enumSeriesType.Point,
               .MarkerBorderColor = RxColor.FromGDI(Color.Black),
                 .MarkerBorderWidth = 1,
                 .MarkerFillColor = RxColor.Transparent,
@@ -375,7 +375,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Color.DarkGray),
                 .MarkerSize = 9,
                 .MarkerStyle = Series.enumMarkerStyle.Circle,
-                .SeriesType = Series.enumSeriesType.Markers
+                .SeriesType = Series.enumSeriesType.Point
             })
             pl.SeriesStylesY1.Add(GetInactiveStyle)
             pl.SeriesStylesY1.Add(New SeriesStyle With {.Comment = "Used Data",
@@ -392,7 +392,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Color.Silver),
                 .MarkerSize = 9,
                 .MarkerStyle = Series.enumMarkerStyle.Diamond,
-                .SeriesType = Series.enumSeriesType.Markers
+                .SeriesType = Series.enumSeriesType.Point
             })
             pl.SeriesStylesY2.Add(GetInactiveStyle)
             pl.SeriesStylesY2.Add(New SeriesStyle With {.Comment = "Used Data",
@@ -414,7 +414,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Color.MediumSlateBlue),
                 .MarkerSize = 9,
                 .MarkerStyle = Series.enumMarkerStyle.Circle,
-                .SeriesType = Series.enumSeriesType.Markers})
+                .SeriesType = Series.enumSeriesType.Point})
 
             pl.SeriesStylesY1.Add(New SeriesStyle() With {.Comment = "Simulated |Z|",
                 .SeriesType = Series.enumSeriesType.Line,
@@ -427,7 +427,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.FromGDI(Color.Silver),
                 .MarkerSize = 5,
                 .MarkerStyle = Series.enumMarkerStyle.Circle,
-                .SeriesType = Series.enumSeriesType.Markers})
+                .SeriesType = Series.enumSeriesType.Point})
 
             pl.SeriesStylesY2.Add(New SeriesStyle() With {.Comment = "Smoothed Phase Angle",
                 .MarkerBorderColor = RxColor.FromGDI(Color.Black),
@@ -435,7 +435,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .MarkerFillColor = RxColor.Transparent,
                 .MarkerSize = 9,
                 .MarkerStyle = Series.enumMarkerStyle.Circle,
-                .SeriesType = Series.enumSeriesType.Markers})
+                .SeriesType = Series.enumSeriesType.Point})
 
             pl.SeriesStylesY2.Add(New SeriesStyle() With {.Comment = "Interpolated PA",
                 .SeriesType = Series.enumSeriesType.Line,
@@ -511,7 +511,7 @@ Namespace GraphStylesv2.DefaultStyles
                 .LineColor = RxColor.FromGDI(Color.Gray),
                .MarkerSize = 9,
                 .MarkerStyle = Series.enumMarkerStyle.Circle,
-                .SeriesType = Series.enumSeriesType.Markers}
+                .SeriesType = Series.enumSeriesType.Point}
         End Function
 
         ''' <summary>

@@ -39,8 +39,8 @@ Namespace GraphStylesv2.DefaultStyles
                                                                .MarkerBorderWidth = 1,
                                                                .MarkerFillColor = RxColor.Transparent,
                                                                .MarkerSize = 12,
-                                                               .MarkerStyle = Series.enumMarkerStyle.Diamond_Filled,
-                                                               .SeriesType = Series.enumSeriesType.Scatter})
+                                                               .MarkerStyle = Series.enumMarkerStyle.Diamond,
+                                                               .SeriesType = Series.enumSeriesType.Point})
             ' GetInactiveStyle and GetTestStyle build a new instance on each call, so the Y1 and
             ' Y2 entries are separate objects.
             plotstyle.SeriesStylesY1.Add(GetInactiveStyle)
@@ -51,7 +51,7 @@ Namespace GraphStylesv2.DefaultStyles
                                                                .MarkerBorderWidth = 0,
                                                                .MarkerFillColor = RxColor.Transparent,
                                                                .MarkerSize = 0,
-                                                               .MarkerStyle = Series.enumMarkerStyle.Circle_Filled,
+                                                               .MarkerStyle = Series.enumMarkerStyle.Circle,
                                                                .SeriesType = Series.enumSeriesType.Line})
             plotstyle.SeriesStylesY1.Add(GetTestStyle)
 
@@ -61,7 +61,7 @@ Namespace GraphStylesv2.DefaultStyles
                                                                .MarkerFillColor = RxColor.Transparent,
                                                                .MarkerSize = 12,
                                                                .MarkerStyle = Series.enumMarkerStyle.TriangleUp_Filled,
-                                                               .SeriesType = Series.enumSeriesType.Scatter})
+                                                               .SeriesType = Series.enumSeriesType.Point})
             plotstyle.SeriesStylesY2.Add(GetInactiveStyle)
             plotstyle.SeriesStylesY2.Add(New SeriesStyle With {.Comment = "Fit",
                                                                .LineColor = RxColor.FromGDI(Color.FromArgb(-1358954241)),
@@ -70,7 +70,7 @@ Namespace GraphStylesv2.DefaultStyles
                                                                .MarkerBorderWidth = 0,
                                                                .MarkerFillColor = RxColor.Transparent,
                                                                .MarkerSize = 0,
-                                                               .MarkerStyle = Series.enumMarkerStyle.Circle_Filled,
+                                                               .MarkerStyle = Series.enumMarkerStyle.Circle,
                                                                .SeriesType = Series.enumSeriesType.Line})
             plotstyle.SeriesStylesY2.Add(GetTestStyle)
 
@@ -91,8 +91,8 @@ Namespace GraphStylesv2.DefaultStyles
                                                      .MarkerBorderWidth = 1,
                                                      .LineWidth = 2,
                                                      .MarkerSize = 9,
-                                                     .MarkerStyle = Series.enumMarkerStyle.Circle_Filled,
-                                                     .SeriesType = Series.enumSeriesType.Scatter}
+                                                     .MarkerStyle = Series.enumMarkerStyle.Circle,
+                                                     .SeriesType = Series.enumSeriesType.Point}
             ' Y1 and Y2 each get their own inactive template because GetInactiveStyle returns a
             ' new instance. The Y2 changes below therefore leave Y1 as it is.
             Dim y1InactiveStyle As SeriesStyle = GetInactiveStyle()
@@ -101,24 +101,24 @@ Namespace GraphStylesv2.DefaultStyles
                                                     .LineWidth = 2,
                                                     .MarkerBorderWidth = 0,
                                                     .MarkerSize = 4,
-                                                    .MarkerStyle = Series.enumMarkerStyle.Circle_Filled,
+                                                    .MarkerStyle = Series.enumMarkerStyle.Circle,
                                                     .SeriesType = Series.enumSeriesType.Line}
 
             Dim y2DataStyle As New SeriesStyle With {.Comment = "Data",
                                                      .MarkerBorderWidth = 1,
                                                      .LineWidth = 2,
                                                      .MarkerSize = 9,
-                                                     .MarkerStyle = Series.enumMarkerStyle.Square_Filled,
-                                                     .SeriesType = Series.enumSeriesType.Scatter}
+                                                     .MarkerStyle = Series.enumMarkerStyle.Rectangle,
+                                                     .SeriesType = Series.enumSeriesType.Point}
             Dim y2InactiveStyle As SeriesStyle = GetInactiveStyle()
-            y2InactiveStyle.MarkerStyle = Series.enumMarkerStyle.Square_Filled
+            y2InactiveStyle.MarkerStyle = Series.enumMarkerStyle.Rectangle
             y2InactiveStyle.LineStyle = LineDashStyle.Dash
             Dim y2FitStyle As New SeriesStyle With {.Comment = "Fit",
                                                     .LineStyle = LineDashStyle.Dash,
                                                     .LineWidth = 2,
                                                     .MarkerBorderWidth = 0,
                                                     .MarkerSize = 4,
-                                                    .MarkerStyle = Series.enumMarkerStyle.Square_Filled,
+                                                    .MarkerStyle = Series.enumMarkerStyle.Rectangle,
                                                     .SeriesType = Series.enumSeriesType.Line}
 
             Dim stackCols As List(Of RxColor) = GetStackColorList()
@@ -219,10 +219,10 @@ Namespace GraphStylesv2.DefaultStyles
         Protected Overrides Function GetMultiScatterPlot() As PlotStyle
             Dim msp As PlotStyle = GetMultiLineScatterPlot()
             For Each s As SeriesStyle In msp.SeriesStylesY1
-                s.SeriesType = Series.enumSeriesType.Scatter
+                s.SeriesType = Series.enumSeriesType.Point
             Next
             For Each s As SeriesStyle In msp.SeriesStylesY2
-                s.SeriesType = Series.enumSeriesType.Scatter
+                s.SeriesType = Series.enumSeriesType.Point
             Next
             msp.Identifier = "Multi-Scatter Plot"
             Return msp
@@ -248,23 +248,23 @@ Namespace GraphStylesv2.DefaultStyles
                 plot.SeriesStylesY1.Add(New SeriesStyle With {.Comment = String.Format("Series {0}", i + 1),
                                                               .LineColor = col,
                                                               .LineWidth = 2,
-                                                              .SeriesType = Series.enumSeriesType.LineScatter,
+                                                              .SeriesType = Series.enumSeriesType.PointLine,
                                                               .LineStyle = LineDashStyle.Solid,
                                                               .MarkerBorderColor = bcol,
                                                               .MarkerBorderWidth = 1,
                                                               .MarkerFillColor = col,
                                                               .MarkerSize = 9,
-                                                              .MarkerStyle = Series.enumMarkerStyle.Circle_Filled})
+                                                              .MarkerStyle = Series.enumMarkerStyle.Circle})
                 plot.SeriesStylesY2.Add(New SeriesStyle With {.Comment = String.Format("Series {0}", i + 1),
                                                               .LineColor = col,
                                                               .LineWidth = 2,
-                                                              .SeriesType = Series.enumSeriesType.LineScatter,
+                                                              .SeriesType = Series.enumSeriesType.PointLine,
                                                               .LineStyle = LineDashStyle.Solid,
                                                               .MarkerBorderColor = bcol,
                                                               .MarkerBorderWidth = 1,
                                                               .MarkerFillColor = col,
                                                               .MarkerSize = 9,
-                                                              .MarkerStyle = Series.enumMarkerStyle.Square_Filled})
+                                                              .MarkerStyle = Series.enumMarkerStyle.Rectangle})
 
                 i += 1
             Next
@@ -298,8 +298,8 @@ Namespace GraphStylesv2.DefaultStyles
                                                               .MarkerBorderWidth = 1,
                                                               .MarkerSize = 7,
                                                               .MarkerBorderColor = bcol,
-                                                              .MarkerStyle = Series.enumMarkerStyle.Circle_Filled,
-                                                              .SeriesType = Series.enumSeriesType.Scatter})
+                                                              .MarkerStyle = Series.enumMarkerStyle.Circle,
+                                                              .SeriesType = Series.enumSeriesType.Point})
 
 
                 plot.SeriesStylesY2.Add(New SeriesStyle With {.Comment = String.Format("Series {0}, Line", i + 1),
@@ -312,8 +312,8 @@ Namespace GraphStylesv2.DefaultStyles
                                                               .MarkerBorderWidth = 1,
                                                               .MarkerSize = 7,
                                                               .MarkerBorderColor = bcol,
-                                                              .MarkerStyle = Series.enumMarkerStyle.Square_Filled,
-                                                              .SeriesType = Series.enumSeriesType.Scatter})
+                                                              .MarkerStyle = Series.enumMarkerStyle.Rectangle,
+                                                              .SeriesType = Series.enumSeriesType.Point})
 
                 i += 1
             Next
@@ -333,20 +333,20 @@ Namespace GraphStylesv2.DefaultStyles
 
             'Residual y1
             plotstyle.SeriesStylesY1.Add(New SeriesStyle With {.Comment = "Residuals",
-                                                               .SeriesType = Series.enumSeriesType.Scatter,
+                                                               .SeriesType = Series.enumSeriesType.Point,
                                                                .MarkerBorderColor = RxColor.FromGDI(Color.Black),
                                                                .MarkerBorderWidth = 2,
                                                                .MarkerFillColor = RxColor.Transparent,
                                                                .MarkerSize = 9,
-                                                               .MarkerStyle = Series.enumMarkerStyle.Circle_Filled})
+                                                               .MarkerStyle = Series.enumMarkerStyle.Circle})
             'y2
             plotstyle.SeriesStylesY2.Add(New SeriesStyle With {.Comment = "Residuals",
-                                                               .SeriesType = Series.enumSeriesType.Scatter,
+                                                               .SeriesType = Series.enumSeriesType.Point,
                                                                .MarkerBorderColor = RxColor.FromGDI(Color.Blue),
                                                                .MarkerBorderWidth = 2,
                                                                .MarkerFillColor = RxColor.Transparent,
                                                                .MarkerSize = 9,
-                                                               .MarkerStyle = Series.enumMarkerStyle.Circle_Filled})
+                                                               .MarkerStyle = Series.enumMarkerStyle.Circle})
 
             Return plotstyle
 
@@ -361,12 +361,12 @@ Namespace GraphStylesv2.DefaultStyles
             Dim plotstyle As PlotStyle = GetPlotStyle("CDF Plot")
 
             plotstyle.SeriesStylesY1.Add(New SeriesStyle With {.Comment = "CDF Data",
-                                                               .SeriesType = Series.enumSeriesType.Scatter,
+                                                               .SeriesType = Series.enumSeriesType.Point,
                                                                .MarkerBorderColor = RxColor.FromGDI(Color.Black),
                                                                .MarkerBorderWidth = 1,
                                                                .MarkerFillColor = RxColor.Transparent,
                                                                .MarkerSize = 9,
-                                                               .MarkerStyle = Series.enumMarkerStyle.Circle_Filled})
+                                                               .MarkerStyle = Series.enumMarkerStyle.Circle})
             plotstyle.SeriesStylesY1.Add(New SeriesStyle With {.Comment = "CDF Normal Distribution",
                                                                .SeriesType = Series.enumSeriesType.Line,
                                                                .LineColor = RxColor.FromGDI(Color.Red),
@@ -416,8 +416,8 @@ Namespace GraphStylesv2.DefaultStyles
                                                               .MarkerBorderWidth = 1,
                                                               .MarkerFillColor = RxColor.Transparent,
                                                               .MarkerSize = 12,
-                                                              .MarkerStyle = Series.enumMarkerStyle.Diamond_Filled,
-                                                              .SeriesType = Series.enumSeriesType.Scatter})
+                                                              .MarkerStyle = Series.enumMarkerStyle.Diamond,
+                                                              .SeriesType = Series.enumSeriesType.Point})
             plotstyle.SeriesStylesY1.Add(GetInactiveStyle)
             plotstyle.SeriesStylesY1.Add(New SeriesStyle With {.Comment = "Used Data",
                                                               .LineColor = RxColor.FromGDI(Color.ForestGreen),
@@ -435,7 +435,7 @@ Namespace GraphStylesv2.DefaultStyles
                                                               .MarkerFillColor = RxColor.Transparent,
                                                               .MarkerSize = 12,
                                                               .MarkerStyle = Series.enumMarkerStyle.TriangleUp_Filled,
-                                                              .SeriesType = Series.enumSeriesType.Scatter})
+                                                              .SeriesType = Series.enumSeriesType.Point})
             plotstyle.SeriesStylesY2.Add(GetInactiveStyle)
             plotstyle.SeriesStylesY2.Add(New SeriesStyle With {.Comment = "Used Data",
                                                               .LineColor = RxColor.FromGDI(Color.ForestGreen), .LineStyle = LineDashStyle.Dot, .LineWidth = 2,
@@ -459,8 +459,8 @@ Namespace GraphStylesv2.DefaultStyles
                                                               .MarkerBorderWidth = 1,
                                                               .MarkerFillColor = RxColor.Transparent,
                                                               .MarkerSize = 12,
-                                                              .MarkerStyle = Series.enumMarkerStyle.Diamond_Filled,
-                                                              .SeriesType = Series.enumSeriesType.Scatter})
+                                                              .MarkerStyle = Series.enumMarkerStyle.Diamond,
+                                                              .SeriesType = Series.enumSeriesType.Point})
             plotstyle.SeriesStylesY1.Add(New SeriesStyle With {.Comment = "Simulated |Z|",
                                                                .LineStyle = LineDashStyle.Solid,
                                                                .LineColor = RxColor.FromGDI(Color.FromArgb(-1342242816)),
@@ -473,8 +473,8 @@ Namespace GraphStylesv2.DefaultStyles
                                                               .MarkerBorderWidth = 1,
                                                               .MarkerFillColor = RxColor.Transparent,
                                                               .MarkerSize = 12,
-                                                              .MarkerStyle = Series.enumMarkerStyle.Square_Filled,
-                                                              .SeriesType = Series.enumSeriesType.Scatter})
+                                                              .MarkerStyle = Series.enumMarkerStyle.Rectangle,
+                                                              .SeriesType = Series.enumSeriesType.Point})
             ' Same square shape as the source phase angle, but smaller (7 against 12), so the
             ' smoothed points sit inside the source markers.
             plotstyle.SeriesStylesY2.Add(New SeriesStyle With {.Comment = "Smoothed Phase Angle",
@@ -482,8 +482,8 @@ Namespace GraphStylesv2.DefaultStyles
                                                               .MarkerBorderWidth = 1,
                                                               .MarkerFillColor = RxColor.Transparent,
                                                               .MarkerSize = 7,
-                                                              .MarkerStyle = Series.enumMarkerStyle.Square_Filled,
-                                                              .SeriesType = Series.enumSeriesType.Scatter})
+                                                              .MarkerStyle = Series.enumMarkerStyle.Rectangle,
+                                                              .SeriesType = Series.enumSeriesType.Point})
             plotstyle.SeriesStylesY2.Add(New SeriesStyle With {.Comment = "Interpolated PA",
                                                               .LineStyle = LineDashStyle.Dash,
                                                               .LineColor = RxColor.FromGDI(Color.Red),
@@ -582,8 +582,8 @@ Namespace GraphStylesv2.DefaultStyles
                                          .MarkerFillColor = RxColor.Transparent,
                                          .LineColor = RxColor.FromGDI(Color.Gray),
                                          .MarkerSize = 7,
-                                         .MarkerStyle = Series.enumMarkerStyle.Circle_Filled,
-                                         .SeriesType = Series.enumSeriesType.Scatter}
+                                         .MarkerStyle = Series.enumMarkerStyle.Circle,
+                                         .SeriesType = Series.enumSeriesType.Point}
         End Function
 
         ''' <summary>
@@ -600,7 +600,7 @@ Namespace GraphStylesv2.DefaultStyles
                                          .MarkerBorderWidth = 0,
                                          .MarkerFillColor = RxColor.Transparent,
                                          .MarkerSize = 4,
-                                         .MarkerStyle = Series.enumMarkerStyle.Circle_Filled}
+                                         .MarkerStyle = Series.enumMarkerStyle.Circle}
         End Function
 
 

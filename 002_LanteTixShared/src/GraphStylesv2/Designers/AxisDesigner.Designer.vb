@@ -44,7 +44,7 @@ Partial Class AxisDesigner
         Me.Label6 = New System.Windows.Forms.Label()
         Me.CeTitleColor = New prilarix.jwGraph.UserInterface.ColorEditor()
         Me.Label7 = New System.Windows.Forms.Label()
-        Me.CbTextRenderStyle = New LanteTix_Shared.GraphStylesv2.Designers.TextRenderStyleCombobox()
+        Me.CbTextRenderStyle = New LanteTix_Shared.GraphStylesv2.TextRenderStyleCombobox()
         Me.GroupBox1.SuspendLayout()
         Me.TableLayoutPanel1.SuspendLayout()
         Me.SuspendLayout()
@@ -62,7 +62,7 @@ Partial Class AxisDesigner
         Me.JwGraphControl1.Cursor = System.Windows.Forms.Cursors.Cross
         Me.JwGraphControl1.DisabledColor = System.Drawing.Color.FromArgb(CType(CType(75, Byte), Integer), CType(CType(200, Byte), Integer), CType(CType(200, Byte), Integer), CType(CType(200, Byte), Integer))
         Me.JwGraphControl1.DistanceLimit = 1.0R
-        Me.JwGraphControl1.DistanceLimitMode = prilarix.jwGraph.DistanceLimitMode.FixedPercentage
+        Me.JwGraphControl1.DistanceLimitMode = prilarix.jwGraph.DistanceLimitMode.Euclidian
         Me.JwGraphControl1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.JwGraphControl1.DrawInactiveAxisTitles = False
         Me.JwGraphControl1.EnableAutoscaling = True
@@ -77,7 +77,7 @@ Partial Class AxisDesigner
         Me.JwGraphControl1.HighQuality = True
         Me.JwGraphControl1.HorizontalMarkerCount = 0
         Me.JwGraphControl1.IncludeMarkersInScaling = True
-        Me.JwGraphControl1.LeftMouseAction = prilarix.jwGraph.jwGraphControl.enLeftMouseAction.SelectZoom
+        Me.JwGraphControl1.LeftMouseAction = prilarix.jwGraph.jwGraphControl.enLeftMouseAction.ZoomIn
         Me.JwGraphControl1.LeftMouseFunctionalityEnabled = True
         '
         '
@@ -132,7 +132,7 @@ Partial Class AxisDesigner
         Me.JwGraphControl1.XAxis.AutoPositionTitleDistance = 2
         Me.JwGraphControl1.XAxis.AxisColor = System.Drawing.Color.Black
         Me.JwGraphControl1.XAxis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Primary
-        Me.JwGraphControl1.XAxis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Normal
+        Me.JwGraphControl1.XAxis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.JwGraphControl1.XAxis.DivideByFactor = 1.0R
         Me.JwGraphControl1.XAxis.DoOverrideTitle = False
         Me.JwGraphControl1.XAxis.DrawAsArrow = False
@@ -157,8 +157,8 @@ Partial Class AxisDesigner
         Me.JwGraphControl1.XAxis.ShowLogarithmic = False
         Me.JwGraphControl1.XAxis.ShowOrigin = True
         Me.JwGraphControl1.XAxis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.JwGraphControl1.XAxis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.Automatic
-        Me.JwGraphControl1.XAxis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outside
+        Me.JwGraphControl1.XAxis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
+        Me.JwGraphControl1.XAxis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.JwGraphControl1.XAxis.TickDistance = 10.0R
         Me.JwGraphControl1.XAxis.TickDistanceStart = 0.0R
         Me.JwGraphControl1.XAxis.TickWidth = 5
@@ -174,7 +174,7 @@ Partial Class AxisDesigner
         Me.JwGraphControl1.Y1Axis.AutoPositionTitleDistance = 2
         Me.JwGraphControl1.Y1Axis.AxisColor = System.Drawing.Color.Black
         Me.JwGraphControl1.Y1Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Primary
-        Me.JwGraphControl1.Y1Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Normal
+        Me.JwGraphControl1.Y1Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.JwGraphControl1.Y1Axis.DivideByFactor = 1.0R
         Me.JwGraphControl1.Y1Axis.DoOverrideTitle = False
         Me.JwGraphControl1.Y1Axis.DrawAsArrow = False
@@ -199,8 +199,8 @@ Partial Class AxisDesigner
         Me.JwGraphControl1.Y1Axis.ShowLogarithmic = False
         Me.JwGraphControl1.Y1Axis.ShowOrigin = True
         Me.JwGraphControl1.Y1Axis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.JwGraphControl1.Y1Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.Automatic
-        Me.JwGraphControl1.Y1Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outside
+        Me.JwGraphControl1.Y1Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
+        Me.JwGraphControl1.Y1Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.JwGraphControl1.Y1Axis.TickDistance = 10.0R
         Me.JwGraphControl1.Y1Axis.TickDistanceStart = 0.0R
         Me.JwGraphControl1.Y1Axis.TickWidth = 5
@@ -216,7 +216,7 @@ Partial Class AxisDesigner
         Me.JwGraphControl1.Y2Axis.AutoPositionTitleDistance = 2
         Me.JwGraphControl1.Y2Axis.AxisColor = System.Drawing.Color.Black
         Me.JwGraphControl1.Y2Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Secondary
-        Me.JwGraphControl1.Y2Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Normal
+        Me.JwGraphControl1.Y2Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.JwGraphControl1.Y2Axis.DivideByFactor = 1.0R
         Me.JwGraphControl1.Y2Axis.DoOverrideTitle = False
         Me.JwGraphControl1.Y2Axis.DrawAsArrow = False
@@ -241,8 +241,8 @@ Partial Class AxisDesigner
         Me.JwGraphControl1.Y2Axis.ShowLogarithmic = False
         Me.JwGraphControl1.Y2Axis.ShowOrigin = True
         Me.JwGraphControl1.Y2Axis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.JwGraphControl1.Y2Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.Automatic
-        Me.JwGraphControl1.Y2Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outside
+        Me.JwGraphControl1.Y2Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
+        Me.JwGraphControl1.Y2Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.JwGraphControl1.Y2Axis.TickDistance = 10.0R
         Me.JwGraphControl1.Y2Axis.TickDistanceStart = 0.0R
         Me.JwGraphControl1.Y2Axis.TickWidth = 5

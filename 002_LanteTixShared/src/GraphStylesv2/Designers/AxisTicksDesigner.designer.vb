@@ -62,7 +62,7 @@ Partial Class AxisTicksDesigner
         Me.JwGraphControl1.DatapointShowDelay = 5000
         Me.JwGraphControl1.DisabledColor = System.Drawing.Color.FromArgb(CType(CType(75, Byte), Integer), CType(CType(200, Byte), Integer), CType(CType(200, Byte), Integer), CType(CType(200, Byte), Integer))
         Me.JwGraphControl1.DistanceLimit = 1.0R
-        Me.JwGraphControl1.DistanceLimitMode = prilarix.jwGraph.DistanceLimitMode.LinearEquationLines
+        Me.JwGraphControl1.DistanceLimitMode = prilarix.jwGraph.DistanceLimitMode.Euclidian
         Me.JwGraphControl1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.JwGraphControl1.DrawInactiveAxisTitles = False
         Me.JwGraphControl1.EnableAutoscaling = True
@@ -77,7 +77,7 @@ Partial Class AxisTicksDesigner
         Me.JwGraphControl1.HighQuality = True
         Me.JwGraphControl1.HorizontalMarkerCount = 0
         Me.JwGraphControl1.IncludeMarkersInScaling = True
-        Me.JwGraphControl1.LeftMouseAction = prilarix.jwGraph.jwGraphControl.enLeftMouseAction.MarkerDistance
+        Me.JwGraphControl1.LeftMouseAction = prilarix.jwGraph.jwGraphControl.enLeftMouseAction.ZoomIn
         Me.JwGraphControl1.LeftMouseFunctionalityEnabled = True
         Me.JwGraphControl1.Legend.BorderColor = System.Drawing.Color.Black
         Me.JwGraphControl1.Legend.EnableLegend = True
@@ -122,8 +122,8 @@ Partial Class AxisTicksDesigner
         Me.JwGraphControl1.XAxis.AutoPositionTitle = True
         Me.JwGraphControl1.XAxis.AutoPositionTitleDistance = 2.0!
         Me.JwGraphControl1.XAxis.AxisColor = System.Drawing.Color.Black
-        Me.JwGraphControl1.XAxis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.DefaultLocation
-        Me.JwGraphControl1.XAxis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Normal
+        Me.JwGraphControl1.XAxis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Primary
+        Me.JwGraphControl1.XAxis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.JwGraphControl1.XAxis.DivideByFactor = 1.0R
         Me.JwGraphControl1.XAxis.DoOverrideTitle = False
         Me.JwGraphControl1.XAxis.DrawAsArrow = False
@@ -148,7 +148,7 @@ Partial Class AxisTicksDesigner
         Me.JwGraphControl1.XAxis.ShowLogarithmic = False
         Me.JwGraphControl1.XAxis.ShowOrigin = True
         Me.JwGraphControl1.XAxis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.JwGraphControl1.XAxis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.Default
+        Me.JwGraphControl1.XAxis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
         Me.JwGraphControl1.XAxis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.JwGraphControl1.XAxis.TickDistance = 10.0R
         Me.JwGraphControl1.XAxis.TickDistanceStart = 0R
@@ -161,8 +161,8 @@ Partial Class AxisTicksDesigner
         Me.JwGraphControl1.Y1Axis.AutoPositionTitle = True
         Me.JwGraphControl1.Y1Axis.AutoPositionTitleDistance = 2.0!
         Me.JwGraphControl1.Y1Axis.AxisColor = System.Drawing.Color.Black
-        Me.JwGraphControl1.Y1Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.DefaultLocation
-        Me.JwGraphControl1.Y1Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Normal
+        Me.JwGraphControl1.Y1Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Primary
+        Me.JwGraphControl1.Y1Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.JwGraphControl1.Y1Axis.DivideByFactor = 1.0R
         Me.JwGraphControl1.Y1Axis.DoOverrideTitle = False
         Me.JwGraphControl1.Y1Axis.DrawAsArrow = False
@@ -187,7 +187,7 @@ Partial Class AxisTicksDesigner
         Me.JwGraphControl1.Y1Axis.ShowLogarithmic = False
         Me.JwGraphControl1.Y1Axis.ShowOrigin = True
         Me.JwGraphControl1.Y1Axis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.JwGraphControl1.Y1Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.Default
+        Me.JwGraphControl1.Y1Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
         Me.JwGraphControl1.Y1Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.JwGraphControl1.Y1Axis.TickDistance = 10.0R
         Me.JwGraphControl1.Y1Axis.TickDistanceStart = 0R
@@ -200,8 +200,8 @@ Partial Class AxisTicksDesigner
         Me.JwGraphControl1.Y2Axis.AutoPositionTitle = True
         Me.JwGraphControl1.Y2Axis.AutoPositionTitleDistance = 2.0!
         Me.JwGraphControl1.Y2Axis.AxisColor = System.Drawing.Color.Black
-        Me.JwGraphControl1.Y2Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Y2Axis
-        Me.JwGraphControl1.Y2Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Normal
+        Me.JwGraphControl1.Y2Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Secondary
+        Me.JwGraphControl1.Y2Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.JwGraphControl1.Y2Axis.DivideByFactor = 1.0R
         Me.JwGraphControl1.Y2Axis.DoOverrideTitle = False
         Me.JwGraphControl1.Y2Axis.DrawAsArrow = False
@@ -226,7 +226,7 @@ Partial Class AxisTicksDesigner
         Me.JwGraphControl1.Y2Axis.ShowLogarithmic = False
         Me.JwGraphControl1.Y2Axis.ShowOrigin = True
         Me.JwGraphControl1.Y2Axis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.JwGraphControl1.Y2Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.Default
+        Me.JwGraphControl1.Y2Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
         Me.JwGraphControl1.Y2Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.JwGraphControl1.Y2Axis.TickDistance = 10.0R
         Me.JwGraphControl1.Y2Axis.TickDistanceStart = 0R
@@ -292,7 +292,7 @@ Partial Class AxisTicksDesigner
         Me.CbNumberFormat.Name = "CbNumberFormat"
         Me.CbNumberFormat.Size = New System.Drawing.Size(143, 21)
         Me.CbNumberFormat.TabIndex = 2
-        Me.CbNumberFormat.Value = RxDrawing.OxyTools.OxyPlotExtensionMethods.NumberFormat.Exponential
+        Me.CbNumberFormat.Value = LanteTix_Shared.GraphStylesv2.NumberFormat.Exponential
         '
         'Label1
         '
@@ -391,7 +391,7 @@ Partial Class AxisTicksDesigner
         Me.CbDirection.Name = "CbDirection"
         Me.CbDirection.Size = New System.Drawing.Size(143, 21)
         Me.CbDirection.TabIndex = 3
-        Me.CbDirection.Value = RxDrawing.OxyTools.OxyPlotExtensionMethods.TickDirection.Outward
+        Me.CbDirection.Value = LanteTix_Shared.GraphStylesv2.TickDirection.Outward
         '
         'NumWidth
         '

@@ -48,8 +48,8 @@ Public Class AxisTicksDesigner : Implements IGraphStyleDesigner
             ' them.
             Me.JwGraphControl1.Series.Clear()
             JwGraphControl1.ScalingFactor = overallScalingFactor
-            Dim y1Series = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.LineSeries, Axis.enumAxisLocation.Y1Axis)
-            Dim y2Series = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.LineSeries, Axis.enumAxisLocation.Y2Axis)
+            Dim y1Series = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.Line, Axis.enumAxisLocation.Primary)
+            Dim y2Series = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.Line, Axis.enumAxisLocation.Secondary)
             Dim previewProvider As New GraphStylesv2.PreviewDataProvider
             Dim y1Data = previewProvider.GetDataY1(0)
             Dim y2Data = previewProvider.GetDataY2(0)

@@ -63,12 +63,12 @@ Public Class LegendDesigner
             overallStyle.Apply(JwGraphControl1)
             JwGraphControl1.ScalingFactor = overallScalingFactor
 
-            Dim s As prilarix.jwGraph.Series = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.Line, Axis.enumAxisLocation.BottomOrLeft)
+            Dim s As prilarix.jwGraph.Series = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.Line, Axis.enumAxisLocation.Primary)
             s.LegendText = "Y1: Data"
-            Dim s2 As prilarix.jwGraph.Series = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.Line, Axis.enumAxisLocation.TopOrRight)
+            Dim s2 As prilarix.jwGraph.Series = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.Line, Axis.enumAxisLocation.Secondary)
             s2.LegendText = "Y2: Data"
 
-            Dim prvDataProvider As New Designers.PreviewDataProvider
+            Dim prvDataProvider As New GraphStylesv2.PreviewDataProvider
             Dim dataY1 = prvDataProvider.GetDataY1(0)
             Dim dataY2 = prvDataProvider.GetDataY2(0)
 
@@ -135,24 +135,24 @@ Public Class LegendDesigner
         ' Mirrors ChartPosToSelector for the eight edge and corner positions. Any other value
         ' falls back to NorthWest.
         Select Case selPos
-            Case prilarix.Tools.Controls.PositionSelector.Position.Right
-                Return Legend.enumLegendPosition.EastMiddle
+            Case prilarix.Tools.Controls.PositionSelector.Position.CenterRight
+                Return Legend.enumLegendPosition.Right
             Case prilarix.Tools.Controls.PositionSelector.Position.BottomRight
-                Return Legend.enumLegendPosition.SouthEast
+                Return Legend.enumLegendPosition.BottomRight
             Case prilarix.Tools.Controls.PositionSelector.Position.TopRight
-                Return Legend.enumLegendPosition.NorthEast
-            Case prilarix.Tools.Controls.PositionSelector.Position.Bottom
-                Return Legend.enumLegendPosition.SouthMiddle
-            Case prilarix.Tools.Controls.PositionSelector.Position.Top
-                Return Legend.enumLegendPosition.NorthMiddle
-            Case prilarix.Tools.Controls.PositionSelector.Position.Left
-                Return Legend.enumLegendPosition.WestMiddle
+                Return Legend.enumLegendPosition.TopRight
+            Case prilarix.Tools.Controls.PositionSelector.Position.BottomCenter
+                Return Legend.enumLegendPosition.Bottom
+            Case prilarix.Tools.Controls.PositionSelector.Position.TopCenter
+                Return Legend.enumLegendPosition.Top
+            Case prilarix.Tools.Controls.PositionSelector.Position.CenterLeft
+                Return Legend.enumLegendPosition.Left
             Case prilarix.Tools.Controls.PositionSelector.Position.BottomLeft
-                Return Legend.enumLegendPosition.SouthWest
+                Return Legend.enumLegendPosition.BottomLeft
             Case prilarix.Tools.Controls.PositionSelector.Position.TopLeft
-                Return Legend.enumLegendPosition.NorthWest
+                Return Legend.enumLegendPosition.TopLeft
             Case Else
-                Return Legend.enumLegendPosition.NorthWest
+                Return Legend.enumLegendPosition.TopLeft
         End Select
     End Function
 
@@ -160,21 +160,21 @@ Public Class LegendDesigner
         ' Positions without a selector cell map to TopLeft, so they come back as NorthWest on the
         ' next read.
         Select Case pos
-            Case Legend.enumLegendPosition.EastMiddle
-                Return prilarix.Tools.Controls.PositionSelector.Position.Right
-            Case Legend.enumLegendPosition.SouthEast
+            Case Legend.enumLegendPosition.Right
+                Return prilarix.Tools.Controls.PositionSelector.Position.CenterRight
+            Case Legend.enumLegendPosition.BottomRight
                 Return prilarix.Tools.Controls.PositionSelector.Position.BottomRight
-            Case Legend.enumLegendPosition.NorthEast
+            Case Legend.enumLegendPosition.TopRight
                 Return prilarix.Tools.Controls.PositionSelector.Position.TopRight
-            Case Legend.enumLegendPosition.SouthMiddle
-                Return prilarix.Tools.Controls.PositionSelector.Position.Bottom
-            Case Legend.enumLegendPosition.NorthMiddle
-                Return prilarix.Tools.Controls.PositionSelector.Position.Top
-            Case Legend.enumLegendPosition.WestMiddle
-                Return prilarix.Tools.Controls.PositionSelector.Position.Left
-            Case Legend.enumLegendPosition.SouthWest
+            Case Legend.enumLegendPosition.Bottom
+                Return prilarix.Tools.Controls.PositionSelector.Position.BottomCenter
+            Case Legend.enumLegendPosition.Top
+                Return prilarix.Tools.Controls.PositionSelector.Position.TopCenter
+            Case Legend.enumLegendPosition.Left
+                Return prilarix.Tools.Controls.PositionSelector.Position.CenterLeft
+            Case Legend.enumLegendPosition.BottomLeft
                 Return prilarix.Tools.Controls.PositionSelector.Position.BottomLeft
-            Case Legend.enumLegendPosition.NorthWest
+            Case Legend.enumLegendPosition.TopLeft
                 Return prilarix.Tools.Controls.PositionSelector.Position.TopLeft
             Case Else
                 Return prilarix.Tools.Controls.PositionSelector.Position.TopLeft

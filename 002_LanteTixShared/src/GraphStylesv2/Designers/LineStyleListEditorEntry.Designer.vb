@@ -50,7 +50,7 @@ Partial Class LineStyleListEditorEntry
         Me.CbItems.Name = "CbItems"
         Me.CbItems.Size = New System.Drawing.Size(135, 21)
         Me.CbItems.TabIndex = 1
-        Me.CbItems.Value = LanteTix_Shared.GraphStylesv2.Designers.LineDashStyle.Solid
+        Me.CbItems.Value = LanteTix_Shared.GraphStylesv2.LineDashStyle.Solid
         '
         'PbPreview
         '

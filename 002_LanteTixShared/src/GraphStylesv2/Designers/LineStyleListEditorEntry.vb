@@ -50,8 +50,8 @@ Public Class LineStyleListEditorEntry
     Private Sub UpdatePreview()
         ' A throwaway line series is used only to paint its legend sample in the chosen dash
         ' style.
-        Dim s As New Series("Test", jwGraph.Axis.enumAxisLocation.Left, Series.enumSeriesType.Line)
-        s.LineStyle = GetGDIDashStyle(SelectedLineStyle)
+        Dim s As New Series("Test", jwGraph.Axis.enumAxisLocation.Primary, Series.enumSeriesType.Line)
+        s.LineStyle = DesignTools.GetGDIDashStyle(SelectedLineStyle)
         s.LineWidth = 2.0
         ' The bitmap takes the box size at the time of drawing; it is redrawn only on selection
         ' change, not on resize.

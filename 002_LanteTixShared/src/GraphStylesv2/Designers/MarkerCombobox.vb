@@ -8,7 +8,7 @@ Public Class MarkerCombobox
     ''' <summary>
     ''' Enum values compare by their underlying number.
     ''' </summary>
-    Public Overrides Function AreEqual(v1 As enumMarkerStyle, v2 As enumMarkerStyle) As Boolean
+    Public Overrides Function AreEqual(v1 As prilarix.jwGraph.Series.enumMarkerStyle, v2 As prilarix.jwGraph.Series.enumMarkerStyle) As Boolean
         Return v1 = v2
     End Function
 End Class

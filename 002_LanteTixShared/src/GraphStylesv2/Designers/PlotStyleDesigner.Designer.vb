@@ -55,7 +55,7 @@ Partial Class PlotStyleDesigner
         Me.JwGraphControl1.Cursor = System.Windows.Forms.Cursors.Cross
         Me.JwGraphControl1.DisabledColor = System.Drawing.Color.FromArgb(CType(CType(75, Byte), Integer), CType(CType(200, Byte), Integer), CType(CType(200, Byte), Integer), CType(CType(200, Byte), Integer))
         Me.JwGraphControl1.DistanceLimit = 1.0R
-        Me.JwGraphControl1.DistanceLimitMode = prilarix.jwGraph.DistanceLimitMode.Pixels
+        Me.JwGraphControl1.DistanceLimitMode = prilarix.jwGraph.DistanceLimitMode.Euclidian
         Me.JwGraphControl1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.JwGraphControl1.DrawInactiveAxisTitles = False
         Me.JwGraphControl1.EnableAutoscaling = True
@@ -70,7 +70,7 @@ Partial Class PlotStyleDesigner
         Me.JwGraphControl1.HighQuality = True
         Me.JwGraphControl1.HorizontalMarkerCount = 0
         Me.JwGraphControl1.IncludeMarkersInScaling = True
-        Me.JwGraphControl1.LeftMouseAction = prilarix.jwGraph.jwGraphControl.enLeftMouseAction.RectangleZoom
+        Me.JwGraphControl1.LeftMouseAction = prilarix.jwGraph.jwGraphControl.enLeftMouseAction.ZoomIn
         Me.JwGraphControl1.LeftMouseFunctionalityEnabled = True
         Me.JwGraphControl1.Legend.BorderColor = System.Drawing.Color.Black
         Me.JwGraphControl1.Legend.EnableLegend = True
@@ -118,8 +118,8 @@ Partial Class PlotStyleDesigner
         Me.JwGraphControl1.XAxis.AutoPositionTitle = True
         Me.JwGraphControl1.XAxis.AutoPositionTitleDistance = 2
         Me.JwGraphControl1.XAxis.AxisColor = System.Drawing.Color.Black
-        Me.JwGraphControl1.XAxis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.AxisLeft
-        Me.JwGraphControl1.XAxis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.ctrlDefault
+        Me.JwGraphControl1.XAxis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Primary
+        Me.JwGraphControl1.XAxis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.JwGraphControl1.XAxis.DivideByFactor = 1.0R
         Me.JwGraphControl1.XAxis.DoOverrideTitle = False
         Me.JwGraphControl1.XAxis.DrawAsArrow = False
@@ -144,8 +144,8 @@ Partial Class PlotStyleDesigner
         Me.JwGraphControl1.XAxis.ShowLogarithmic = False
         Me.JwGraphControl1.XAxis.ShowOrigin = True
         Me.JwGraphControl1.XAxis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.JwGraphControl1.XAxis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.AlwaysIntegerSteps
-        Me.JwGraphControl1.XAxis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.tdOutside
+        Me.JwGraphControl1.XAxis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
+        Me.JwGraphControl1.XAxis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.JwGraphControl1.XAxis.TickDistance = 10.0R
         Me.JwGraphControl1.XAxis.TickDistanceStart = 0.0R
         Me.JwGraphControl1.XAxis.TickWidth = 5
@@ -160,8 +160,8 @@ Partial Class PlotStyleDesigner
         Me.JwGraphControl1.Y1Axis.AutoPositionTitle = True
         Me.JwGraphControl1.Y1Axis.AutoPositionTitleDistance = 2
         Me.JwGraphControl1.Y1Axis.AxisColor = System.Drawing.Color.Black
-        Me.JwGraphControl1.Y1Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.AxisLeft
-        Me.JwGraphControl1.Y1Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.ctrlDefault
+        Me.JwGraphControl1.Y1Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Primary
+        Me.JwGraphControl1.Y1Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.JwGraphControl1.Y1Axis.DivideByFactor = 1.0R
         Me.JwGraphControl1.Y1Axis.DoOverrideTitle = False
         Me.JwGraphControl1.Y1Axis.DrawAsArrow = False
@@ -186,8 +186,8 @@ Partial Class PlotStyleDesigner
         Me.JwGraphControl1.Y1Axis.ShowLogarithmic = False
         Me.JwGraphControl1.Y1Axis.ShowOrigin = True
         Me.JwGraphControl1.Y1Axis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.JwGraphControl1.Y1Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.AlwaysIntegerSteps
-        Me.JwGraphControl1.Y1Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.tdOutside
+        Me.JwGraphControl1.Y1Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
+        Me.JwGraphControl1.Y1Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.JwGraphControl1.Y1Axis.TickDistance = 10.0R
         Me.JwGraphControl1.Y1Axis.TickDistanceStart = 0.0R
         Me.JwGraphControl1.Y1Axis.TickWidth = 5
@@ -202,8 +202,8 @@ Partial Class PlotStyleDesigner
         Me.JwGraphControl1.Y2Axis.AutoPositionTitle = True
         Me.JwGraphControl1.Y2Axis.AutoPositionTitleDistance = 2
         Me.JwGraphControl1.Y2Axis.AxisColor = System.Drawing.Color.Black
-        Me.JwGraphControl1.Y2Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.AxisRight
-        Me.JwGraphControl1.Y2Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.ctrlDefault
+        Me.JwGraphControl1.Y2Axis.AxisLocation = prilarix.jwGraph.Axis.enumAxisLocation.Secondary
+        Me.JwGraphControl1.Y2Axis.AxisNumberStyle = prilarix.Tools.GeneralTools.NumberFormatStyles.Exponential
         Me.JwGraphControl1.Y2Axis.DivideByFactor = 1.0R
         Me.JwGraphControl1.Y2Axis.DoOverrideTitle = False
         Me.JwGraphControl1.Y2Axis.DrawAsArrow = False
@@ -228,8 +228,8 @@ Partial Class PlotStyleDesigner
         Me.JwGraphControl1.Y2Axis.ShowLogarithmic = False
         Me.JwGraphControl1.Y2Axis.ShowOrigin = True
         Me.JwGraphControl1.Y2Axis.TextRenderinghint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        Me.JwGraphControl1.Y2Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.AlwaysIntegerSteps
-        Me.JwGraphControl1.Y2Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.tdOutside
+        Me.JwGraphControl1.Y2Axis.TickCalculationMode = prilarix.jwGraph.Axis.TickCalculationModes.NumberOfTicks
+        Me.JwGraphControl1.Y2Axis.TickDirection = prilarix.jwGraph.Axis.enumTickDirection.Outward
         Me.JwGraphControl1.Y2Axis.TickDistance = 10.0R
         Me.JwGraphControl1.Y2Axis.TickDistanceStart = 0.0R
         Me.JwGraphControl1.Y2Axis.TickWidth = 5

@@ -86,7 +86,7 @@ Public Class PlotStyleDesigner
 
             For i = 1 To nSeries
                 If i <= style.SeriesStylesY1.Count Then
-                    Dim s = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.stLine, prilarix.jwGraph.Axis.enumAxisLocation.AxisLeft)
+                    Dim s = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.Line, prilarix.jwGraph.Axis.enumAxisLocation.Primary)
                     style.SeriesStylesY1(i - 1).ApplyStyle(s)
                     s.LegendText = "Y1: " & style.SeriesStylesY1(i - 1).Comment
 
@@ -98,7 +98,7 @@ Public Class PlotStyleDesigner
                 End If
 
                 If i <= style.SeriesStylesY2.Count Then
-                    Dim s = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.stLine, prilarix.jwGraph.Axis.enumAxisLocation.AxisRight)
+                    Dim s = JwGraphControl1.Series.AddSeries(prilarix.jwGraph.Series.enumSeriesType.Line, prilarix.jwGraph.Axis.enumAxisLocation.Secondary)
                     style.SeriesStylesY2(i - 1).ApplyStyle(s)
                     s.LegendText = "Y2: " & style.SeriesStylesY2(i - 1).Comment
 

@@ -276,11 +276,11 @@ Namespace ImpedanceGraphing.GraphStyle
                 Dim lineStyleList As DashStyle() = {DashStyle.Solid, DashStyle.Dash, DashStyle.Dot, DashStyle.DashDot}
                 Dim markerStyleList As Series.enumMarkerStyle() = {
                     Series.enumMarkerStyle.Circle,
-                    Series.enumMarkerStyle.Square,
+                    Series.enumMarkerStyle.Rectangle,
                     Series.enumMarkerStyle.Diamond,
                     Series.enumMarkerStyle.Triangle,
                     Series.enumMarkerStyle.Star,
-                    Series.enumMarkerStyle.XSymbol,
+                    Series.enumMarkerStyle.Cross,
                     Series.enumMarkerStyle.Plus}
 
                 ' 4 line styles and 7 marker styles. These counts set the wrap-around points
@@ -297,7 +297,7 @@ Namespace ImpedanceGraphing.GraphStyle
                 For l As Integer = 0 To seriesList.Count - 1
                     Dim series As prilarix.jwGraph.Series = seriesList(l)
                     Dim curveStyle As CurveStyle = Nothing
-                    If series.YAxisType <> Axis.enumAxisLocation.Left Then
+                    If series.YAxisType <> Axis.enumAxisLocation.Primary Then
                         curveStyle = RightStackedPlotStyle
                     Else
                         curveStyle = LeftStackedPlotStyle
@@ -326,7 +326,7 @@ Namespace ImpedanceGraphing.GraphStyle
                 For Each series As prilarix.jwGraph.Series In seriesList
                     ' Any axis location other than Left takes the right style, matching the
                     ' cycling loop above.
-                    Dim curveStyle As CurveStyle = (If(series.YAxisType = Axis.enumAxisLocation.Left, LeftStackedPlotStyle, RightStackedPlotStyle))
+                    Dim curveStyle As CurveStyle = (If(series.YAxisType = Axis.enumAxisLocation.Primary, LeftStackedPlotStyle, RightStackedPlotStyle))
                     Dim markerStyle As Series.enumMarkerStyle = series.MarkerStyle
                     Dim lineStyle As DashStyle = series.LineStyle
                     Dim type As Series.enumSeriesType = series.SeriesType
@@ -347,7 +347,7 @@ Namespace ImpedanceGraphing.GraphStyle
         ''' </summary>
         Private Function GetDefaultCombinedStyleLeft() As CurveStyle
             Dim curvestyle As New CurveStyle
-            curvestyle.SeriesType = Series.enumSeriesType.LineDot
+            curvestyle.SeriesType = Series.enumSeriesType.PointLine
             curvestyle.MarkerStyle = LeftExactFitCurveStyle.MarkerStyle
             curvestyle.MarkerSize = LeftExactFitCurveStyle.MarkerSize
             curvestyle.MarkerBorderColor = LeftExactFitCurveStyle.MarkerBorderColor
@@ -361,7 +361,7 @@ Namespace ImpedanceGraphing.GraphStyle
         End Function
         Private Function GetDefaultCombinedStyleRight() As CurveStyle
             Dim curvestyle As New CurveStyle
-            curvestyle.SeriesType = Series.enumSeriesType.LineDot
+            curvestyle.SeriesType = Series.enumSeriesType.PointLine
             curvestyle.MarkerStyle = RightExactFitCurveStyle.MarkerStyle
             curvestyle.MarkerSize = RightExactFitCurveStyle.MarkerSize
             curvestyle.MarkerBorderColor = RightExactFitCurveStyle.MarkerBorderColor
@@ -506,7 +506,7 @@ Namespace ImpedanceGraphing.GraphStyle
             SetUniqueID()
             IsDefaultStyle = False
 
-            LeftDataCurveStyle = New CurveStyle With {.SeriesType = Series.enumSeriesType.Dot,
+            LeftDataCurveStyle = New CurveStyle With {.SeriesType = Series.enumSeriesType.Point,
                                                       .MarkerStyle = Series.enumMarkerStyle.Circle,
                                                       .MarkerSize = 9,
                                                       .MarkerBorderColor = Color.Black,
@@ -516,7 +516,7 @@ Namespace ImpedanceGraphing.GraphStyle
                                                       .LineColor = Color.MediumSlateBlue,
                                                       .LineStyle = DashStyle.Solid,
                                                       .SeriesEnabled = True}
-            RightDataCurveStyle = New CurveStyle With {.SeriesType = Series.enumSeriesType.Dot,
+            RightDataCurveStyle = New CurveStyle With {.SeriesType = Series.enumSeriesType.Point,
                                                        .MarkerStyle = Series.enumMarkerStyle.Circle,
                                                        .MarkerSize = 9,
                                                        .MarkerBorderColor = Color.Black,
@@ -546,7 +546,7 @@ Namespace ImpedanceGraphing.GraphStyle
                                                       .LineColor = Color.Orange,
                                                       .LineStyle = DashStyle.Solid,
                                                       .SeriesEnabled = True}
-            LeftExactFitCurveStyle = New CurveStyle With {.SeriesType = Series.enumSeriesType.Dot,
+            LeftExactFitCurveStyle = New CurveStyle With {.SeriesType = Series.enumSeriesType.Point,
                                                       .MarkerStyle = Series.enumMarkerStyle.Circle,
                                                       .MarkerSize = 4,
                                                       .MarkerBorderColor = Color.Transparent,
@@ -556,7 +556,7 @@ Namespace ImpedanceGraphing.GraphStyle
                                                       .LineColor = Color.Red,
                                                       .LineStyle = DashStyle.Solid,
                                                       .SeriesEnabled = True}
-            RightExactFitCurveStyle = New CurveStyle With {.SeriesType = Series.enumSeriesType.Dot,
+            RightExactFitCurveStyle = New CurveStyle With {.SeriesType = Series.enumSeriesType.Point,
                                                        .MarkerStyle = Series.enumMarkerStyle.Circle,
                                                        .MarkerSize = 4,
                                                        .MarkerBorderColor = Color.Transparent,
@@ -576,7 +576,7 @@ Namespace ImpedanceGraphing.GraphStyle
                                                 .LineColor = Color.Lime,
                                                 .LineStyle = DashStyle.Solid,
                                                 .SeriesEnabled = True}
-            InActiveDataStyle = New CurveStyle With {.SeriesType = Series.enumSeriesType.Dot,
+            InActiveDataStyle = New CurveStyle With {.SeriesType = Series.enumSeriesType.Point,
                                                      .MarkerStyle = Series.enumMarkerStyle.Circle,
                                                      .MarkerSize = 9.0F,
                                                      .MarkerBorderColor = Color.Silver,
@@ -594,7 +594,7 @@ Namespace ImpedanceGraphing.GraphStyle
             RightStackedPlotStyle.CopyOverFrom(RightDataCurveStyle)
             ' The right stacked series use squares, so they differ from the left ones, which keep
             ' the circles copied from the data style.
-            RightStackedPlotStyle.MarkerStyle = prilarix.jwGraph.Series.enumMarkerStyle.Square
+            RightStackedPlotStyle.MarkerStyle = prilarix.jwGraph.Series.enumMarkerStyle.Rectangle
 
             XAxisStyle = New AxisStyle With {.Axiscolor = Color.Black, .TitleColor = Color.Black,
                                              .Tickcolor = Color.Black,

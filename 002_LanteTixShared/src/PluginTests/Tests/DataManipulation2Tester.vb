@@ -42,7 +42,7 @@ Public Class DataManipulation2Tester
             ' synchronous. Its exceptions arrive wrapped in an AggregateException. The result is
             ' not inspected.
             Task.Run(Async Function()
-                         Await Plug.ManipulateSpectraAsync(Selected, ExecutionMode.AutoExecute, Nothing, CancellationToken.None)
+                         Await Plug.ManipulateSpectraAsync(Selected, ExecutionMode.StandaloneRun, Nothing, CancellationToken.None)
                      End Function).Wait()
         Catch ex As Exception
             Errors.AppendLine("ManipulateSpectraAsync threw exception: " & ex.ToString)

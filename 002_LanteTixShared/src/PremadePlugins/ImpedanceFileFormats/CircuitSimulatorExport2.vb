@@ -156,7 +156,7 @@ Public Class CircuitSimulatorExport2
             ' points, and the host splits the combined list after every 50 datapoints, so each
             ' triple ends up as one spectrum.
             noOfDatapoints = d(0).Count - 3
-            rawData.SplitMode = FileFormat.SplitMode.DatapointNumber
+            rawData.SplitMode = FileFormat.SplitMode.NumberOfPoints
             rawData.NoDatapointsPerSpectrum = noOfDatapoints
             rawData.AutomaticSplitAfterSplitMode = True
             result.RawData.Add(rawData)

@@ -497,11 +497,11 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
             Dim rd As New EISRawData(f, zr, zi, MetadataValues.ToArray())
             If svdata.ContainsKey("NDataPoints") Then
-                rd.SplitMode = SplitMode.Fixed
+                rd.SplitMode = SplitMode.NumberOfPoints
                 ' Fixed split, with NDataPoints points per spectrum.
                 rd.NoDatapointsPerSpectrum = CInt(svdata("NDataPoints"))
             Else
-                rd.SplitMode = SplitMode.Auto
+                rd.SplitMode = SplitMode.Automatic
             End If
 
             Dim frm As New LanteTix_SDK.Common.FileFormat.FileFormatResult

@@ -473,11 +473,12 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
             If basicvalues.ContainsKey("NDataPoints") Then
 
-                RunData.SplitMode = SplitMode.BestGuess
+                RunData.SplitMode = SplitMode.NumberOfPoints
                 RunData.NoDatapointsPerSpectrum = CInt(basicvalues("NDataPoints"))
 
             Else
-                RunData.SplitMode = SplitMode.SingleSpectrum
+                RunData.SplitMode = SplitMode.NumberOfPoints
+                RunData.NoDatapointsPerSpectrum = RunData.Datapoints.Count
             End If
 
             '(NO X/Y POSITION LOADING IS DONE FOR EPS FILES!)

@@ -208,10 +208,10 @@ Public Class ZahnerISM
                 Next
 
                 Dim rd As New EISRawData(f, zr, zi, metadataValueLists.ToArray())
-                ' numberRows and f.Count come from the same stored count, so AUTOMATIC splitting
+                ' numberRows and f.Count come from the same stored count, so Automatic splitting
                 ' receives the full point count.
-                rd.SplitMode = If(rawNrPnts = 0, SplitMode.NO_SPLIT, SplitMode.AUTOMATIC)
-                rd.NoDatapointsPerSpectrum = rawNrPnts
+                rd.SplitMode = If(rawNrPnts = 0, SplitMode.NumberOfPoints, SplitMode.Automatic)
+                rd.NoDatapointsPerSpectrum = If(rawNrPnts = 0, rd.Datapoints.Count, rawNrPnts)
                 fr.RawData.Add(rd)
 
             End Using

@@ -120,6 +120,7 @@ Public Class ElementButtons
             End With
         End With
         flpMainButtons.Controls.Add(TLMBtn)
+        flpMainButtons.ResumeLayout()
 
         ' partial circuit buttons
 

@@ -13,7 +13,7 @@ Namespace GeneralTools.MarkedDGV
         Public Property AllowPaste As Boolean = True
         Public Property AutoCommitCheckboxColumns As Boolean = True
         Public Property AutoCommitComboboxColumns As Boolean = True
-        ''' <summary>When set, the grid keeps the styles given to it instead of the default look.</summary>
+        ''' <summary>When set, the grid keeps the background colour given to it instead of the window colour.</summary>
         Public Property DontAutoFormat As Boolean = False
         ''' <summary>Drawn in the row header of the current row, when set.</summary>
         Public Property Marker As Image
@@ -49,9 +49,11 @@ Namespace GeneralTools.MarkedDGV
         Public Sub New()
             AddHandler VerticalScrollBar.VisibleChanged, Sub(s, e) RaiseEvent VScrollVisibleChanged(Me, EventArgs.Empty)
             AddHandler HorizontalScrollBar.VisibleChanged, Sub(s, e) RaiseEvent HScrollVisibleChanged(Me, EventArgs.Empty)
-            If Not DontAutoFormat Then
-                BackgroundColor = SystemColors.Window
-            End If
+        End Sub
+
+        Protected Overrides Sub OnCreateControl()
+            MyBase.OnCreateControl()
+            If Not DontAutoFormat Then BackgroundColor = SystemColors.Window
         End Sub
 
         Protected Overrides Sub OnCurrentCellDirtyStateChanged(e As EventArgs)

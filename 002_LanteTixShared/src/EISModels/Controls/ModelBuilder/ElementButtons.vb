@@ -182,6 +182,13 @@ Public Class ElementButtons
     End Sub
 
     Private Sub btnCreateDebyeModel_Click(sender As Object, e As EventArgs) Handles btnCreateDebyeModel.Click
+        Using dlg As New quasaNia.EquivalentCircuitv2.frmBuildDebye
+            dlg.Icon = Me.ParentForm.Icon
+            If dlg.ShowDialog(Me.ParentForm) = DialogResult.OK Then
+                ' The Debye model replaces the whole circuit instead of being added to it.
+                RaiseEvent FullReplacementRequested(Me, New AddElementRequestedEventArgs() With {.Element = dlg.SelectedModel})
+            End If
+        End Using
     End Sub
 
 End Class

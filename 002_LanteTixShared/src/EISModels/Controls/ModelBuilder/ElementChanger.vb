@@ -68,7 +68,7 @@ Namespace EISModels.Controls.ModelBuilder
             Dim delta As Integer = 0
 
             If String.IsNullOrEmpty(model) Then
-                If connection = ConnectionType.Serial Then
+                If connection = ConnectionType.Series Then
                     newModel = newElement
                     delta = newElement.Length
                 Else
@@ -105,7 +105,7 @@ Namespace EISModels.Controls.ModelBuilder
                 Dim pre As String = model.Substring(0, enstart)
                 Dim post As String = model.Substring(enstart)
 
-                If connection = ConnectionType.Serial Then
+                If connection = ConnectionType.Series Then
                     Dim elStartsWithBracket As Boolean = newElement.StartsWith("(")
                     Dim elEndsWithBracket As Boolean = newElement.EndsWith(")")
                     Dim bracket0 As String = ""

@@ -33,7 +33,7 @@ Partial Class ModelBuilder
         Me.ModelLibraryDisplay1 = New LanteTix_Shared.EISModels.Controls.ModelLibrary.ModelLibraryDisplay()
         Me.ElementButtons1 = New LanteTix_Shared.EISModels.Controls.ModelBuilder.ElementButtons()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
-        Me.EquivalentCircuitPreview1 = New LanteTix_Shared.EISModels.Controls.ModelBuilder.EISModelPreview()
+        Me.EquivalentCircuitPreview1 = New LanteTix_Shared.EISModels.Controls.EISModelPreview()
         Me.tbOptimized = New System.Windows.Forms.TextBox()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.TableLayoutPanel1.SuspendLayout()

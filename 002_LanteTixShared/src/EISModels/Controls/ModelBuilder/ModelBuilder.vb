@@ -213,7 +213,7 @@ Public Class ModelBuilder
                 .ShowInTaskbar = False}
 
 
-        Dim modelReference As New ModelReferenceSheet With {
+        Dim modelReference As New quasaNia.EquivalentCircuitv2.ModelBuilder.ModelReferenceSheet With {
             .ExpandButtonVisible = False
         }
 

@@ -29,7 +29,7 @@ Partial Class ModelInputBox
         Me.pbImage = New System.Windows.Forms.PictureBox()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.tbTitle = New System.Windows.Forms.RichTextBox()
-        Me.tbModel = New LanteTix_Shared.EISModels.Controls.ModelBuilder.TextMarkerTextbox()
+        Me.tbModel = New quasaNia.EquivalentCircuitv2.ModelBuilder.TextMarkerTextbox()
         Me.Label5 = New System.Windows.Forms.Label()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.cmsBox = New System.Windows.Forms.ContextMenuStrip(Me.components)
@@ -169,7 +169,7 @@ Partial Class ModelInputBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents tbTitle As System.Windows.Forms.RichTextBox
     Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents tbModel As LanteTix_Shared.EISModels.Controls.ModelBuilder.TextMarkerTextbox
+    Friend WithEvents tbModel As quasaNia.EquivalentCircuitv2.ModelBuilder.TextMarkerTextbox
     Friend WithEvents pbImage As System.Windows.Forms.PictureBox
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents cmsBox As System.Windows.Forms.ContextMenuStrip

@@ -139,7 +139,7 @@ Public Class SubcircuitSelector
                 If frm.ShowDialog(Me.ParentForm) = DialogResult.OK Then
                     ' Only the sub-circuit part of the built model is kept in the text box.
                     Dim res = Parsers.LanteTix.LanteTixModelParser(Of Double).SplitModel(msel.Model)
-                    tbCircuit.Text = res.SubParts
+                    tbCircuit.Text = res.Item2
                 End If
             End Using
         End Using

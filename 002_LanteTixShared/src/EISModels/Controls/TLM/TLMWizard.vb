@@ -1,5 +1,6 @@
 Imports System.Drawing.Drawing2D
 Imports LanteTix.MathNG.EISModels
+Imports quasaNia.EquivalentCircuitv2
 
 Namespace EISModels.Controls.TLM
 Public Class TLMWizard

@@ -30,7 +30,7 @@ Public Class MonochromeSeriesStyle
             ' Left and right data share marker shape and size (circles, 9). Only the fill differs,
             ' dark gray on the left and silver on the right.
             .LeftDataCurveStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.PointsOnly,
+                New CurveStyle With {.SeriesType = enumSeriesType.Point,
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 9, .MarkerBorderColor = Color.Black,
                                      .MarkerBorderWidth = 1.0F, .MarkerFillColor = Color.DarkGray,
@@ -39,7 +39,7 @@ Public Class MonochromeSeriesStyle
                                      .SeriesEnabled = True}
 
             .RightDataCurveStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.PointsOnly,
+                New CurveStyle With {.SeriesType = enumSeriesType.Point,
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 9, .MarkerBorderColor = Color.Black,
                                      .MarkerBorderWidth = 1.0F, .MarkerFillColor = Color.Silver,
@@ -50,7 +50,7 @@ Public Class MonochromeSeriesStyle
             ' Fit curves are smooth lines, black on the left and dark gray on the right, 2 wide
             ' over the larger data markers.
             .LeftFitCurveStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.SmoothLine,
+                New CurveStyle With {.SeriesType = enumSeriesType.Line,
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 4, .MarkerBorderColor = Color.Black,
                                      .MarkerBorderWidth = 1.0F, .MarkerFillColor = Color.Black,
@@ -59,7 +59,7 @@ Public Class MonochromeSeriesStyle
                                      .SeriesEnabled = True}
 
             .RightFitCurveStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.SmoothLine,
+                New CurveStyle With {.SeriesType = enumSeriesType.Line,
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 4, .MarkerBorderColor = Color.Black,
                                      .MarkerBorderWidth = 1.0F, .MarkerFillColor = Color.DarkGray,
@@ -69,7 +69,7 @@ Public Class MonochromeSeriesStyle
 
             ' Exact-fit points are small borderless dots: size 4, transparent border of width 0.
             .LeftExactFitCurveStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.PointsOnly,
+                New CurveStyle With {.SeriesType = enumSeriesType.Point,
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 4, .MarkerBorderColor = Color.Transparent,
                                      .MarkerBorderWidth = 0.0F, .MarkerFillColor = Color.Black,
@@ -78,7 +78,7 @@ Public Class MonochromeSeriesStyle
                                      .SeriesEnabled = True}
 
             .RightExactFitCurveStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.PointsOnly,
+                New CurveStyle With {.SeriesType = enumSeriesType.Point,
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 4, .MarkerBorderColor = Color.Transparent,
                                      .MarkerBorderWidth = 0.0F, .MarkerFillColor = Color.DarkGray,
@@ -88,7 +88,7 @@ Public Class MonochromeSeriesStyle
 
             ' The test fit is light gray, lighter than both fit lines, and has no visible markers.
             .TestfitStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.SmoothLine,
+                New CurveStyle With {.SeriesType = enumSeriesType.Line,
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 4, .MarkerBorderColor = Color.Transparent,
                                      .MarkerBorderWidth = 0.0F, .MarkerFillColor = Color.Transparent,
@@ -99,7 +99,7 @@ Public Class MonochromeSeriesStyle
             ' Inactive points match active data in size (9) but use a white fill and silver
             ' border. Colour alone marks them as inactive.
             .InActiveDataStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.PointsOnly,
+                New CurveStyle With {.SeriesType = enumSeriesType.Point,
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 9, .MarkerBorderColor = Color.Silver,
                                      .MarkerBorderWidth = 2.0F, .MarkerFillColor = Color.White,

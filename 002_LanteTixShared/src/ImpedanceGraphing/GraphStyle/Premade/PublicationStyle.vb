@@ -31,8 +31,8 @@ Public Class PublicationStyle
             ' Left data uses squares and right data uses diamonds, both size 12 with transparent
             ' fill. The curves differ by shape alone, and overlapping points stay visible.
             .LeftDataCurveStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.PointsOnly,
-                                     .MarkerStyle = enumMarkerStyle.Square,
+                New CurveStyle With {.SeriesType = enumSeriesType.Point,
+                                     .MarkerStyle = enumMarkerStyle.Rectangle,
                                      .MarkerSize = 12, .MarkerBorderColor = Color.Black,
                                      .MarkerBorderWidth = 1.0F, .MarkerFillColor = Color.Transparent,
                                      .LineWidth = 2, .LineColor = Color.DarkGray,
@@ -40,7 +40,7 @@ Public Class PublicationStyle
                                      .SeriesEnabled = True}
 
             .RightDataCurveStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.PointsOnly,
+                New CurveStyle With {.SeriesType = enumSeriesType.Point,
                                      .MarkerStyle = enumMarkerStyle.Diamond,
                                      .MarkerSize = 12, .MarkerBorderColor = Color.Black,
                                      .MarkerBorderWidth = 1.0F, .MarkerFillColor = Color.Transparent,
@@ -51,7 +51,7 @@ Public Class PublicationStyle
             ' ARGB &HAFFF0000 is alpha 175 of 255 (about 69 % opaque) over pure red. The right fit
             ' uses the same alpha with pure blue (&HAF0000FF).
             .LeftFitCurveStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.SmoothLine,
+                New CurveStyle With {.SeriesType = enumSeriesType.Line,
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 4, .MarkerBorderColor = Color.Black,
                                      .MarkerBorderWidth = 1.0F, .MarkerFillColor = Color.Black,
@@ -60,7 +60,7 @@ Public Class PublicationStyle
                                      .SeriesEnabled = True}
 
             .RightFitCurveStyle =
-                New CurveStyle With {.SeriesType = enumSeriesType.SmoothLine,
+                New CurveStyle With {.SeriesType = enumSeriesType.Line,
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 4, .MarkerBorderColor = Color.Black,
                                      .MarkerBorderWidth = 1.0F, .MarkerFillColor = Color.DarkGray,

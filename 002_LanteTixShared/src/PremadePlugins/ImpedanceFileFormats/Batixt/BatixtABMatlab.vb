@@ -112,7 +112,7 @@ Namespace PremadePlugins.ImpedanceFileFormats.Batixt
                         ' The first row of each column holds one character code, and reading stops
                         ' at the first zero. A value outside 0 to 255 makes CByte throw. The catch
                         ' below then returns no spectrum for the whole file.
-                        Dim descriptChars As Byte() = descriptData.Where(Function(x, i) i Mod 5 = 0).Select(Of Byte)(Function(x) CByte(x)).TakeWhile(Of Byte)(Function(b) b > 0).ToArray
+                        Dim descriptChars As Byte() = descriptData.Where(Function(x, i) i Mod 5 = 0).Select(Of Byte)(Function(x) CByte(x)).TakeWhile(Function(b) b > 0).ToArray
                         If descriptChars.Length > 0 Then
                             Dim descriptString As String = System.Text.Encoding.ASCII.GetString(descriptChars)
                             imp.Datasource = descriptString

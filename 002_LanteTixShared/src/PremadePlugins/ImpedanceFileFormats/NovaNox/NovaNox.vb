@@ -79,7 +79,7 @@ Public Class NovaNox
 					tempEisRawData.Datapoints.Add(New EISMetaDatapoint(tempDatapoint, New MetadataCollection, index))
 				Next ValIndex
 			Next index
-			tempEisRawData.SplitMode = SplitMode.BySplitlabel
+			tempEisRawData.SplitMode = SplitMode.BySplitValues
 			tempEisRawData.AutomaticSplitAfterSplitMode = True
 			result.RawData.Add(tempEisRawData)
 		End Using

@@ -236,7 +236,7 @@ Public Class OrigalysCRV
             rd.Datapoints.AddRange(datapoints)
             ' All rows go into one raw data set whose points-per-spectrum equals the total number
             ' read.
-            rd.SplitMode = FileFormat.SplitMode.Frequency
+            rd.SplitMode = FileFormat.SplitMode.NumberOfPoints
             rd.NoDatapointsPerSpectrum = datapoints.Count
 
             Dim ffr As New FileFormat.FileFormatResult

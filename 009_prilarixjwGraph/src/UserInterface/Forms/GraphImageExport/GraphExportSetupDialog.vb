@@ -302,9 +302,7 @@ Class GraphExportSetupDialog
             Else
                 Try
                     bmp.Save(filename, ImageFormat.Png)
-                    ' Process.Start opens the saved file with its associated program. An exception
-                    ' there lands in the same Catch as a failed save.
-                    Process.Start(filename)
+                    OpenSavedFile(filename)
                     Return New MessageBoxData("Image was save successfully!", "Success", True, False)
                 Catch ex As Exception
                     Return New MessageBoxData("An error occured while saving the image:" + vbCrLf + vbCrLf + ex.Message, "Export error", False, False)
@@ -330,7 +328,7 @@ Class GraphExportSetupDialog
             End If
             Try
                 File.WriteAllText(filename, svgData)
-                Process.Start(filename)
+                OpenSavedFile(filename)
                 Return New MessageBoxData("SVG image saved successfully!", "Success", True, False)
             Catch ex As Exception
                 Return New MessageBoxData("An error occured while saving the image:" + vbCrLf + vbCrLf + ex.Message, "Export error", False, False)
@@ -350,6 +348,17 @@ Class GraphExportSetupDialog
     ''' Holds the chart settings that ApplyGraphSettings changes, so the export can leave the chart
     ''' as the user had it.
     ''' </summary>
+    ''' <summary>
+    ''' Opens the saved file with its associated program; where none is registered the file
+    ''' stays saved and nothing is reported.
+    ''' </summary>
+    Private Shared Sub OpenSavedFile(filename As String)
+        Try
+            Process.Start(filename)
+        Catch ex As Exception
+        End Try
+    End Sub
+
     Private Class ChartState
         Public Sub New(chart As jwGraphControl)
             Me.GraphBackColor = chart.GraphBackColor
@@ -411,6 +420,8 @@ Class GraphExportSetupDialog
             chart.TopLeftColor = Me.TopLeftColor
             chart.BottomRightColor = Me.BottomRightColor
             chart.ScalingFactor = Me.Scaling
+            chart.DoOverrideChartArea = False
+            Me.Limits.ApplyTo(chart)
 
             chart.XAxis.DoOverrideTitle = Me.OverrideX
             chart.XAxis.OverrideTitle = Me.OverrideXTitle
