@@ -25,7 +25,7 @@ Public Class HelpFileProvider
         ' both give version 3.2. Matching is case-sensitive.
         Dim regex As New Regex("lantetix3-manual(?>-en)?-v(\d+)-(\d+)(?>-en)?\.pdf")
         Dim fallbackFile As String = "Manual.pdf"
-        Return GetNewestHelpFile(Application.StartupPath, "pdf", regex, fallbackFile)
+        Return GetNewestHelpFile(startupPath, "pdf", regex, fallbackFile)
     End Function
 
 
@@ -38,7 +38,7 @@ Public Class HelpFileProvider
     Public Shared Function GetSDKManualName(startupPath As String) As String
         Dim regex As New Regex("lantetix-sdk-manual(?>-en)?-v(\d+)-(\d+)(?>-en)?\.chm")
         Dim fallbackFile As String = "LanteTix SDK Documentation.chm"
-        Return GetNewestHelpFile(Application.StartupPath, "chm", regex, fallbackFile)
+        Return GetNewestHelpFile(startupPath, "chm", regex, fallbackFile)
     End Function
 
 
@@ -94,7 +94,8 @@ Public Class HelpFileProvider
     End Sub
 
     ''' <summary>
-    ''' Returns the full path of the highest matching version, or String.Empty when nothing matches.
+    ''' Returns the full path of the highest matching version, else that of the fallback file, or
+    ''' String.Empty when neither is there.
     ''' Major is compared first, so v2-10 beats v2-9 and v3-0 beats both. A missing folder or any IO
     ''' error is rethrown as InvalidOperationException.
     ''' </summary>
@@ -104,6 +105,7 @@ Public Class HelpFileProvider
         Dim highestMajor As Integer = 0
         Dim highestMinor As Integer = 0
         Dim newestFile As String = String.Empty
+        Dim fallbackPath As String = String.Empty
         Try
 
             For Each file In Directory.GetFiles(Path.Combine(startupPath, Subfolder), "*." & extension)
@@ -128,8 +130,8 @@ Public Class HelpFileProvider
 
                 ElseIf filename = fallbackFile Then
 
-                    ' If the file matches the fallback file, select it, but don't change the versions
-                    newestFile = fallbackFile
+                    ' The fallback file is used only when no versioned file matches.
+                    fallbackPath = file
 
                 End If
 
@@ -140,7 +142,7 @@ Public Class HelpFileProvider
             Throw New InvalidOperationException("Failed to enumerate help files. See inner exception.", ex)
         End Try
 
-        Return newestFile
+        Return If(newestFile <> String.Empty, newestFile, fallbackPath)
     End Function
 
 End Class

@@ -69,7 +69,7 @@ Public Class PluginCode
     Public Sub SaveToFile(path As String)
         Dim doc As New XDocument(
             New XElement("PluginCode",
-                New XElement("Language", Language.ToString),
+                New XElement("Language", If(Language = eLanguage.CS, "CS", "VB")),
                 New XElement("NameStub", NameStub),
                 New XElement("OutputName", OutputName),
                 New XElement("SDKVersion", SDKVersion),

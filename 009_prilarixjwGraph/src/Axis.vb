@@ -157,7 +157,7 @@ Public MustInherit Class Axis
     ''' <summary>1, 2 or 5 times a power of ten, at least raw.</summary>
     Friend Shared Function NiceStep(raw As Double) As Double
         Dim p = Math.Pow(10, Math.Floor(Math.Log10(raw)))
-        Dim f = raw / p
+        Dim f = raw / p * (1 - 0.000000001)
         If f <= 1 Then Return p
         If f <= 2 Then Return 2 * p
         If f <= 5 Then Return 5 * p

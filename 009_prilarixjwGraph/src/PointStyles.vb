@@ -67,6 +67,35 @@ Public Class PointStyles
                     Dim tri = {New System.Drawing.PointF(CSng(X), CSng(Y - R)), New System.Drawing.PointF(CSng(X + R), CSng(Y + R)), New System.Drawing.PointF(CSng(X - R), CSng(Y + R))}
                     g.FillPolygon(FillBrush, tri)
                     g.DrawPolygon(PenBorder, tri)
+                Case Series.enumMarkerStyle.TriangleUp_Filled, Series.enumMarkerStyle.TriangleDown_Filled, Series.enumMarkerStyle.TriangleLeft_Filled, Series.enumMarkerStyle.TriangleRight_Filled
+                    ' The tip points the way the name says; the base is the opposite side of the box.
+                    Dim d As Integer = Series.MarkerStyle - Series.enumMarkerStyle.TriangleUp_Filled
+                    Dim tri As System.Drawing.PointF()
+                    Select Case d
+                        Case 0 : tri = {New System.Drawing.PointF(CSng(X), CSng(Y - R)), New System.Drawing.PointF(CSng(X + R), CSng(Y + R)), New System.Drawing.PointF(CSng(X - R), CSng(Y + R))}
+                        Case 1 : tri = {New System.Drawing.PointF(CSng(X), CSng(Y + R)), New System.Drawing.PointF(CSng(X - R), CSng(Y - R)), New System.Drawing.PointF(CSng(X + R), CSng(Y - R))}
+                        Case 2 : tri = {New System.Drawing.PointF(CSng(X - R), CSng(Y)), New System.Drawing.PointF(CSng(X + R), CSng(Y - R)), New System.Drawing.PointF(CSng(X + R), CSng(Y + R))}
+                        Case Else : tri = {New System.Drawing.PointF(CSng(X + R), CSng(Y)), New System.Drawing.PointF(CSng(X - R), CSng(Y + R)), New System.Drawing.PointF(CSng(X - R), CSng(Y - R))}
+                    End Select
+                    g.FillPolygon(FillBrush, tri)
+                    g.DrawPolygon(PenBorder, tri)
+                Case Series.enumMarkerStyle.EquilateralTriangle
+                    ' Corners on a circle of radius R around the point, one straight up.
+                    Dim eq(2) As System.Drawing.PointF
+                    For k = 0 To 2
+                        Dim a As Double = -PI / 2 + k * 2 * PI / 3
+                        eq(k) = New System.Drawing.PointF(CSng(X + R * Cos(a)), CSng(Y + R * Sin(a)))
+                    Next
+                    g.FillPolygon(FillBrush, eq)
+                    g.DrawPolygon(PenBorder, eq)
+                Case Series.enumMarkerStyle.CircleOpen
+                    g.DrawEllipse(PenBorder, CSng(X - R), CSng(Y - R), S, S)
+                Case Series.enumMarkerStyle.XCircle
+                    g.FillEllipse(FillBrush, CSng(X - R), CSng(Y - R), S, S)
+                    g.DrawEllipse(PenBorder, CSng(X - R), CSng(Y - R), S, S)
+                    Dim c As Single = CSng(R * 0.7071)
+                    g.DrawLine(PenBorder, CSng(X - c), CSng(Y - c), CSng(X + c), CSng(Y + c))
+                    g.DrawLine(PenBorder, CSng(X - c), CSng(Y + c), CSng(X + c), CSng(Y - c))
                 Case Series.enumMarkerStyle.Plus
                     g.DrawLine(PenBorder, CSng(X - R), CSng(Y), CSng(X + R), CSng(Y))
                     g.DrawLine(PenBorder, CSng(X), CSng(Y - R), CSng(X), CSng(Y + R))

@@ -88,6 +88,13 @@ Public Class Series
         Star
         Plus
         None
+        TriangleUp_Filled
+        TriangleDown_Filled
+        TriangleLeft_Filled
+        TriangleRight_Filled
+        EquilateralTriangle
+        CircleOpen
+        XCircle
     End Enum
 
     ''' <summary>Error bars drawn under the points of valid X and Y errors.</summary>

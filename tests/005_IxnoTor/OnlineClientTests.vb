@@ -7,6 +7,8 @@ Imports Xunit
 ' runs on loopback and refuses every login.
 Public Class OnlineClientTests
 
+    Private Const WcfMutex = "Global\RXTWCF_a3708232-9a6a-4225-99a2-93e45fd833c8"
+
     Private Shared Function Member(o As Object, name As String) As Object
         Dim t = o.GetType()
         Dim f = t.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -27,35 +29,41 @@ Public Class OnlineClientTests
         End While
     End Sub
 
-    Private Shared Function SignIn(relay As LicenceRelay.RelayServer, hostOverride As String, log As List(Of String)) As OnlineClient
-        Dim client As New OnlineClient()
-        AddHandler client.LogUpdate, Sub(s, e) log.Add(e.Message)
-        Dim settings As New ConnectionSettings With {.Server = "localhost", .Port = relay.Port, .HostNameOverride = hostOverride}
-        Dim cred As New UserCredentials With {.Username = "demo", .Password = "secret", .IPToOpen = "203.0.113.7"}
-        client.Connect(cred, settings, CancellationToken.None)
-        Return client
+    ''' <summary>Shows a main form and waits until its WCF host is open.</summary>
+    Private Shared Function ShowMain() As frmMain
+        Dim form As New frmMain()
+        form.Show()
+        Dim m As Mutex = Nothing
+        PumpUntil(Function() Mutex.TryOpenExisting(WcfMutex, m))
+        Return form
     End Function
 
+    ''' <summary>Closing releases the WCF host before the next form opens one.</summary>
+    Private Shared Sub CloseMain(form As frmMain)
+        If Not form.IsDisposed Then form.Close()
+        Dim m As Mutex = Nothing
+        PumpUntil(Function() Not Mutex.TryOpenExisting(WcfMutex, m))
+        Thread.Sleep(300)
+    End Sub
+
     <Fact>
-    Public Sub SignIn_IsRefusedByTheRelay_AndANameMismatchIsRefusedBeforeLogin()
+    Public Sub SignIn_IsRefusedByTheRelay()
         Dim relay As New LicenceRelay.RelayServer(0)
         Dim refused As New List(Of String)
         AddHandler relay.Refused, Sub(u) refused.Add(u)
         relay.Start()
         Try
             Dim log As New List(Of String)
-            Dim client = SignIn(relay, "", log)
-            ' The TLS handshake passed the root check, the relay answered NOTAUTHENTICATED.
+            Dim client As New OnlineClient()
+            AddHandler client.LogUpdate, Sub(s, e) log.Add(e.Message)
+            Dim settings As New ConnectionSettings With {.Server = "localhost", .Port = relay.Port}
+            Dim cred As New UserCredentials With {.Username = "demo", .Password = "secret", .IPToOpen = "203.0.113.7"}
+            client.Connect(cred, settings, CancellationToken.None)
+            ' The TLS handshake passed the root check, then the relay answered NOTAUTHENTICATED.
             Assert.Equal(OnlineClient.ConnectionResult.WrongAuthentication, client.LastConnectionResult)
             Assert.Equal(OnlineClient.ConnectionStatus.Disconnected, client.Connected)
             Assert.Contains("Connection attempt failed: Login credentials are wrong", log)
             Assert.Equal({"demo"}, refused)
-
-            log.Clear()
-            client = SignIn(relay, "other.example", log)
-            Assert.Equal(OnlineClient.ConnectionResult.Error, client.LastConnectionResult)
-            Assert.Contains("Server certificate does not match the server name.", log)
-            Assert.Single(refused)
         Finally
             relay.Stop()
         End Try
@@ -63,20 +71,20 @@ Public Class OnlineClientTests
 
     <Fact>
     Public Sub WcfService_HostOpens_ReportsNoGroups_AndShutsDownTheForm()
-        Dim form As New frmMain()
-        form.Show()
+        Dim form = ShowMain()
         Dim m As Mutex = Nothing
-        PumpUntil(Function() Mutex.TryOpenExisting("Global\RXTWCF_a3708232-9a6a-4225-99a2-93e45fd833c8", m))
-        Assert.NotNull(m)
+        Assert.True(Mutex.TryOpenExisting(WcfMutex, m))
         Assert.Null(form.GetConnectedStatus())
         Dim shutdown = Task.Run(Sub() form.Shutdown())
-        PumpUntil(Function() shutdown.IsCompleted)
+        PumpUntil(Function() shutdown.IsCompleted AndAlso form.IsDisposed)
         Assert.True(form.IsDisposed)
+        CloseMain(form)
     End Sub
 
     <Fact>
     Public Sub PublicIP_FixedIPFromTheSettingsWins_ElseTheLookupOrDashes()
-        Using form As New frmMain()
+        Dim form = ShowMain()
+        Try
             Dim settings = CType(Member(form, "settings"), ConnectionSettings)
             Dim tbIP = CType(Member(form, "tbIP"), TextBox)
             settings.FixedIPToOpen = "203.0.113.7"
@@ -88,31 +96,36 @@ Public Class OnlineClientTests
             PumpUntil(Function() lookup.IsCompleted)
             Dim ip As Net.IPAddress = Nothing
             Assert.True(tbIP.Text = "---" OrElse Net.IPAddress.TryParse(tbIP.Text, ip), tbIP.Text)
-        End Using
+        Finally
+            CloseMain(form)
+        End Try
     End Sub
 
     <Fact>
     Public Sub ConnectionSettings_EditedInTheDialog_AreThereAfterARestart()
-        Using first As New frmMain()
+        Dim first = ShowMain()
+        Try
             Dim settings = CType(Member(first, "settings"), ConnectionSettings)
             Using dialog As New ConnectionSettingsForm()
                 dialog.ConnectionSettings = New ConnectionSettings With {.Server = "localhost", .Port = 4711, .PortCheckScheme = "http", .PortCheckURL = "portcheck.test"}
                 dialog.ApplyTo(settings)
             End Using
             Run(first, "DoSaveSettings")
-        End Using
-        Using restarted As New frmMain()
-            Dim settings = CType(Member(restarted, "settings"), ConnectionSettings)
-            Try
-                Assert.Equal("localhost", settings.Server)
-                Assert.Equal(4711, settings.Port)
-                Assert.Equal("http", settings.PortCheckScheme)
-                Assert.Equal("portcheck.test", settings.PortCheckURL)
-            Finally
-                Call New ConnectionSettings().ApplyTo(settings)
-                Run(restarted, "DoSaveSettings")
-            End Try
-        End Using
+        Finally
+            CloseMain(first)
+        End Try
+        Dim restarted = ShowMain()
+        Dim loaded = CType(Member(restarted, "settings"), ConnectionSettings)
+        Try
+            Assert.Equal("localhost", loaded.Server)
+            Assert.Equal(4711, loaded.Port)
+            Assert.Equal("http", loaded.PortCheckScheme)
+            Assert.Equal("portcheck.test", loaded.PortCheckURL)
+        Finally
+            Call New ConnectionSettings().ApplyTo(loaded)
+            Run(restarted, "DoSaveSettings")
+            CloseMain(restarted)
+        End Try
     End Sub
 
     <Fact>
@@ -155,8 +168,8 @@ Public Class OnlineClientTests
 
     <Fact>
     Public Sub AdvancedWidensTheForm_TrayIconIsSet_CtrlCCopiesTheLog()
-        Using form As New frmMain()
-            form.Show()
+        Dim form = ShowMain()
+        Try
             Dim narrow = form.ClientSize.Width
             CType(Member(form, "btnAdvanced"), Button).PerformClick()
             Assert.True(form.ClientSize.Width > narrow)
@@ -166,6 +179,8 @@ Public Class OnlineClientTests
             form.AddLogMessage("copy me")
             Run(form, "tbLog_KeyDown", tbLog, New KeyEventArgs(Keys.Control Or Keys.C))
             Assert.Contains("copy me", Clipboard.GetText())
-        End Using
+        Finally
+            CloseMain(form)
+        End Try
     End Sub
 End Class

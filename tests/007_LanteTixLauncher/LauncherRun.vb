@@ -42,15 +42,25 @@ Public Class LauncherRun
     ''' <summary>The first X window whose name fits the pattern, once it is there (Nothing after 30 s).</summary>
     Public Function WaitWindow(pattern As String, Optional notId As String = Nothing) As String
         For i = 1 To 300
-            Dim id = XDoTool($"search --onlyvisible --name ""{pattern}""").Split({ChrW(10)}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault()
+            Dim id = Visible(pattern).FirstOrDefault()
             If id IsNot Nothing AndAlso id <> notId Then Return id
             Thread.Sleep(100)
         Next
         Return Nothing
     End Function
 
+    Private Shared Function Visible(pattern As String) As String()
+        Return XDoTool($"search --onlyvisible --name ""{pattern}""").Split({ChrW(10)}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    ''' <summary>Clicks a button until its window goes (a click that comes before the dialog takes input is lost).</summary>
     Public Sub Click(pattern As String)
-        XDoTool($"mousemove --window {WaitWindow(pattern)} 5 5 click 1")
+        Dim id = WaitWindow(pattern)
+        For i = 0 To 49
+            If i Mod 10 = 0 Then XDoTool($"mousemove --window {id} 5 5 click 1")
+            Thread.Sleep(100)
+            If Not Visible(pattern).Contains(id) Then Return
+        Next
     End Sub
 
     ''' <summary>The arguments of the started child (after its path), or Nothing while none runs.</summary>

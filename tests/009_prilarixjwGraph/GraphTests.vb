@@ -265,6 +265,23 @@ Public Class GraphTests
     End Sub
 
     <Fact>
+    Public Sub ExportLeavesTheChartAsItWas()
+        Using g As New TestGraph()
+            g.Series.AddSeries(Series.enumSeriesType.Line, Axis.enumAxisLocation.Primary, {0.0, 100}, {0.0, 100})
+            g.ZoomTo(1, 2, 3, 4, 5, 6)
+            Dim t = GetType(jwGraphControl).Assembly.GetType("prilarix.jwGraph.UserInterface.Forms.GraphImageExport.GraphExportSetupDialog+ChartState")
+            Dim state = Activator.CreateInstance(t, g)
+            ' What the export does before rendering:
+            g.DoOverrideChartArea = True
+            g.OverrideChartAreaRectangle = New Rectangle(0, 0, 2000, 1000)
+            g.DoAutoScale()
+            t.GetMethod("Restore").Invoke(state, {g})
+            Assert.False(g.DoOverrideChartArea)
+            Assert.Equal({1.0, 2, 3, 4}, {g.XAxis.Minimum, g.XAxis.Maximum, g.Y1Axis.Minimum, g.Y1Axis.Maximum})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ContextMenuSwitchesTheMouseAction()
         Using g As New TestGraph()
             g.ClickMenu("Drag")

@@ -145,7 +145,6 @@ Public Class ElementTestInterface
         Next
 
         newT = New TLM_T_TestFunctions()
-        ' The shared flag stays True after this method returns.
         TLM_T_TestFunctions.TestInverse = True
 
         tests = newT.GetTests
@@ -170,6 +169,9 @@ Public Class ElementTestInterface
             Dim result = New TestResult(kvp.Key, frequencies, newResults)
             results.Add(result)
         Next
+        ' The shared flags are reset, so later users get the plain impedance tests.
+        TLM_T_TestFunctions.TestInverse = False
+        TLM_Z_TestFunctions.TestInverse = False
     End Sub
 
     Private Class TestResult

@@ -134,6 +134,12 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property ItemOK() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("ItemOK", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
         Friend ReadOnly Property LanteTix3_CS_Icon_256_v4() As Global.System.Drawing.Icon
             Get
                 Return CType(ResourceManager.GetObject("LanteTix3_CS_Icon_256_v4", resourceCulture), Global.System.Drawing.Icon)

@@ -16,7 +16,7 @@ Public Class EISModelPreview
         ' Built once with the font at construction time and reused for every failure.
         failImage = New Bitmap(100, 30)
         Using graphics As Graphics = Global.System.Drawing.Graphics.FromImage(failImage)
-            graphics.DrawString("Invalid model", Font, Brushes.Black, New Point(1, 1))
+            graphics.DrawString("Invalid model", Font, Brushes.Black, New Drawing.Point(1, 1))
         End Using
 
         AddHandler PictureBox1.Click, AddressOf HandlePbClick
@@ -124,7 +124,7 @@ Public Class EISModelPreview
             Dim bounds = provider.GetElementBounds(parsedModel, ImageScale, DrawNames)
             For Each item In bounds
                 Dim rect As ModelRendering.Rectangle = item.Key
-                Dim location As Point = args.Location
+                Dim location As Drawing.Point = args.Location
                 ' Edges count as hits; every rectangle containing the point raises the event.
                 If location.X >= rect.Left AndAlso location.X <= rect.Right AndAlso location.Y >= rect.Top AndAlso location.Y <= rect.Bottom Then
                     Dim element As CircuitElement(Of Double) = item.Value

@@ -1,6 +1,5 @@
 Imports System.ComponentModel
 Imports quasaNia.jwToolTypes
-
 Imports quasaNia.GeneralTools
 Namespace EISModels.Controls.ModelLibrary
 Public Class ModelList

@@ -324,14 +324,14 @@ contLoop:
                     newPoint.Time = pointRaw.GetDouble(438)
                 End If
 
-                ' Tag 11 is scaled by 1/1000, while tags 8 and 76 are taken as they are. The first
-                ' tag present wins.
+                ' Tags 11, 8 and 76 all hold mA and are scaled by 1/1000 to A. The first tag present
+                ' wins.
                 If pointRaw.HasValue(11) Then
                     newPoint.Current = pointRaw.GetDouble(11) / 1000
                 ElseIf pointRaw.HasValue(8) Then
-                    newPoint.Current = pointRaw.GetDouble(8)
+                    newPoint.Current = pointRaw.GetDouble(8) / 1000
                 ElseIf pointRaw.HasValue(76) Then
-                    newPoint.Current = pointRaw.GetDouble(76)
+                    newPoint.Current = pointRaw.GetDouble(76) / 1000
                 End If
                 If pointRaw.HasValue(507) Then
                     newPoint.TCUtemp = pointRaw.GetDouble(507)

@@ -149,8 +149,8 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     psession = serializer.Deserialize(Of PalmSenseData.psessionDataRoot)(New JsonTextReader(New StringReader(jsonstring)))
                     Dim settings As New JsonSerializerSettings()
                 Catch ex As Exception
-                    ' A parse failure yields Nothing rather than an empty result.
-                    Return Nothing
+                    ' A parse failure yields an empty result.
+                    Return New FileFormat.FileFormatResult
                 End Try
             End Using
 
