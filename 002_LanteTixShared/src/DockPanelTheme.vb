@@ -16,5 +16,28 @@ Public Class MyDockPanelTheme
         Next
         Extender.FloatWindowFactory = New MyFloatWindowFactory
         Extender.DockPaneCaptionFactory = New MyDockpaneCaptionFactory
+        Extender.AutoHideStripFactory = New BackAutoHideStripFactory(Extender.AutoHideStripFactory)
     End Sub
+
+    ''' <summary>
+    ''' The auto-hide strip spans the whole panel and relies on its Region to let the panes show
+    ''' through, which Mono's Windows Forms does not honour; kept behind the dock windows, it only
+    ''' shows at the free edges.
+    ''' </summary>
+    Private Class BackAutoHideStripFactory
+        Implements DockPanelExtender.IAutoHideStripFactory
+
+        Private ReadOnly inner As DockPanelExtender.IAutoHideStripFactory
+
+        Public Sub New(inner As DockPanelExtender.IAutoHideStripFactory)
+            Me.inner = inner
+        End Sub
+
+        Public Function CreateAutoHideStrip(panel As DockPanel) As AutoHideStripBase Implements DockPanelExtender.IAutoHideStripFactory.CreateAutoHideStrip
+            Dim strip = inner.CreateAutoHideStrip(panel)
+            AddHandler strip.ParentChanged, Sub(sender, e) strip.SendToBack()
+            AddHandler strip.Layout, Sub(sender, e) strip.SendToBack()
+            Return strip
+        End Function
+    End Class
 End Class

@@ -69,6 +69,7 @@ Public Class jwGraphControl
     Private WithEvents tooltipTimer As New Timer()
     Private updateCount As Integer
     Private autoScaleActive As Boolean = True
+    Private autoScalePending As Boolean
     Private styleObject As clsGraphObject
     Private lastInnerChartArea As Rectangle = Rectangle.Empty
     Private lastLegendRect As RectangleF = RectangleF.Empty
@@ -243,7 +244,7 @@ Public Class jwGraphControl
     Public Property LegendHotkeyEnabled As Boolean = True
     Public Property UseLegacyZooming As Boolean
     Public Property UseYAxisZoomOffset As Boolean
-    ''' <summary>Milliseconds the mouse rests on a datapoint before its tooltip shows.</summary>
+    ''' <summary>Milliseconds a datapoint's tooltip stays (0 = no tooltips).</summary>
     Public Property DatapointShowDelay As Integer = 500
 
     Public Property DoOverrideChartArea As Boolean
@@ -274,9 +275,12 @@ Public Class jwGraphControl
         If updateCount = 0 Then Invalidate()
     End Sub
 
-    ''' <summary>Called when series or their data change.</summary>
+    ''' <summary>
+    ''' Called when series or their data change. While autoscaling is on, the axes follow the data
+    ''' at the next paint, so adding many points one by one stays fast.
+    ''' </summary>
     Friend Sub OnDataChanged()
-        If autoScaleActive AndAlso EnableAutoscaling Then DoAutoScale(False)
+        If autoScaleActive AndAlso EnableAutoscaling Then autoScalePending = True
         If updateCount = 0 Then Invalidate()
     End Sub
 
@@ -302,6 +306,7 @@ Public Class jwGraphControl
                        FreeMarkers.Where(Function(m) m.YAxisType = loc).Select(Function(m) m.Y)), Nothing))
         Next
         If clearHistory Then zoomHistory.Clear()
+        autoScalePending = False
         Invalidate()
     End Sub
 
@@ -431,6 +436,7 @@ Public Class jwGraphControl
     ''' <summary>Paints the whole chart into bounds at the current ScalingFactor.</summary>
     Private Sub PaintChart(g As IGraphics, bounds As Rectangle, export As Boolean)
         Dim scale = CSng(ScalingFactor)
+        If autoScalePending Then DoAutoScale(False)
         g.SmoothingMode = If(HighQuality, SmoothingMode.HighQuality, SmoothingMode.HighSpeed)
         If bounds.Width > 0 AndAlso bounds.Height > 0 Then
             Using bg As New LinearGradientBrush(bounds, TopLeftColor, BottomRightColor, LinearGradientMode.ForwardDiagonal)
@@ -570,6 +576,7 @@ Public Class jwGraphControl
     End Function
 
     Private Sub RenderExport(g As IGraphics, size As Size, scale As Double)
+        If autoScalePending Then DoAutoScale(False)
         Dim oldScale = _ScalingFactor, oldArea = lastInnerChartArea
         Dim limits = AxisBoundSet.FromGraph(Me)
         Try
@@ -790,7 +797,7 @@ Public Class jwGraphControl
             Case Else
                 If DatapointShowDelay > 0 Then
                     tooltipTimer.Stop()
-                    tooltipTimer.Interval = DatapointShowDelay
+                    tooltipTimer.Interval = 400
                     tooltipTimer.Start()
                 End If
                 If LeftMouseAction = enLeftMouseAction.ErasePoint AndAlso EraserVisible Then Invalidate()
@@ -920,7 +927,7 @@ Public Class jwGraphControl
         If best Is Nothing Then Return
         Dim args As New DatapointDescriptionNeededEventArgs(Me, bestSeries, best, $"{bestSeries.LegendText}{vbNewLine}X = {best.X:G6}{vbNewLine}Y = {best.Y:G6}")
         RaiseEvent DatapointDescriptionNeeded(Me, args)
-        If Not args.Cancel Then toolTip.Show(args.Description, Me, mousePos.X + 12, mousePos.Y + 12, 5000)
+        If Not args.Cancel Then toolTip.Show(args.Description, Me, mousePos.X + 12, mousePos.Y + 12, DatapointShowDelay)
     End Sub
 #End Region
 

@@ -29,20 +29,30 @@ Public Class OnlineClientTests
         End While
     End Sub
 
+    ''' <summary>WCFListen holds its mutex while the service host is open.</summary>
+    Private Shared Function WcfHostOpen() As Boolean
+        Dim m As Mutex = Nothing
+        If Not Mutex.TryOpenExisting(WcfMutex, m) Then Return False
+        m.Dispose()
+        Return True
+    End Function
+
     ''' <summary>Shows a main form and waits until its WCF host is open.</summary>
     Private Shared Function ShowMain() As frmMain
         Dim form As New frmMain()
         form.Show()
-        Dim m As Mutex = Nothing
-        PumpUntil(Function() Mutex.TryOpenExisting(WcfMutex, m))
+        Dim sw = Stopwatch.StartNew()
+        PumpUntil(AddressOf WcfHostOpen)
+        Console.WriteLine("DBG open " & sw.ElapsedMilliseconds)
         Return form
     End Function
 
     ''' <summary>Closing releases the WCF host before the next form opens one.</summary>
     Private Shared Sub CloseMain(form As frmMain)
         If Not form.IsDisposed Then form.Close()
-        Dim m As Mutex = Nothing
-        PumpUntil(Function() Not Mutex.TryOpenExisting(WcfMutex, m))
+        Dim sw = Stopwatch.StartNew()
+        PumpUntil(Function() Not WcfHostOpen())
+        Console.WriteLine("DBG close " & sw.ElapsedMilliseconds)
         Thread.Sleep(300)
     End Sub
 
@@ -72,8 +82,7 @@ Public Class OnlineClientTests
     <Fact>
     Public Sub WcfService_HostOpens_ReportsNoGroups_AndShutsDownTheForm()
         Dim form = ShowMain()
-        Dim m As Mutex = Nothing
-        Assert.True(Mutex.TryOpenExisting(WcfMutex, m))
+        Assert.True(WcfHostOpen())
         Assert.Null(form.GetConnectedStatus())
         Dim shutdown = Task.Run(Sub() form.Shutdown())
         PumpUntil(Function() shutdown.IsCompleted AndAlso form.IsDisposed)

@@ -129,8 +129,9 @@ Public Class GraphTests
             Assert.Equal({1.0, 2, 3, 4}, {g.XAxis.Minimum, g.XAxis.Maximum, g.Y1Axis.Minimum, g.Y1Axis.Maximum})
             g.ZoomOutFull()
             Assert.Equal({-1.0, 11, -6, 6}, {g.XAxis.Minimum, g.XAxis.Maximum, g.Y1Axis.Minimum, g.Y1Axis.Maximum})
-            ' While autoscaling is on, new data rescales the axes.
+            ' While autoscaling is on, new data rescales the axes at the next paint.
             g.Series(0).AddPoint(New Datapoint(20, 5))
+            g.Render().Dispose()
             Assert.Equal(22, g.XAxis.Maximum, 6)
         End Using
     End Sub

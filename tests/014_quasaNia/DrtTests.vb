@@ -55,7 +55,7 @@ Public Class DrtTests
         Assert.True(drt.Success)
         Dim g = drt.ResultDRT_SmoothFreqs
         Dim iMax = Array.IndexOf(g(1), g(1).Max())
-        Assert.InRange(Math.Log10(g(0)(iMax)), -3.5, -1.8)
+        Assert.InRange(Math.Log10(g(0)(iMax)), -3.2, -2.8)
         Assert.InRange(drt.Result_R, 9.0, 11.0)
 
         Dim kk = ImpedanceKramersKronigTransformation.GetRealToImagTransformation(d, 25, False)

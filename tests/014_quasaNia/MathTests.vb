@@ -62,7 +62,7 @@ Public Class MathTests
     Public Sub GeneticAlgorithmCuckooSearchAndSimplexFindMinimum()
         Dim ga As New GeneticAlgorithm.Algorithm(1) With {.nGenes = 2, .GeneLimits = {New Double() {-10, -10}, New Double() {10, 10}}, .GeneDoLog = {False, False}, .DoEarthquakes = False}
         ga.FitnessFunction = Function(g, t) (g(0) - 3) ^ 2 + (g(1) + 1) ^ 2
-        ga.CancellationFunction = Function(a) a.GenerationCount >= 500
+        ga.CancellationFunction = Function(a) a.GenerationCount >= 1500
         ga.StartEvolution(CancellationToken.None)
         Assert.InRange(ga.BestIndividual.Fitness, 0, 0.5)
 

@@ -33,6 +33,7 @@ Public Class NetTests
             End Using
         Finally
             server.Stop()
+            IO.Directory.Delete(dir, True)
         End Try
     End Sub
 

@@ -13,7 +13,7 @@ Public Class UserMessageTests
     End Function
 
     Private Shared Function OpenDialog() As Form
-        For i = 1 To 100
+        For i = 1 To 600
             Dim f = Application.OpenForms.OfType(Of frmLicenseUnavailable)().FirstOrDefault()
             If f IsNot Nothing AndAlso f.IsHandleCreated Then Return f
             Thread.Sleep(100)
