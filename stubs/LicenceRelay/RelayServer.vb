@@ -19,13 +19,19 @@ Public Class RelayServer
     Private ReadOnly listener As TcpListener
     Private ReadOnly certificate As X509Certificate2
 
-    ''' <summary>Port 0 takes any free port; Port tells which after Start.</summary>
-    Public Sub New(port As Integer)
+    ''' <summary>
+    ''' Port 0 takes any free port; Port tells which after Start. Without a certificate the relay
+    ''' shows its own (relay.pfx).
+    ''' </summary>
+    Public Sub New(port As Integer, Optional certificate As X509Certificate2 = Nothing)
         listener = New TcpListener(IPAddress.Loopback, port)
-        Using s = GetType(RelayServer).Assembly.GetManifestResourceStream("relay.pfx"), ms As New MemoryStream()
-            s.CopyTo(ms)
-            certificate = New X509Certificate2(ms.ToArray(), "")
-        End Using
+        If certificate Is Nothing Then
+            Using s = GetType(RelayServer).Assembly.GetManifestResourceStream("relay.pfx"), ms As New MemoryStream()
+                s.CopyTo(ms)
+                certificate = New X509Certificate2(ms.ToArray(), "")
+            End Using
+        End If
+        Me.certificate = certificate
     End Sub
 
     Public ReadOnly Property Port As Integer

@@ -134,4 +134,55 @@ Public Class FileFormatTests
         AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra.First(Function(s) s.Metadata.First(Function(m) m.Name = "CellConnection").Value = 1))
     End Sub
 
+    Private Shared Function Tabbed(ParamArray lines As String()) As String
+        Return String.Join(vbCrLf, lines.Select(Function(l) l.Replace("|", vbTab))) & vbCrLf
+    End Function
+
+    <Fact>
+    Public Sub GamryReadsZCurveAndVoltages()
+        Dim r = Read(Tabbed("EXPLAIN", "VDC|POTEN|0.5|T|DC &Voltage (V)", "VAC|QUANT|10|AC Voltage (mV rms)", "ZCURVE|TABLE",
+                            "|Pt|Freq|Zreal|Zimag", "|#|Hz|ohm|ohm", "|0|1000|10|-1", "|1|100|12|-3"), "GamryDTA")
+        AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra.Single)
+        Assert.Equal(0.01, r.Spectra(0).Metadata.First(Function(m) m.Name = "ACVoltage").Value, 9)
+    End Sub
+
+    <Fact>
+    Public Sub ZPlotReadsColumnsAndAveragesBias()
+        Dim r = Read("ZPLOT2 ASCII" & vbCrLf & "Freq(Hz) Ampl Bias Time(Sec) Z'(a) Z''(b)" & vbCrLf & "End Comments" & vbCrLf &
+                     "1000 0.01 0.4 1 10 -1" & vbCrLf & "100 0.01 0.6 2 12 -3" & vbCrLf, "ZPlotZ")
+        AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra.Single)
+        Assert.Equal(0.5, r.Spectra(0).Metadata.First(Function(m) m.Name = "DCVoltage").Value, 9)
+    End Sub
+
+    <Fact>
+    Public Sub CircuitSimulator3ConvertsEachTripleToImpedance()
+        Dim r = Read(Tabbed("Circuit Simulator 3 Export", "Model", "Frequency / Hz|Z' / Ohm|Z'' / Ohm|Frequency / Hz|C' / F|C'' / F",
+                            "1000|10|-1|1|0.001|0", "100|12|-3|||"), "CircuitSimExport3")
+        AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra(0))
+        AssertSpectrum({{1, 0, -1 / (2 * Math.PI * 0.001)}}, r.Spectra(1))
+    End Sub
+
+    <Fact>
+    Public Sub DigatronReadsMilliohms()
+        Dim r = Read("Step;ActFreq;Zreal1;Zimg1" & vbCrLf & "1;1000;10;-1" & vbCrLf & "2;100;12;-3" & vbCrLf, "DigatronCSV")
+        AssertPoints({{100, 0.012, -0.003}, {1000, 0.01, -0.001}}, r.RawData.Single.Datapoints.Select(Function(p) p.Datapoint.Impedance))
+    End Sub
+
+    <Fact>
+    Public Sub NovocontrolPermittivityWithoutCellIsFlippedAndEpsOnly()
+        Dim r = Read(Tabbed("a,b,c", "Sample", "Fixed value(s)  Temp.  x=25", "Freq. [Hz]|Eps'|Eps''", "1|2|1"), "NovocontrolExport")
+        Dim raw = r.RawData.Single
+        Assert.True(raw.IsEpsOnlySpectrum)
+        ' ε = 2 - 1i, Z = 1 / (i ω ε) with ω = 2π.
+        AssertPoints({{1, 1 / (10 * Math.PI), -2 / (10 * Math.PI)}}, raw.Datapoints.Select(Function(p) p.Datapoint.Impedance))
+    End Sub
+
+    <Fact>
+    Public Sub MtLabReadsDataSectionsInTheGivenFieldOrder()
+        Dim r = Read(String.Join(vbCrLf, "[General_Settings]", "Program=MT-Lab V1.2", "Freq - ReZ - ImZ - Temp=1", "SignalAmplitudeAC=0.01",
+                                 "[Data_1]", "P1=1000;10;-1;25", "P2=100;12;-3;27", ""), "BiologicMTLab")
+        AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra.Single)
+        Assert.Equal(26, r.Spectra(0).Metadata.First(Function(m) m.Name = "Temperature").Value, 9)
+    End Sub
+
 End Class

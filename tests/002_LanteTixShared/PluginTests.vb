@@ -32,6 +32,10 @@ Public Class PluginTests
         Assert.Equal(5, axes.GetTool("Magnitude").GetValue(10, 3, -4, impedance), 12)
         Assert.Equal(-4, axes.GetTool("Imaginary part").GetValue(10, 3, -4, impedance), 12)
         Assert.Equal(10, axes.GetTool("Frequency").GetValue(10, 3, -4, impedance), 12)
+        Dim admittance = New ToolProvider(Of LanteTixPlugin_TransferFunction)().GetTool("Admittance").ConvertValue(10, 3, -4)
+        Assert.Equal(0.16, admittance.Imaginary, 12)
+        Dim fit = New ToolProvider(Of LanteTixPlugin_ResultEvaluator)().GetTool("1st order: Linear Fit").GetInitialValues({1, 2, 3}, {3, 5, 7})
+        Assert.Equal({2.0, 1.0}, fit.Select(Function(v) Math.Round(v, 9)))
     End Sub
 
     Private Const WeightModeSource As String =

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Security.Cryptography.X509Certificates
 Imports System.Threading
 Imports IxnoTor
 Imports Xunit
@@ -41,9 +42,7 @@ Public Class OnlineClientTests
     Private Shared Function ShowMain() As frmMain
         Dim form As New frmMain()
         form.Show()
-        Dim sw = Stopwatch.StartNew()
         PumpUntil(AddressOf WcfHostOpen)
-        Console.WriteLine("DBG open " & sw.ElapsedMilliseconds)
         Return form
     End Function
 
@@ -51,32 +50,45 @@ Public Class OnlineClientTests
     Private Shared Sub CloseMain(form As frmMain)
         If Not form.IsDisposed Then form.Close()
         Dim sw = Stopwatch.StartNew()
-        PumpUntil(Function() Not WcfHostOpen())
-        Console.WriteLine("DBG close " & sw.ElapsedMilliseconds)
-        Thread.Sleep(300)
+        PumpUntil(Function() sw.ElapsedMilliseconds > 500)
     End Sub
 
-    <Fact>
-    Public Sub SignIn_IsRefusedByTheRelay()
-        Dim relay As New LicenceRelay.RelayServer(0)
-        Dim refused As New List(Of String)
+    ''' <summary>Signs in at a relay on loopback; returns the client and the relay's refusals.</summary>
+    Private Shared Function SignIn(certificate As X509Certificate2, log As List(Of String), refused As List(Of String)) As OnlineClient
+        Dim relay As New LicenceRelay.RelayServer(0, certificate)
         AddHandler relay.Refused, Sub(u) refused.Add(u)
         relay.Start()
         Try
-            Dim log As New List(Of String)
             Dim client As New OnlineClient()
             AddHandler client.LogUpdate, Sub(s, e) log.Add(e.Message)
             Dim settings As New ConnectionSettings With {.Server = "localhost", .Port = relay.Port}
             Dim cred As New UserCredentials With {.Username = "demo", .Password = "secret", .IPToOpen = "203.0.113.7"}
             client.Connect(cred, settings, CancellationToken.None)
-            ' The TLS handshake passed the root check, then the relay answered NOTAUTHENTICATED.
-            Assert.Equal(OnlineClient.ConnectionResult.WrongAuthentication, client.LastConnectionResult)
-            Assert.Equal(OnlineClient.ConnectionStatus.Disconnected, client.Connected)
-            Assert.Contains("Connection attempt failed: Login credentials are wrong", log)
-            Assert.Equal({"demo"}, refused)
+            Return client
         Finally
             relay.Stop()
         End Try
+    End Function
+
+    <Fact>
+    Public Sub SignIn_IsRefusedByTheRelay()
+        Dim log As New List(Of String), refused As New List(Of String)
+        Dim client = SignIn(Nothing, log, refused)
+        ' The TLS handshake passed the root check, then the relay answered NOTAUTHENTICATED.
+        Assert.Equal(OnlineClient.ConnectionResult.WrongAuthentication, client.LastConnectionResult)
+        Assert.Equal(OnlineClient.ConnectionStatus.Disconnected, client.Connected)
+        Assert.Contains("Connection attempt failed: Login credentials are wrong", log)
+        Assert.Equal({"demo"}, refused)
+    End Sub
+
+    <Fact>
+    Public Sub SignIn_ACertificateNotSignedByTheShippedRoot_IsRefusedBeforeLogin()
+        Dim foreign As New X509Certificate2(IO.Path.Combine(AppContext.BaseDirectory, "Data", "foreign.pfx"), "")
+        Dim log As New List(Of String), refused As New List(Of String)
+        Dim client = SignIn(foreign, log, refused)
+        Assert.Equal(OnlineClient.ConnectionResult.Error, client.LastConnectionResult)
+        Assert.Contains(log, Function(l) l.StartsWith("Server certificate could not be validated"))
+        Assert.Empty(refused)
     End Sub
 
     <Fact>

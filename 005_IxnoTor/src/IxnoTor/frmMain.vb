@@ -1262,11 +1262,11 @@ Public Class frmMain
         Await RunAllTests()
     End Function
 
-    Public Sub ShowConnectionHelp() Implements IOnlineClient.ShowConnectionHelp
+    Public Async Sub ShowConnectionHelp() Implements IOnlineClient.ShowConnectionHelp
         If Me.InvokeRequired Then
             Me.Invoke(Sub() ShowConnectionHelp())
         Else
-            Dim help = DoRunConnectionHelp()
+            Await DoRunConnectionHelp()
         End If
     End Sub
 

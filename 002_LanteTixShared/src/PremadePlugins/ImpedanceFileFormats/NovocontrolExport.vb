@@ -229,6 +229,9 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
             For i As Integer = nThisLine + 1 To lines.Count - 1
                 Dim lsRes() As String = Split(lines(i), vbTab)
+                ' A line without all columns (such as the empty one after the last line break) is
+                ' skipped.
+                If lsRes.Length <= columns.Values.Max Then Continue For
                 Dim values As New List(Of Double)
                 For j As Integer = 0 To converter.RequiredInformation.Count - 1
                     ' Values are collected in the order of converter.RequiredInformation, which

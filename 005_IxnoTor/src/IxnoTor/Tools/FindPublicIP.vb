@@ -38,7 +38,7 @@ Namespace IxnoTor.Tools
 
         Private Shared Function GetWebResponse(url As String, ipPreference As FindIPMode) As String
 
-            ' Auto returns here, so the forced-family path below runs only for ForceIPv4 or
+            ' NoIPPreference returns here, so the forced-family path below runs only for ForceIPv4 or
             ' ForceIPv6.
             If ipPreference = FindIPMode.NoIPPreference Then
                 ' Let the OS pick a IP address to use for the web lookup
