@@ -1,7 +1,10 @@
-' The host's window: shows a read spectrum as a Nyquist plot in 002's JwGraphGS and opens the model
-' builder, the model library and the element tests from its menu.
+' The host's window: shows a read spectrum as a Nyquist plot in 002's JwGraphGS and opens 002's
+' dialogs from its menu (model builder, library, element tests, graph styles and settings, axis value,
+' the circuit tools on 014's chains, licences).
 Imports LanteTix.MathNG.EISModels
 Imports LanteTix_SDK.Common
+Imports LanteTix_SDK.Plugins
+Imports clsChainProvider = quasaNia.EquivalentCircuitv2.clsChainProvider
 Imports LanteTix_Shared.EISModels
 Imports LanteTix_Shared.EISModels.Controls.ModelBuilder
 Imports LanteTix_Shared.EISModels.Controls.ModelLibrary
@@ -33,7 +36,35 @@ Public Class SpectrumWindow
         Dim models = DirectCast(menu.Items.Add("Models"), ToolStripMenuItem)
         models.DropDownItems.Add("Model builder...", Nothing, AddressOf ShowModelBuilder)
         models.DropDownItems.Add("Select from library...", Nothing, AddressOf ShowLibrary)
-        models.DropDownItems.Add("Element tests...", Nothing, Sub() Call New LanteTix_Shared.ElementTests.ElementTestInterface().Show(Me))
+        models.DropDownItems.Add("Element tests...", Nothing, AddressOf ShowElementTests)
+        Dim graphMenu = DirectCast(menu.Items.Add("Graph"), ToolStripMenuItem)
+        graphMenu.DropDownItems.Add("Graph styles...", Nothing, AddressOf ShowStyles)
+        graphMenu.DropDownItems.Add("Global graph settings...", Nothing, Sub() ShowControl("Global graph settings", New LanteTix_Shared.UserInterface.GlobalGraphSettingsControl))
+        graphMenu.DropDownItems.Add("Axis value...", Nothing, Sub()
+                                                                  Dim axes As New LanteTix_Shared.Tools.ToolProvider(Of LanteTixPlugin_AxisValue)
+                                                                  Using dlg As New LanteTix_Shared.frmSelectAxisValue
+                                                                      If dlg.ShowDialog(Me, axes, axes.GetTool("Frequency"), True) = DialogResult.OK Then status.Text = "Axis value: " & dlg.SelectedTool.Name
+                                                                  End Using
+                                                              End Sub)
+        Dim circuits = DirectCast(menu.Items.Add("Circuits"), ToolStripMenuItem)
+        circuits.DropDownItems.Add("CPE selector...", Nothing, Sub() Call New LanteTix_Shared.CPESelector(New List(Of String) From {"R-(R)(P)"}, New clsChainProvider).ShowDialog(Me))
+        circuits.DropDownItems.Add("Element selector...", Nothing, Sub() Call New LanteTix_Shared.ElementSelector(New List(Of String) From {"R-(R)(C)"}, New clsChainProvider).ShowDialog(Me))
+        circuits.DropDownItems.Add("Model styler...", Nothing, Sub()
+                                                                   Dim styler As New LanteTix_Shared.LanteTixUI.ModelStyler.ModelStyler
+                                                                   styler.Setup(New clsChainProvider, "R-(R)(C)", library, userLibrary)
+                                                                   ShowControl("Model styler", styler)
+                                                               End Sub)
+        circuits.DropDownItems.Add("Expression generator...", Nothing, Sub()
+                                                                           Dim generator As New LanteTix_Shared.LanteTixUI.ExpressionGenerator.ExpressionGeneratorControl
+                                                                           generator.Initialize(New clsChainProvider().ChainFromString("R-(R)(C)"))
+                                                                           ShowControl("Expression generator", generator)
+                                                                       End Sub)
+        Dim help = DirectCast(menu.Items.Add("Help"), ToolStripMenuItem)
+        help.DropDownItems.Add("Licences", Nothing, Sub()
+                                                        Dim licences As New LanteTix_Shared.UserInterface.LicenseContextMenu
+                                                        licences.SetParent(Me)
+                                                        licences.Show(Me, New Point(100, 40))
+                                                    End Sub)
         Controls.Add(graph)
         Controls.Add(status)
         Controls.Add(menu)
@@ -47,6 +78,31 @@ Public Class SpectrumWindow
             builder.Setup(provider, library, userLibrary)
             If f.ShowDialog(Me) = DialogResult.OK Then status.Text = "Model: " & builder.Model
         End Using
+    End Sub
+
+    Private Sub ShowControl(title As String, ctl As Control)
+        Dim f As New Form With {.Text = title, .Size = New Size(800, 550)}
+        ctl.Dock = DockStyle.Fill
+        f.Controls.Add(ctl)
+        f.Show(Me)
+    End Sub
+
+    Private Sub ShowStyles(sender As Object, e As EventArgs)
+        Dim styles As New LanteTix_Shared.GraphStylesv2.StyleManagement.StyleProvider(IO.Path.Combine(IO.Path.GetTempPath(), "ReadSpectrum-styles.json"))
+        Try
+            styles.LoadStyles()
+        Catch ex As LanteTix_Shared.GraphStylesv2.StyleManagement.StyleProviderFileNotFoundException
+            ' No saved styles yet: the premade ones are offered.
+        End Try
+        Dim library As New LanteTix_Shared.GraphStylesv2.StyleManagement.StyleLibraryControl
+        library.Initialize(styles, New LanteTix_Shared.GraphStylesv2.Designers.GraphStyleControlFactory)
+        ShowControl("Graph styles", library)
+    End Sub
+
+    Private Sub ShowElementTests(sender As Object, e As EventArgs)
+        Dim tests As New LanteTix_Shared.ElementTests.ElementTestInterface With {.StartPosition = FormStartPosition.CenterParent}
+        tests.StartTests(Nothing)
+        tests.Show(Me)
     End Sub
 
     Private Sub ShowLibrary(sender As Object, e As EventArgs)

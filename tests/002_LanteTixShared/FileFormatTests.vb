@@ -185,4 +185,41 @@ Public Class FileFormatTests
         Assert.Equal(26, r.Spectra(0).Metadata.First(Function(m) m.Name = "Temperature").Value, 9)
     End Sub
 
+    <Fact>
+    Public Sub ZViewReadsCommaRowsAndQuotedMetadata()
+        Dim r = Read(Tabbed("""ZPlotW Data File: Version 2""", """Temp: 25""", """  Freq(Hz)  Ampl  Bias  Time(Sec)  Z'(a)  Z''(b)  """,
+                            "1000,0.01,0.5,1,10,-1", "100,0.01,0.5,2,12,-3"), "ZViewZ")
+        AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra.Single)
+        Assert.Equal(25, r.Spectra(0).Metadata.First(Function(m) m.Name = "Temp").Value)
+    End Sub
+
+    <Fact>
+    Public Sub OrigalysUsesHeaderLettersAsColumnsAndFlips()
+        Dim r = Read(Tabbed("Origalys", "FYX", "Pot. Dynamic EIS (Impedance)", "25", "1", "1", "x", "x", "2", "1000|10|1", "100|12|3"), "OrigalysCRV")
+        AssertPoints({{100, 12, -3}, {1000, 10, -1}}, r.RawData.Single.Datapoints.Select(Function(p) p.Datapoint.Impedance))
+    End Sub
+
+    <Fact>
+    Public Sub ZahnerIsmReadsBigEndianArraysAndInfoStrings()
+        Dim ms As New MemoryStream
+        Dim write = Sub(b As Byte()) ms.Write(b, 0, b.Length)
+        Dim bigEndian = Function(b As Byte()) b.Reverse.ToArray
+        write(BitConverter.GetBytes(&HFFFFFFFF0000L))
+        write(bigEndian(BitConverter.GetBytes(1)))
+        ' f, |Z|, phase (rad), one more array, then one Int16 per point.
+        For Each v In {1000.0, 100, 10, 10, 0, -Math.PI / 4, 0, 0}
+            write(bigEndian(BitConverter.GetBytes(v)))
+        Next
+        write(New Byte(3) {})
+        ' Twelve strings with swapped letter case: 2 = DC voltage, 3 = current, 4 = temperature.
+        For Each t In {"", "", "0.5 v", "0.001 a", "25 +-0.1", "", "", "", "", "", "", ""}
+            write(bigEndian(BitConverter.GetBytes(CShort(t.Length))))
+            write(Encoding.ASCII.GetBytes(t))
+        Next
+        Dim raw = Read(ms.ToArray, "ZahnerISM").RawData.Single
+        AssertPoints({{100, 10 / Math.Sqrt(2), -10 / Math.Sqrt(2)}, {1000, 10, 0}}, raw.Datapoints.Select(Function(p) p.Datapoint.Impedance))
+        Assert.Equal(0.5, raw.Datapoints(0).Metadata.First(Function(m) m.Name = "DCVoltage").Value, 9)
+        Assert.Equal(25, raw.Datapoints(0).Metadata.First(Function(m) m.Name = "Temperature").Value, 9)
+    End Sub
+
 End Class

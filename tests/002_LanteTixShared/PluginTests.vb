@@ -122,4 +122,17 @@ Public Class PluginTests
         Assert.False(merged.Single(Function(p) p.Filename.EndsWith("a.dll")).IsActive)
     End Sub
 
+    <Fact>
+    Public Sub ReorderByTauSortsRcGroupsByTimeConstant()
+        Dim s As New ImpedanceSpectrum
+        s.Analysis.Model = "R-(R)(C)-(R)(C)"
+        For Each v In {1.0, 10, 0.001, 100, 0.00001}
+            s.Analysis.Parameters.Add(New Fitparameter("p", False, v, 0))
+        Next
+        Dim reorder = New ToolProvider(Of LanteTixPlugin_DataManipulation2)().GetTool("ReorderElementsByTau")
+        reorder.ManipulateSpectraAsync({s}, ExecutionMode.StandaloneRun, Nothing, Threading.CancellationToken.None).Wait()
+        ' τ = 1e-3 s now comes before τ = 1e-2 s.
+        Assert.Equal({1.0, 100, 0.00001, 10, 0.001}, s.Analysis.Parameters.Select(Function(p) p.Value))
+    End Sub
+
 End Class

@@ -53,10 +53,18 @@ Public Class RxBaseForm3
         StartPosition = FormStartPosition.CenterScreen
         DialogResult = DialogResult.Cancel
 
-        ' Captured once here and afterwards changed only by OnDpiChanged; DPICurrent queries fresh
+        ' Captured once here and afterwards changed only by HandleDpiChanged; DPICurrent queries fresh
         ' each time.
         dpi_val = LanteTixUICommon.GetDPI(Me)
         dpi_scale = LanteTixUICommon.GetDPIScale(Me)
+
+        ' Form.DpiChanged (.NET Framework 4.7) is missing in Mono's Windows Forms, where overriding
+        ' OnDpiChanged keeps the class from loading; the handler is therefore bound by reflection.
+        Dim dpiEvent = GetType(Form).GetEvent("DpiChanged")
+        If dpiEvent IsNot Nothing Then
+            Dim handler = GetType(RxBaseForm3).GetMethod(NameOf(HandleDpiChanged), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            dpiEvent.AddEventHandler(Me, [Delegate].CreateDelegate(dpiEvent.EventHandlerType, Me, handler))
+        End If
     End Sub
 
     Protected Property UseFastResize As Boolean
@@ -81,11 +89,11 @@ Public Class RxBaseForm3
         End If
     End Sub
 
-    Protected Overrides Sub OnDpiChanged(e As DpiChangedEventArgs)
-        MyBase.OnDpiChanged(e)
-        dpi_val = e.DeviceDpiNew
+    Private Sub HandleDpiChanged(sender As Object, e As EventArgs)
+        Dim dpiNew As Integer = CObj(e).DeviceDpiNew
+        dpi_val = dpiNew
         ' Relative to 96 DPI; 144 DPI gives 1.5.
-        dpi_scale = e.DeviceDpiNew / 96.0F
+        dpi_scale = dpiNew / 96.0F
     End Sub
 
     Protected Overrides Sub OnResize(e As EventArgs)
