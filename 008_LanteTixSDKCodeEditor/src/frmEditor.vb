@@ -66,6 +66,23 @@ Public Class frmEditor
         IsChanged = True
     End Sub
 
+    ' The dock panel learns the active document from window focus hooks, which Mono lacks;
+    ' suspending and resuming its layout makes it read the shown document again, so the ribbon
+    ' acts on the document in view.
+    Private Sub RefreshActiveDocument()
+        If DockPanel Is Nothing OrElse IsDisposed Then Return
+        DockPanel.SuspendLayout(True)
+        DockPanel.ResumeLayout(True, True)
+    End Sub
+
+    Private Sub frmEditor_DockStateChanged(sender As Object, e As EventArgs) Handles Me.DockStateChanged
+        If IsHandleCreated Then BeginInvoke(New Action(AddressOf RefreshActiveDocument))
+    End Sub
+
+    Private Sub Scintilla1_Enter(sender As Object, e As EventArgs) Handles Scintilla1.Enter
+        RefreshActiveDocument()
+    End Sub
+
     Private Sub UpdateCaption()
         Text = IO.Path.GetFileName(If(_filename, "")) & If(_isChanged, " *", "")
         ToolTipText = _filename

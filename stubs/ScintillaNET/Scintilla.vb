@@ -61,8 +61,8 @@ Namespace ScintillaNET
         Inherits Control
 
         Private ReadOnly box As New TextBox With {.Multiline = True, .ScrollBars = ScrollBars.Both, .WordWrap = False,
-            .AcceptsTab = True, .AcceptsReturn = True, .Dock = DockStyle.Fill, .BorderStyle = BorderStyle.None, .HideSelection = False}
-        Private ReadOnly lineMargin As New Panel With {.Dock = DockStyle.Left, .Width = 0}
+            .AcceptsTab = True, .AcceptsReturn = True, .BorderStyle = BorderStyle.None, .HideSelection = False}
+        Private ReadOnly lineMargin As New Panel With {.Width = 0}
         Private ReadOnly _styles As New Dictionary(Of Integer, Style)
         Private ReadOnly _margins As New List(Of Margin)
 
@@ -149,12 +149,21 @@ Namespace ScintillaNET
         Friend Sub UpdateMargin()
             Dim m = _margins(0)
             lineMargin.Width = If(m.Type = MarginType.Number, m.Width, 0)
+            PerformLayout()
             lineMargin.Invalidate()
+        End Sub
+
+        ' The margin on the left, the text box in the rest.
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            lineMargin.SetBounds(0, 0, lineMargin.Width, ClientSize.Height)
+            box.SetBounds(lineMargin.Width, 0, Math.Max(0, ClientSize.Width - lineMargin.Width), ClientSize.Height)
+            MyBase.OnLayout(e)
         End Sub
 
         Private Sub PaintLineNumbers(sender As Object, e As PaintEventArgs)
             e.Graphics.Clear(SystemColors.Control)
-            Dim first = box.GetLineFromCharIndex(box.GetCharIndexFromPosition(New Point(1, 1)))
+            Dim topChar = box.GetCharIndexFromPosition(New Point(1, 1))
+            Dim first = box.Text.Substring(0, Math.Max(0, Math.Min(topChar, box.TextLength))).Count(Function(c) c = vbLf)
             Dim lineHeight = box.Font.Height
             Dim count = Lines.Count
             Dim y = 1

@@ -24,6 +24,10 @@ Public Class ExportAndElementTests
             AddCalculatedColumn(DirectCast(data, Double()), "Value", New MathParserNet.Parser, contents("Value"), res)
             Return res
         End Function
+        Public Overrides ReadOnly Property SupportsMultiFileExport As Boolean = True
+        Public Overrides Function GetColumnsMultiFile(data As Object, contents As ContentCollection) As List(Of List(Of Column))
+            Return DirectCast(data, Double()).Select(Function(v) GetColumns(New Double() {v}, contents)).ToList
+        End Function
     End Class
 
     <Fact>
@@ -34,6 +38,34 @@ Public Class ExportAndElementTests
         Assert.Equal({"505", "-995"}, exp.GetColumns(New Double() {0.5, -1}, contents).Single.Items)
         contents("Value").Formula = ""
         Assert.Equal({"0.5"}, exp.GetColumns(New Double() {0.5}, contents).Single.Items)
+    End Sub
+
+    Private Shared Function Lines(text As String) As IEnumerable(Of String)
+        Return text.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Trim)
+    End Function
+
+    <Fact>
+    Public Sub ExportDialogCopiesOrWritesTheChosenExportersColumns()
+        Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString)).FullName
+        Using dlg As New ExportInterface
+            dlg.Initialize(New List(Of ExporterBase) From {New ValueExporter}, Function() New Double() {0.5, -1}, ExportInterface.GetDefaultFunctionSymbols)
+            dlg.Show()
+            Application.DoEvents()
+            dlg.NumberFormat = ExporterBase.enDecimalFormat.Invariant
+            Dim button = Function(name As String) UiTests.Find(Of Button)(dlg, name)
+            UiTests.Click(button("btnNext"))
+            UiTests.Click(button("btnFinishToClip"))
+            Assert.Equal({"Value", "0.5", "-1"}, Lines(Clipboard.GetText))
+            UiTests.AnswerSaveDialog(IO.Path.Combine(dir, "all.txt"))
+            UiTests.Click(button("btnFinishToFile"))
+            Assert.Equal({"Value", "0.5", "-1"}, Lines(IO.File.ReadAllText(IO.Path.Combine(dir, "all.txt"))))
+            ' One file per value, numbered after the chosen name.
+            UiTests.AnswerSaveDialog(IO.Path.Combine(dir, "each.txt"))
+            UiTests.Click(button("btnFinishToMultiFiles"))
+            Assert.Equal({"Value", "-1"}, Lines(IO.File.ReadAllText(IO.Path.Combine(dir, "each_1.txt"))))
+            Assert.Equal(3, IO.Directory.GetFiles(dir).Length)
+        End Using
+        IO.Directory.Delete(dir, True)
     End Sub
 
     <Fact>

@@ -3,6 +3,8 @@ Imports System.Text
 Imports LanteTix_SDK.Common
 Imports LanteTix_SDK.Common.FileFormat
 Imports LanteTix_Shared.PremadePlugins.ImpedanceFileFormats
+Imports EcoChemie.Autolab
+Imports EcoChemie.Shared
 Imports Xunit
 
 ' Each reader is picked and run as the host does: FileFormatToolProvider.GetCorrectTool on the
@@ -26,18 +28,18 @@ Public Class FileFormatTests
     End Function
 
     ' f, Z', Z'' of each point, sorted by frequency.
-    Private Shared Sub AssertPoints(expected As Double(,), actual As IEnumerable(Of EISValue))
+    Private Shared Sub AssertPoints(expected As Double(,), actual As IEnumerable(Of EISValue), Optional digits As Integer = 9)
         Dim pts = actual.OrderBy(Function(p) p.Frequency).ToList
         Assert.Equal(expected.GetLength(0), pts.Count)
         For i = 0 To pts.Count - 1
-            Assert.Equal(expected(i, 0), pts(i).Frequency, 9)
-            Assert.Equal(expected(i, 1), pts(i).Real, 9)
-            Assert.Equal(expected(i, 2), pts(i).Imaginary, 9)
+            Assert.Equal(expected(i, 0), pts(i).Frequency, digits)
+            Assert.Equal(expected(i, 1), pts(i).Real, digits)
+            Assert.Equal(expected(i, 2), pts(i).Imaginary, digits)
         Next
     End Sub
 
-    Private Shared Sub AssertSpectrum(expected As Double(,), s As ImpedanceSpectrum)
-        AssertPoints(expected, Enumerable.Range(0, s.Data.Count).Select(Function(i) s.Data(i).Impedance))
+    Private Shared Sub AssertSpectrum(expected As Double(,), s As ImpedanceSpectrum, Optional digits As Integer = 9)
+        AssertPoints(expected, Enumerable.Range(0, s.Data.Count).Select(Function(i) s.Data(i).Impedance), digits)
     End Sub
 
     <Fact>
@@ -220,6 +222,132 @@ Public Class FileFormatTests
         AssertPoints({{100, 10 / Math.Sqrt(2), -10 / Math.Sqrt(2)}, {1000, 10, 0}}, raw.Datapoints.Select(Function(p) p.Datapoint.Impedance))
         Assert.Equal(0.5, raw.Datapoints(0).Metadata.First(Function(m) m.Name = "DCVoltage").Value, 9)
         Assert.Equal(25, raw.Datapoints(0).Metadata.First(Function(m) m.Name = "Temperature").Value, 9)
+    End Sub
+
+    <Fact>
+    Public Sub HcDllReadsOneSpectrumPerTemperatureWithTheCellConstant()
+        Dim r = Read(Tabbed("hcDLL Automatized Conductivity Measurement", "#Cell Constant", "Value [1/cm]: 0.5", "#Sample Measurement", "Fit Overview", "",
+                            "Mean Sample Temperature [K]", "Data Point Count", "", "x", "x", "298|2", "303|1", "", "Measurement Overview", "",
+                            "measured Frequency", "measured Impedance, real part", "measured Impedance, imaginary part", "", "Measurement ID 0",
+                            "1000|10|1", "100|12|3", "-", "10|20|5"), "hcDLL")
+        AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra(0))
+        AssertSpectrum({{10, 20, -5}}, r.Spectra(1))
+        Assert.Equal(303, r.Spectra(1).Metadata.First(Function(m) m.Name = "Temperature").Value)
+        Assert.Equal(0.5, r.Spectra(1).Metadata.First(Function(m) m.Name = "Thickness").Value)
+    End Sub
+
+    <Fact>
+    Public Sub CircuitSimulator2ReadsEveryTripleIntoOneRawSet()
+        Dim raw = Read(Tabbed("LanteTix Circuit Simulation Export", "Model", "Frequency / Hz|Z'|Z''|Frequency / Hz|Y'|Y''",
+                              "1000|10|-1|1|0.1|0", "100|12|-3|10|0.05|0"), "CircuitSimExport2").RawData.Single
+        Assert.Equal(2, raw.NoDatapointsPerSpectrum)
+        AssertPoints({{1, 10, 0}, {10, 20, 0}, {100, 12, -3}, {1000, 10, -1}}, raw.Datapoints.Select(Function(p) p.Datapoint.Impedance))
+    End Sub
+
+    ' A Novocontrol binary file: signature, constants at offsets shifted by s, the value list of
+    ' each variable at 166 + t (here one: the frequencies 1 and 10 Hz, tag 1), then what tail writes.
+    Private Shared Function Novocontrol(signature As String, version As Byte(), s As Integer, t As Integer, tail As Action(Of BinaryWriter)) As Byte()
+        Dim ms As New MemoryStream
+        Dim w As New BinaryWriter(ms)
+        w.Write(Encoding.ASCII.GetBytes(signature)) : w.Write(version)
+        w.Seek(40 + s, SeekOrigin.Begin) : w.Write(0.01F)
+        w.Seek(106 + s, SeekOrigin.Begin) : w.Write(2.0F) : w.Write(0.1F)
+        w.Seek(122 + s, SeekOrigin.Begin) : w.Write(0.5F)
+        w.Seek(146 + s, SeekOrigin.Begin) : w.Write(1S)
+        w.Seek(166 + t, SeekOrigin.Begin) : w.Write(2) : w.Write(0) : w.Write(1.0F) : w.Write(10.0F) : w.Write(0S)
+        tail(w)
+        ' Matrix rows {Cp, Rp}.
+        w.Write(0.0F) : w.Write(10.0F) : w.Write(CSng(1 / (200 * Math.PI))) : w.Write(10.0F)
+        Return ms.ToArray
+    End Function
+
+    <Fact>
+    Public Sub NovocontrolBinaryFilesGiveParallelRcPointsAndCellMetadata()
+        Dim eps = Novocontrol("NOVOCONTROL DK-RESULTS", {&H91, 9}, 0, 0, Sub(w)
+                                                                               w.Seek(292, SeekOrigin.Begin) : w.Write(0)
+                                                                               w.Seek(329, SeekOrigin.Begin) : w.Write(2) : w.Write(2) : w.Write(0L)
+                                                                           End Sub)
+        Dim dcd = Novocontrol("NOVOCONTROL DC-RESULTS", {&HDE, 2}, 10, 12, Sub(w)
+                                                                               w.Seek(326, SeekOrigin.Begin) : w.Write(386S) : w.Write(2) : w.Write(2)
+                                                                               w.Write(397S) : w.Write(0) : w.Write(0S)
+                                                                           End Sub)
+        For Each file In {(eps, "NovocontrolEPS"), (dcd, "NovocontrolDCD")}
+            Dim raw = Read(file.Item1, file.Item2).RawData.Single
+            ' Z = 1 / (1/Rp + iωCp): 10 Ω at 1 Hz, 10 / (1 + i) at 10 Hz.
+            AssertPoints({{1, 10, 0}, {10, 5, -5}}, raw.Datapoints.Select(Function(p) p.Datapoint.Impedance), 5)
+            Assert.Equal(2, raw.NoDatapointsPerSpectrum)
+            ' Diameter 2 gives the area π.
+            Assert.Equal(Math.PI, raw.Datapoints(1).Metadata.First(Function(m) m.Name = "Area").Value, 5)
+            Assert.Equal(0.5, raw.Datapoints(1).Metadata.First(Function(m) m.Name = "DCVoltage").Value, 5)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub BiologicMprSkipsOtherModulesAndSplitsTheDataByCycle()
+        Dim ms As New MemoryStream
+        Dim w As New BinaryWriter(ms)
+        Dim text = Sub(t As String) w.Write(Encoding.ASCII.GetBytes(t))
+        text("BIO-LOGIC MODULAR FILE" & ChrW(&H1A) & New String(" "c, 25)) : w.Write(0)
+        ' A settings module, skipped by its length, then a version 0 data module: point count,
+        ' column count, tags (f, Re Z, -Im Z, Ewe as floats, cycle, <I> in mA as doubles), points at 100.
+        text("MODULE" & "VMP set".PadRight(35)) : w.Write(4) : w.Write(0) : text("01/01/20") : w.Write(0)
+        text("MODULE" & "VMP data".PadRight(35)) : w.Write(100 + 5 * 32) : w.Write(0) : text("01/01/20")
+        w.Write(5) : w.Write(CByte(6)) : w.Write(New Byte() {32, 37, 38, 6, 24, 11}) : w.Write(New Byte(88) {})
+        ' The first point has f = 0 and is dropped.
+        For Each p In {({0.0, 0, 0, 0, 1}), ({1000.0, 10, 1, 0.4, 1}), ({100.0, 12, 3, 0.6, 1}), ({1000.0, 20, 2, 0.5, 2}), ({100.0, 22, 4, 0.5, 2})}
+            For k = 0 To 3 : w.Write(CSng(p(k))) : Next
+            w.Write(p(4)) : w.Write(1.0)
+        Next
+        Dim r = Read(ms.ToArray, "BiologicMPR Universal")
+        Assert.Equal(2, r.Spectra.Count)
+        AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra(0))
+        AssertSpectrum({{100, 22, -4}, {1000, 20, -2}}, r.Spectra(1))
+        Assert.Equal(0.5, r.Spectra(0).Metadata.First(Function(m) m.Name = "DCVoltage").Value, 6)
+        Assert.Equal(0.001, r.Spectra(0).Metadata.First(Function(m) m.Name = "Current").Value, 9)
+    End Sub
+
+    <Fact>
+    Public Sub NovaNoxReadsThroughNoxLoaderElseScansTheBytes()
+        Dim meas As New FIAMeasurement With {.Name = "FIA", .Frequency = New List(Of Double) From {1000, 100},
+            .H_Real = New List(Of Double) From {10, 12}, .H_Imaginary = New List(Of Double) From {1, 3}}
+        Dim proc As New ProcedureDescription With {.ExecCommand = New FIAMeasurement With {.Name = "Main",
+            .Commands = {New FIAMeasurement With {.Name = "FIAMeasPotentiostatic", .Commands = {meas}}}}}
+        Dim ms As New MemoryStream
+        Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(ms, proc)
+        Dim dir = Environment.CurrentDirectory
+        ' NoxLoader.dll is looked for in the current folder.
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Try
+            AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, Read(ms.ToArray, "NovaNox").Spectra.Single)
+            ' NoxLoader fails on this one; the byte scan finds n, the indices 1..n and three blocks of
+            ' 10-byte records, each after 08 06: f, Z' and -Z''.
+            Dim scan As New MemoryStream
+            Dim w As New BinaryWriter(scan)
+            w.Write(Encoding.ASCII.GetBytes("EcoChemie.Shared.ProcedureDescription")) : w.Write(3) : w.Write(CByte(0))
+            For Each v In {1.0, 2, 3} : w.Write(v) : Next
+            For Each block In {({1000.0, 100, 10}), ({10.0, 12, 15}), ({1.0, 3, 5})}
+                w.Write(New Byte() {8, 6})
+                For Each v In block : w.Write(v) : w.Write(0S) : Next
+            Next
+            Dim raw = Read(scan.ToArray, "NovaNox").RawData.Single
+            AssertPoints({{10, 15, -5}, {100, 12, -3}, {1000, 10, -1}}, raw.Datapoints.Select(Function(p) p.Datapoint.Impedance))
+        Finally
+            Environment.CurrentDirectory = dir
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub IdentifyOnlyFormatsAreRecognised()
+        ' VersaStudio .PAR files are recognised but give no data.
+        Assert.Empty(Read("[Application]" & vbCrLf & "Name=VersaStudio" & vbCrLf, "VersaStudio").Spectra)
+        Dim file = Path.GetTempFileName
+        For Each rev In {17S, 20S}
+            Using w As New BinaryWriter(IO.File.Create(file))
+                w.Write(9S) : w.Write(rev) : w.Write("EISFILE") : w.Write(New Byte(20) {})
+            End Using
+            Assert.Equal(rev = 17, LanteTix_Shared.FileHandling.FileFormats.clsRelaxEISLegacy.IdentifyFile(file))
+        Next
+        IO.File.Delete(file)
     End Sub
 
 End Class

@@ -27,12 +27,6 @@ Public Class EditorTests
         End Get
     End Property
 
-    Private Shared ReadOnly Property Active As frmEditor
-        Get
-            Return CType(Main.DockPanel1.ActiveDocument, frmEditor)
-        End Get
-    End Property
-
     Private Shared ReadOnly Property Log As String
         Get
             Return Appforms.frmCompilation.Scintilla1.Text
@@ -46,12 +40,13 @@ Public Class EditorTests
     Private Shared Function Open(p As PluginCode) As frmEditor
         Dim ed = frmEditor.FromPluginCode(p)
         ed.Show(Main.DockPanel1, WeifenLuo.WinFormsUI.Docking.DockState.Document)
+        Application.DoEvents()
         Return ed
     End Function
 
     <Fact>
     Public Sub Start_ShowsLogPaneAndBlankVBPlugin()
-        Dim ed = Main.DockPanel1.Documents.OfType(Of frmEditor).First()
+        Dim ed = Main.DockPanel1.Documents.OfType(Of frmEditor).First
         Assert.Equal("MyPlugin.xml", ed.Filename)
         Assert.Equal(PluginCode.eLanguage.VB, ed.Language)
         Assert.Contains("Public Class MyPlugin", ed.Code)
@@ -92,7 +87,7 @@ Public Class EditorTests
             row.Selected = True
             Find(Of RadioButton)(sel, If(vb, "rbVB", "rbCS")).Checked = True
             Find(Of TextBox)(sel, "tbName").Text = "My ""plugin""-2"
-            Find(Of TextBox)(sel, "TbDescription").Text = "Converts \ things"
+            Find(Of TextBox)(sel, "TextBox1TbDescription").Text = "Converts \ things"
             Dim doc = GetNewDocument(dlg.TemplateCode)
             Assert.Equal("My_plugin2", doc.NameStub)
             Assert.Equal(If(vb, PluginCode.eLanguage.VB, PluginCode.eLanguage.CS), doc.Language)
@@ -136,7 +131,7 @@ Public Class EditorTests
             Find(Of TextBox)(wiz, "tbCalcCode").Text = "1/(P0*(j*2*PI*f)^P1)"
             nextBtn.PerformClick()
         End Using
-        Dim ed = Active
+        Dim ed = Main.DockPanel1.Documents.OfType(Of frmEditor).Last
         Assert.Equal("Cole_element", ed.NameStub)
         Assert.Equal(PluginCode.eLanguage.VB, ed.Language)
         Assert.Contains("Inherits LanteTixPlugin_CircuitElement2", ed.Code)
@@ -164,11 +159,13 @@ Public Class EditorTests
     <Fact>
     Public Sub CheckCode_LogsSuccessOrTheErrors()
         Dim ed = Open(GetClearDocument.ToPluginCode)
+        Assert.Same(ed, Main.DockPanel1.ActiveDocument)
         Main.rbbCheck.PerformClick()
         Assert.EndsWith(PluginCode.SuccessMessage, Log.Trim)
         ed.Code = ed.Code.Replace("Inherits LanteTixPlugin_Generic", "Inherits NoSuchBase")
+        Dim before = Log.Length
         Main.rbbCheck.PerformClick()
-        Assert.Contains("NoSuchBase", Log.Substring(Log.LastIndexOf("Test Compilation started")))
+        Assert.Contains("NoSuchBase", Log.Substring(before))
     End Sub
 
     <Fact>

@@ -110,10 +110,8 @@ Public Class CircuitSimulatorExport2
                 If colIndex >= parts.Count Then Exit For
 
                 If parts(colIndex) = "Frequency / Hz" AndAlso IsReal(parts(colIndex + 1)) AndAlso IsImag(parts(colIndex + 2)) Then
-                    ' Starts at row 3, skipping the first three rows of every column.
-                    ' noOfDatapoints below subtracts the same 3, so both values must change
-                    ' together.
-                    For i = 3 To d(0).Count - 1
+                    ' The legacy import keeps only all-numeric rows, so every row of d is a data row.
+                    For i = 0 To d(0).Count - 1
                         ' Only rows with a non-positive frequency are dropped. NaN in the real or
                         ' imaginary column is not filtered here.
                         If d(colIndex)(i) > 0 Then
@@ -152,10 +150,10 @@ Public Class CircuitSimulatorExport2
                 End If
                 If colIndex >= parts.Count Then Exit For
             Next
-            ' Every spectrum is taken to have the same length. For example, 53 rows in d give 50
+            ' Every spectrum is taken to have the same length. For example, 50 rows in d give 50
             ' points, and the host splits the combined list after every 50 datapoints, so each
             ' triple ends up as one spectrum.
-            noOfDatapoints = d(0).Count - 3
+            noOfDatapoints = d(0).Count
             rawData.SplitMode = FileFormat.SplitMode.NumberOfPoints
             rawData.NoDatapointsPerSpectrum = noOfDatapoints
             rawData.AutomaticSplitAfterSplitMode = True
