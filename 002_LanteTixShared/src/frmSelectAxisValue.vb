@@ -57,7 +57,7 @@ Public Class frmSelectAxisValue
 
     Private Sub Initialize()
         dgvAvailableValues.AutoGenerateColumns = False
-        bds = New GeneralTools.SafeBindingsource
+        bds = New AxisValueBindingSource
         list = New BindingList(Of LanteTixPlugin_AxisValue)
         bds.DataSource = list
         dgvAvailableValues.DataSource = bds
@@ -138,4 +138,13 @@ Public Class frmSelectAxisValue
         ErrorProvider1.SetIconAlignment(cbLogarithmic, ErrorIconAlignment.MiddleLeft)
         ErrorProvider1.SetIconPadding(cbLogarithmic, 10)
     End Sub
+
+    ' The plug-ins are of different classes; the grid reads them all through the base class's properties
+    ' (Mono would take those of the first item's own class).
+    Private Class AxisValueBindingSource
+        Inherits GeneralTools.SafeBindingsource
+        Public Overrides Function GetItemProperties(listAccessors As PropertyDescriptor()) As PropertyDescriptorCollection
+            Return TypeDescriptor.GetProperties(GetType(LanteTixPlugin_AxisValue), {New BrowsableAttribute(True)})
+        End Function
+    End Class
 End Class

@@ -160,6 +160,7 @@ Public Class EditorTests
     Public Sub CheckCode_LogsSuccessOrTheErrors()
         Dim ed = Open(GetClearDocument.ToPluginCode)
         Assert.Same(ed, Main.DockPanel1.ActiveDocument)
+        Assert.True(ed.Pane.Controls.OfType(Of WeifenLuo.WinFormsUI.Docking.DockPaneStripBase).Single.Height > 0)
         Main.rbbCheck.PerformClick()
         Assert.EndsWith(PluginCode.SuccessMessage, Log.Trim)
         ed.Code = ed.Code.Replace("Inherits LanteTixPlugin_Generic", "Inherits NoSuchBase")
