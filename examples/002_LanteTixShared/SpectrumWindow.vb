@@ -9,6 +9,7 @@ Imports LanteTix_Shared.EISModels
 Imports LanteTix_Shared.EISModels.Controls.ModelBuilder
 Imports LanteTix_Shared.EISModels.Controls.ModelLibrary
 Imports LanteTix_Shared.ImpedanceGraphing
+Imports LibraryFile = quasaNia.EquivalentCircuitv2.ModelLibrary.LibraryFile
 Imports prilarix.jwGraph
 
 Public Class SpectrumWindow

@@ -7,6 +7,7 @@ Imports LanteTix_Shared.EISModels.Controls.TLM
 Imports LanteTix_Shared.GraphStylesv2
 Imports LanteTix_Shared.GraphStylesv2.Designers
 Imports LanteTix_Shared.ImpedanceGraphing
+Imports LibraryFile = quasaNia.EquivalentCircuitv2.ModelLibrary.LibraryFile
 Imports Xunit
 
 ' Dialogs and controls driven as a user would, on the X display of the test run.

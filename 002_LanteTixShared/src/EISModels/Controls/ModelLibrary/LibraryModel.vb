@@ -1,5 +1,6 @@
 Imports System.Text
 Imports System.Xml.Serialization
+Imports quasaNia.EquivalentCircuitv2.ModelLibrary
 
 Namespace EISModels.Controls.ModelLibrary
 <XmlRoot("LibraryModel"), Serializable()>

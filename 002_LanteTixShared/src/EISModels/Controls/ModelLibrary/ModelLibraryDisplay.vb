@@ -1,6 +1,7 @@
 Imports System.ComponentModel
 Imports System.Text
 Imports quasaNia.GeneralTools
+Imports quasaNia.EquivalentCircuitv2.ModelLibrary
 
 Namespace EISModels.Controls.ModelLibrary
 Public Class ModelLibraryDisplay
