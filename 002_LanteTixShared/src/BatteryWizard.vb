@@ -199,7 +199,7 @@ Public Class BatteryWizard
             Dim highest4 = dat(1).OrderBy(Function(d) Math.Abs(d - re)).First
 
             Dim i4 = dat(1).ToList.IndexOf(highest4)
-            Dim cdl1 = 1 / (dat(0)(i4) * 2 * Math.PI * dat(1)(i4))
+            Dim cdl1 = 1 / (dat(0)(i4) * 2 * Math.PI * cell1)
             parVals.Add(cdl1)
 
             names.Add("DL Capacitance")

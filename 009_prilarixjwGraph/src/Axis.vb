@@ -63,7 +63,7 @@ Public MustInherit Class Axis
 
     Public Property TickCalculationMode As TickCalculationModes = TickCalculationModes.NumberOfTicks
     Public Property nTicks As Integer = 5
-    Public Property nMinorTicks As Integer = 1
+    Public Property nMinorTicks As Integer = 4
     Public Property TickDistance As Double = 1
     Public Property TickDistanceStart As Double = 0
     Public Property UseExactSteps As Boolean

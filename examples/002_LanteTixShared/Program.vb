@@ -26,9 +26,10 @@ Module Program
             Environment.Exit(1)
         End If
         Dim result = reader.GetData(file, True)
-        ' The host splits raw data sets by their SplitMode; here each raw set is taken as one spectrum.
+        ' The host splits raw data sets by their SplitMode; here each raw set is taken as one spectrum, and
+        ' sets without points (a file the reader could not read) are skipped.
         Dim spectra = result.Spectra.ToList
-        spectra.AddRange(result.RawData.Select(Function(raw) New ImpedanceSpectrum(raw.Datapoints.Select(Function(p) p.Datapoint))))
+        spectra.AddRange(result.RawData.Where(Function(raw) raw.Datapoints.Count > 0).Select(Function(raw) New ImpedanceSpectrum(raw.Datapoints.Select(Function(p) p.Datapoint))))
         Console.WriteLine($"{file}: read by {reader.Name}, {spectra.Count} spectra")
 
         Dim weightMode = weights.GetTool("Proportional Weighting")
@@ -49,6 +50,8 @@ Module Program
 
         If window Then
             Application.EnableVisualStyles()
+            ' The program's graph settings, which each JwGraphGS takes over.
+            LanteTix_Shared.ImpedanceGraphing.GlobalGraphSettings.SetDefaults()
             Application.Run(New SpectrumWindow(IO.Path.GetFileName(file), spectra))
         End If
     End Sub

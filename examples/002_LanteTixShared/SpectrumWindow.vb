@@ -1,6 +1,6 @@
 ' The host's window: shows a read spectrum as a Nyquist plot in 002's JwGraphGS and opens 002's
 ' dialogs from its menu (model builder, library, element tests, graph styles and settings, axis value,
-' the circuit tools on 014's chains, licences).
+' the export dialog with its exporter SpectrumExporter, the circuit tools on 014's chains, licences).
 Imports LanteTix.MathNG.EISModels
 Imports LanteTix_SDK.Common
 Imports LanteTix_SDK.Plugins
@@ -19,10 +19,12 @@ Public Class SpectrumWindow
     Private ReadOnly library As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "models.xml")
     Private ReadOnly userLibrary As String = IO.Path.Combine(IO.Path.GetTempPath(), "ReadSpectrum-user-models.xml")
     Private ReadOnly status As New Label With {.Dock = DockStyle.Bottom, .Text = "Model: R-(R)(C)"}
+    Private ReadOnly shownSpectra As List(Of ImpedanceSpectrum)
 
     Public Sub New(title As String, spectra As IEnumerable(Of ImpedanceSpectrum))
         Text = title
         Size = New Size(900, 650)
+        shownSpectra = spectra.ToList
         Dim graph As New JwGraphGS With {.Dock = DockStyle.Fill}
         For Each s In spectra
             Dim points = Enumerable.Range(0, s.Data.Count).Select(Function(i) s.Data(i).Impedance).ToList
@@ -40,13 +42,17 @@ Public Class SpectrumWindow
         models.DropDownItems.Add("Element tests...", Nothing, AddressOf ShowElementTests)
         Dim graphMenu = DirectCast(menu.Items.Add("Graph"), ToolStripMenuItem)
         graphMenu.DropDownItems.Add("Graph styles...", Nothing, AddressOf ShowStyles)
-        graphMenu.DropDownItems.Add("Global graph settings...", Nothing, Sub() ShowControl("Global graph settings", New LanteTix_Shared.UserInterface.GlobalGraphSettingsControl))
+        graphMenu.DropDownItems.Add("Global graph settings...", Nothing, AddressOf ShowGlobalSettings)
         graphMenu.DropDownItems.Add("Axis value...", Nothing, Sub()
                                                                   Dim axes As New LanteTix_Shared.Tools.ToolProvider(Of LanteTixPlugin_AxisValue)
                                                                   Using dlg As New LanteTix_Shared.frmSelectAxisValue
                                                                       If dlg.ShowDialog(Me, axes, axes.GetTool("Frequency"), True) = DialogResult.OK Then status.Text = "Axis value: " & dlg.SelectedTool.Name
                                                                   End Using
                                                               End Sub)
+        graphMenu.DropDownItems.Add("Export spectra...", Nothing, Sub()
+                                                                      ' No spectra: the dialog's own "No data is available" message.
+                                                                      LanteTix_Shared.ExportInterface.ShowExportContents(Me, If(shownSpectra.Count > 0, shownSpectra, Nothing), New SpectrumExporter)
+                                                                  End Sub)
         Dim circuits = DirectCast(menu.Items.Add("Circuits"), ToolStripMenuItem)
         circuits.DropDownItems.Add("CPE selector...", Nothing, Sub() Call New LanteTix_Shared.CPESelector(New List(Of String) From {"R-(R)(P)"}, New clsChainProvider).ShowDialog(Me))
         circuits.DropDownItems.Add("Element selector...", Nothing, Sub() Call New LanteTix_Shared.ElementSelector(New List(Of String) From {"R-(R)(C)"}, New clsChainProvider).ShowDialog(Me))
@@ -81,11 +87,22 @@ Public Class SpectrumWindow
         End Using
     End Sub
 
-    Private Sub ShowControl(title As String, ctl As Control)
+    Private Function ShowControl(title As String, ctl As Control) As Form
         Dim f As New Form With {.Text = title, .Size = New Size(800, 550)}
         ctl.Dock = DockStyle.Fill
         f.Controls.Add(ctl)
         f.Show(Me)
+        Return f
+    End Function
+
+    ' Shows the program's values; on close they are written and every open JwGraphGS takes them over.
+    Private Sub ShowGlobalSettings(sender As Object, e As EventArgs)
+        Dim settings As New LanteTix_Shared.UserInterface.GlobalGraphSettingsControl
+        settings.InitializeStatic()
+        AddHandler ShowControl("Global graph settings", settings).FormClosed, Sub()
+                                                                                  settings.WriteSettings()
+                                                                                  GlobalGraphSettings.RequestGlobalUpdate()
+                                                                              End Sub
     End Sub
 
     Private Sub ShowStyles(sender As Object, e As EventArgs)

@@ -14,9 +14,18 @@ static class Program
             return 2;
         }
         using var stream = File.OpenRead(args[0]);
-        var type = DocumentIdentify.Identify(stream);
-        Console.WriteLine($"Type: {type}");
-        var workbook = DocumentReader.Read(stream, type);
+        Workbook workbook;
+        try
+        {
+            var type = DocumentIdentify.Identify(stream);
+            Console.WriteLine($"Type: {type}");
+            workbook = DocumentReader.Read(stream, type);
+        }
+        catch (BRILATOSpreadSheetException ex)
+        {
+            Console.Error.WriteLine(ex.Message);
+            return 1;
+        }
         foreach (var sheet in workbook.Worksheets)
         {
             Console.WriteLine($"Sheet {sheet.Index} '{sheet.Name}': {sheet.RowCount} rows, {sheet.MaxColumnCount} columns");

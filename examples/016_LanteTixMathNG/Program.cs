@@ -33,8 +33,8 @@ internal static class Program
         Console.WriteLine("Model: " + provider.Print(model));
         Console.WriteLine("Z(1 Hz) with default parameters: " + model.Impedance(1.0, defaults));
 
-        // A spectrum from parameters twice the defaults, fitted from the defaults.
-        var truth = defaults.Select(v => v * 2).ToArray();
+        // A spectrum from parameters twice the defaults, kept within their limits, fitted from the defaults.
+        var truth = parameters.Select(p => Math.Min(p.DefaultValue * 2, p.Limits.Maximum)).ToArray();
         var data = new List<CPoint<double>>();
         for (int i = 0; i <= 40; i++)
         {

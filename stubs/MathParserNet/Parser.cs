@@ -1,5 +1,6 @@
 // Stand-in for the MathParserNet library (not served): evaluates real expressions with + - * / ^,
-// parentheses, unary signs, named variables, the constants e and pi, and common functions
+// parentheses, unary signs, named variables, the constants e, pi and eps0 (those 002's formula help
+// offers; eps0 as 014's NaturalConstants.Eps0, F/m), and common functions
 // (sqrt, abs, exp, ln, log, log10, sin, cos, tan, asin, acos, atan, sinh, cosh, tanh, floor, ceiling,
 // round). Only the members that 002's ExporterBase calls.
 using System;
@@ -14,6 +15,7 @@ namespace MathParserNet
         {
             { "e", Math.E },
             { "pi", Math.PI },
+            { "eps0", 8.854187817e-12 },
         };
 
         private static readonly Dictionary<string, Func<double, double>> functions = new Dictionary<string, Func<double, double>>(StringComparer.OrdinalIgnoreCase)

@@ -1,6 +1,7 @@
 ' Stand-in for ScintillaNET (the Scintilla source-editing control for Windows Forms), which no
 ' package registry serves here. It holds only the members the LanteTix SDK Code Editor calls: a
-' multi-line Windows Forms text box with a line-number margin, styles that carry a font name and
+' multi-line Windows Forms rich text box (whose positions follow scrolling under Mono, where a plain
+' text box's do not) with a line-number margin, styles that carry a font name and
 ' size (StyleClearAll applies the default style's font to the text), and the text, append, scroll
 ' and measuring calls.
 Imports System.Drawing
@@ -60,8 +61,8 @@ Namespace ScintillaNET
     Public Class Scintilla
         Inherits Control
 
-        Private ReadOnly box As New TextBox With {.Multiline = True, .ScrollBars = ScrollBars.Both, .WordWrap = False,
-            .AcceptsTab = True, .AcceptsReturn = True, .BorderStyle = BorderStyle.None, .HideSelection = False}
+        Private ReadOnly box As New RichTextBox With {.Multiline = True, .ScrollBars = RichTextBoxScrollBars.Both, .WordWrap = False,
+            .AcceptsTab = True, .DetectUrls = False, .BorderStyle = BorderStyle.None, .HideSelection = False}
         Private ReadOnly lineMargin As New Panel With {.Width = 0}
         Private ReadOnly _styles As New Dictionary(Of Integer, Style)
         Private ReadOnly _margins As New List(Of Margin)
@@ -79,6 +80,7 @@ Namespace ScintillaNET
             AddHandler box.KeyUp, Sub() lineMargin.Invalidate()
             AddHandler box.MouseUp, Sub() lineMargin.Invalidate()
             AddHandler box.MouseWheel, Sub() lineMargin.Invalidate()
+            AddHandler box.VScroll, Sub() lineMargin.Invalidate()
             AddHandler lineMargin.Paint, AddressOf PaintLineNumbers
         End Sub
 
@@ -166,8 +168,10 @@ Namespace ScintillaNET
             Dim first = box.Text.Substring(0, Math.Max(0, Math.Min(topChar, box.TextLength))).Count(Function(c) c = vbLf)
             Dim lineHeight = box.Font.Height
             Dim count = Lines.Count
-            Dim y = 1
             Dim line = first
+            ' Each number at its line's place: the top line may be scrolled partly out of view.
+            Dim start = box.GetFirstCharIndexFromLine(line)
+            Dim y = If(start < 0, lineMargin.Height, box.GetPositionFromCharIndex(start).Y)
             While line < count AndAlso y < lineMargin.Height
                 TextRenderer.DrawText(e.Graphics, (line + 1).ToString, box.Font, New Rectangle(0, y, lineMargin.Width - 2, lineHeight),
                                       SystemColors.GrayText, TextFormatFlags.Right)

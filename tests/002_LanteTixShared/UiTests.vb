@@ -54,11 +54,14 @@ Public Class UiTests
     <Fact>
     Public Sub ModelBuilderTakesClickedGroupsAndLibraryModels()
         Dim builtin = Library(New LibraryModel With {.Model = "R-(R)(P)-W", .Group = "Mine"})
-        Using f As New Form, builder As New ModelBuilder With {.Dock = DockStyle.Fill}
+        Using f As New Form With {.Size = New Size(900, 600)}, builder As New ModelBuilder With {.Dock = DockStyle.Fill}
             f.Controls.Add(builder)
             builder.Setup(Provider, builtin, Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".xml"))
             f.Show()
             Assert.Equal("R-(R)(C)", builder.Model)
+            ' The element buttons show in full above the group buttons.
+            Dim elements = Find(Of FlowLayoutPanel)(builder, "flpMainButtons")
+            Assert.True(elements.Height >= elements.Controls(0).Bottom, "element area height: " & elements.Height)
             builder.Model = "R"
             Click(Find(Of Button)(builder, "btnRCpar"))
             Assert.Equal("R-(R)(C)", builder.Model)
@@ -99,6 +102,30 @@ Public Class UiTests
             Assert.Equal({"R-(R)(C)", "R-(R)(P)"}, dlg.GetSelectedModels.Select(Function(m) m.Model).OrderBy(Function(m) m))
         End Using
         IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub EveryLicenceEntryShowsItsText()
+        ' The menu reads Licenses/ beside the running program, here the test runner: the folder the
+        ' build puts beside this assembly is lent to it.
+        Dim dir = Path.Combine(Application.StartupPath, "Licenses")
+        Dim lent = Not Directory.Exists(dir)
+        FileIO.FileSystem.CopyDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Licenses"), dir, True)
+        Try
+            Using menu As New LanteTix_Shared.UserInterface.LicenseContextMenu
+                For Each item In menu.Items.OfType(Of ToolStripMenuItem).Where(Function(i) i.Enabled)
+                    Dim text = ""
+                    AnswerDialog(Function(f) f.Text = "License", Sub(f)
+                                                                     text = Find(Of RichTextBox)(f).Text
+                                                                     f.Close()
+                                                                 End Sub)
+                    item.PerformClick()
+                    Assert.StartsWith(item.Text, text)
+                Next
+            End Using
+        Finally
+            If lent Then Directory.Delete(dir, True)
+        End Try
     End Sub
 
     ' Acts on the next modal dialog that fits, as a user would, from a timer of its message loop.

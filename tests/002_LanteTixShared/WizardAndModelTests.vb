@@ -30,7 +30,10 @@ Public Class WizardAndModelTests
             Assert.Equal(1, r.ParameterValues(0), 5)
             Assert.Equal(10, r.ParameterValues(1), 5)
         Next
-        Assert.Equal("1", Result("Battery Non-Interactive").AdditionalInfos("Number of semi circles"))
+        Dim battery = Result("Battery Non-Interactive")
+        Assert.Equal("1", battery.AdditionalInfos("Number of semi circles"))
+        ' C from ωRC = 1 with the arc's R at its apex (ω = 100 s⁻¹).
+        Assert.Equal(1, battery.ParameterValues(2) * 1000, 5)
     End Sub
 
     <Fact>

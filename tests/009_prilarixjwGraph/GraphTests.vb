@@ -225,6 +225,21 @@ Public Class GraphTests
     End Sub
 
     <Fact>
+    Public Sub EveryMessageShowsInTheMessageBox()
+        ' The first note is the widest, so the box stays the same and only the second note's text can differ.
+        Dim draw = Function(second As String)
+                       Using g As New TestGraph()
+                           g.Messages.SetMessage("a", "The first note, the widest", 1)
+                           g.Messages.SetMessage("b", second, 0)
+                           Return g.Render()
+                       End Using
+                   End Function
+        Using x = draw("x"), o = draw("o")
+            Assert.True(Enumerable.Range(0, 400 * 300).Any(Function(i) x.GetPixel(i Mod 400, i \ 400) <> o.GetPixel(i Mod 400, i \ 400)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExportsPngAndSvgWithTheSeriesPath()
         Using g As New TestGraph()
             g.Series.AddSeries(Series.enumSeriesType.Line, Axis.enumAxisLocation.Primary, {1.0, 2, 3}, {1.0, 4, 2})

@@ -16,6 +16,11 @@ Public Class CircuitTests
     End Sub
 
     <Fact>
+    Public Sub ListsContainedElementsOnce()
+        Assert.Equal({"R", "C", "I"}, clsChainProvider.GetContainedElements("R-(R)(C)-I"))
+    End Sub
+
+    <Fact>
     Public Sub ComputesImpedanceOfModel()
         Dim c = provider.ChainFromString("R-(R)(C)")
         Dim p = {10.0, 100.0, 0.00001}

@@ -16,7 +16,7 @@ Namespace EquivalentCircuitv2
         ''' allowed because ForwardReplace puts the first three into strings before they are parsed.
         ''' </summary>
         Private Shared chainrx As Regex = New Regex("(?:\{(?'title'.*)\}_)?(?'chain'[a-zA-Z0-9\(\)\-,\[\]\*\+\=\#]*)")
-        Private Shared rx As Regex = New Regex("[A-Z][a-z0-9],\[\]*")
+        Private Shared rx As Regex = New Regex("[A-Z][a-z0-9,\[\]]*")
 
         Public Shared Function GetTitlePart(Input As String) As String
             If String.IsNullOrEmpty(Input) Then

@@ -58,7 +58,8 @@ Public Class FixedTreeview : Inherits TreeView
         lbl.Location = New Point(10, 10)
     End Sub
 
-    Private Sub FixedTreeview_ControlAdded(sender As Object, e As EventArgs) Handles Me.ListChanged
+    ' Mono sends no TVM_ messages, but invalidates the tree when its nodes change.
+    Private Sub FixedTreeview_ControlAdded(sender As Object, e As EventArgs) Handles Me.ListChanged, Me.Invalidated
         ' GetNodeCount(False) counts only root nodes.
         lbl.Visible = Me.GetNodeCount(False) = 0
     End Sub

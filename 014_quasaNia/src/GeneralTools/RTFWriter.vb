@@ -131,7 +131,7 @@ Namespace GeneralTools
             End If
 
             Dim sb As New StringBuilder()
-            sb.Append("\fs" & (font.SizeInPoints * 2).ToString())
+            sb.Append("\fs" & CInt(font.SizeInPoints * 2).ToString())
             If font.Bold Then
                 sb.Append("\b")
             Else

@@ -345,10 +345,6 @@ Class GraphExportSetupDialog
  
 
     ''' <summary>
-    ''' Holds the chart settings that ApplyGraphSettings changes, so the export can leave the chart
-    ''' as the user had it.
-    ''' </summary>
-    ''' <summary>
     ''' Opens the saved file with its associated program; where none is registered the file
     ''' stays saved and nothing is reported.
     ''' </summary>
@@ -359,6 +355,10 @@ Class GraphExportSetupDialog
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Holds the chart settings that ApplyGraphSettings changes, so the export can leave the chart
+    ''' as the user had it.
+    ''' </summary>
     Private Class ChartState
         Public Sub New(chart As jwGraphControl)
             Me.GraphBackColor = chart.GraphBackColor

@@ -53,7 +53,7 @@ Public Class TextStyledRenderer
     Sub DrawString(g As IGraphics, Text As String, Font As Font, Location As PointF)
         If String.IsNullOrEmpty(Text) Then Exit Sub
 
-        Dim lines = Split(Text, vbLf)
+        Dim lines = Split(Text.Replace(vbCrLf, vbLf), vbLf)
         If lines.Count = 1 Then
             DrawStringLine(g, Text, Font, Location)
         Else
@@ -133,7 +133,7 @@ Public Class TextStyledRenderer
         Return MeasureStringBounds(g, Text, Font, PointF.Empty)
     End Function
     Function MeasureStringBounds(g As IGraphics, Text As String, Font As Font, Location As PointF) As RectangleF
-        Dim lines = Split(Text, vbCrLf)
+        Dim lines = Split(Text.Replace(vbCrLf, vbLf), vbLf)
         If lines.Count = 1 Then
             Return MeasureStringBoundsLine(g, Text, Font, Location)
         Else
