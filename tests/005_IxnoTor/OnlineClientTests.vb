@@ -83,7 +83,7 @@ Public Class OnlineClientTests
 
     <Fact>
     Public Sub SignIn_ACertificateNotSignedByTheShippedRoot_IsRefusedBeforeLogin()
-        Dim foreign As New X509Certificate2(IO.Path.Combine(AppContext.BaseDirectory, "Data", "foreign.pfx"), "")
+        Dim foreign As New X509Certificate2(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(OnlineClientTests).Assembly.Location), "Data", "foreign.pfx"), "")
         Dim log As New List(Of String), refused As New List(Of String)
         Dim client = SignIn(foreign, log, refused)
         Assert.Equal(OnlineClient.ConnectionResult.Error, client.LastConnectionResult)

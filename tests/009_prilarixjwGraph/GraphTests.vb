@@ -229,6 +229,7 @@ Public Class GraphTests
         ' The first note is the widest, so the box stays the same and only the second note's text can differ.
         Dim draw = Function(second As String)
                        Using g As New TestGraph()
+                           g.MessageStyle.TextColor = Color.Red
                            g.Messages.SetMessage("a", "The first note, the widest", 1)
                            g.Messages.SetMessage("b", second, 0)
                            Return g.Render()
@@ -236,6 +237,8 @@ Public Class GraphTests
                    End Function
         Using x = draw("x"), o = draw("o")
             Assert.True(Enumerable.Range(0, 400 * 300).Any(Function(i) x.GetPixel(i Mod 400, i \ 400) <> o.GetPixel(i Mod 400, i \ 400)))
+            ' The text is drawn in the style's colour.
+            Assert.Contains(Enumerable.Range(0, 400 * 300).Select(Function(i) x.GetPixel(i Mod 400, i \ 400)), Function(c) c.R > 200 AndAlso c.G < 60 AndAlso c.B < 60)
         End Using
     End Sub
 

@@ -62,6 +62,7 @@ Public Class GraphMessageRenderer
                 End Using
 
                 textRenderer.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAliasGridFit
+                textRenderer.TextColor = style.TextColor
 
                 ' Text that no longer fits after the cut stays inside the border.
                 g.SetClip(rcBorder)
