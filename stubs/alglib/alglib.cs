@@ -243,7 +243,7 @@ public class alglib
         int n = a.GetLength(0);
         if (n != a.GetLength(1)) throw new alglibexception("rmatrixinverse: matrix is not square");
         var lu = Block(a, n, n).LU();
-        var inv = lu.Determinant == 0 ? null : lu.Inverse();
+        var inv = lu.U.Diagonal().Exists(d => d == 0) ? null : lu.Inverse();
         if (inv == null || !AllFinite(inv))
         {
             info = -3;
@@ -322,7 +322,7 @@ public class alglib
         rep = new densesolverreport();
         var lu = Block(a, n, n).LU();
         x = new double[n];
-        if (lu.Determinant == 0)
+        if (lu.U.Diagonal().Exists(d => d == 0))
         {
             info = -3;
             return;

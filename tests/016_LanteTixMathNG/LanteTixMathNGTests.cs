@@ -144,6 +144,14 @@ public class LanteTixMathNGTests
         }
         Assert.True(Worst(valid) < 0.01);
         Assert.True(Worst(distorted) > 0.1);
+        // With the default settings a noise-free spectrum takes so many time constants that the
+        // system's determinant underflows to 0, though the system is not singular.
+        var circuit = LanteTix().Parse("R-(R)(P)-(R)(C)");
+        var q = new[] { 10, 100, 2e-5, 0.9, 50, 1e-7 };
+        var clean = Enumerable.Range(0, 61).Select(i => Math.Pow(10, -2 + i * 0.12))
+            .Select(f => new CPoint<double>(f, circuit.Impedance(f, q), new Complex(1, 1))).ToList();
+        settings = new KKSettings { Algorithm = algorithm };
+        Assert.True(Worst(clean) < 0.001);
     }
 
     [Fact]
