@@ -13,10 +13,11 @@ public class InifileV2Tests
     public void ReadChangeWriteAndReadAgain()
     {
         var path = Path.GetTempFileName();
-        File.WriteAllText(path, "; head\n[Server]\nAddress=old\n; note\n[Other]\nx=1=2\n");
+        File.WriteAllText(path, "; head\n[Server]\nAddress=old\nAllow=[local]\n; note\n[Other]\nx=1=2\n");
         var ini = Inifile_v2.FromFile(path);
         Assert.Equal(new[] { "Server", "Other" }, ini.GetSectionTitles());
         Assert.Equal("2", ini.Section("Other").Entries.GetValue("x=1"));   // greedy key, as written
+        Assert.Equal("[local]", ini.Section("Server").Entries.GetValue("Allow"));
         ini.Section("Server").Entries.SetOrAddValue("Address", "new");
         ini.Section("Server").Entries.SetOrAddValue("Port", "22350");
         File.WriteAllText(path, ini.ToString());

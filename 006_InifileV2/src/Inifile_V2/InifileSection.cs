@@ -4,10 +4,10 @@ using System.Text.RegularExpressions;
 namespace Inifile_V2 {
     public class InifileSection {
         /// <summary>
-        /// The pattern is not anchored, so any line containing "[x]" anywhere, including a
-        /// key=value line, is taken as a section header.
+        /// The pattern is anchored, so only a line that is wholly "[x]" (surrounding
+        /// whitespace allowed) is taken as a section header.
         /// </summary>
-        private static Regex Rx = new Regex(@"\[(.+)\]");
+        private static Regex Rx = new Regex(@"^\s*\[(.+)\]\s*$");
 
         public static bool IsSection(string line) {
             return Rx.IsMatch(line);
