@@ -178,7 +178,7 @@ namespace LanteTix.MathNG.EISModels
 
                     if (child.GetType() == typeof(CircuitElement<T>))
                     {
-                        lines.Add(new Line(cableSize, aboveSize, cableSize + size.Width, 0));
+                        lines.Add(new Line(cableSize, aboveSize, cableSize + size.Width, aboveSize));
                     }
 
                     // Child drawings have their origin at the top, so they are shifted up by half
