@@ -73,6 +73,7 @@ public class LanteTixMathNGTests
         Assert.Equal("[R]C", provider.Print(LanteTix().Parse("(R)(C)")));
         Assert.Equal("R[[RW]C]", provider.Print(LanteTix().Parse("R-(R-W)(C)")));
         Assert.Equal("R[[RW]C]", provider.Print(provider.Parse("R[[RW]C]")));
+        Assert.Equal("(R)(C)", LanteTix().Print(provider.Parse("[RC]")));
         var c = parser.ElementFromStringIndex(model, "R[RC]", 3);
         Assert.Equal("C", c.Abbreviation);
         Assert.Equal((3, 1), parser.StringIndexFromElement(model, "R[RC]", c));

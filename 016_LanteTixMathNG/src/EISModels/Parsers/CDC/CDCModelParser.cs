@@ -220,6 +220,12 @@ namespace LanteTix.MathNG.EISModels.Parsers.CDC
                 return elementFactory.GetElement(parsedInput[0], string.Empty, this) ?? throw new FormatException("Element not found: " + parsedInput[0]);
             }
 
+            // A single bracketed group keeps the current kind, so "[RC]" at the top level is parallel.
+            if (parsedInput.Count == 1 && parsedInput[0] != input)
+            {
+                return ParseInput(parsedInput[0], isSeries, elementFactory);
+            }
+
             // A single part that is not an element would recurse on the same text without end, so
             // it is rejected.
             if (parsedInput.Count == 1)
