@@ -46,6 +46,8 @@ public class LanteTixMathNGTests
     [InlineData("R-(R")]
     [InlineData("R-(-R)(C)")]
     [InlineData("R-X")]
+    [InlineData("R[1")]
+    [InlineData("R[1]x")]
     public void LanteTixParserRejectsBadModels(string text)
     {
         Assert.Throws<FormatException>(() => LanteTix().Parse(text));

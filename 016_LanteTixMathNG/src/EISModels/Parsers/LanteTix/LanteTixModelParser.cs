@@ -291,8 +291,9 @@ namespace LanteTix.MathNG.EISModels.Parsers.LanteTix
                 throw new FormatException("Expression must not contain '--'");
             }
 
-            // Argument brackets have already been turned into '$' by the escape, so
-            // countArgBrackets never changes on this escaped string.
+            // Argument brackets have already been turned into '$' by the escape, so on this
+            // escaped string only a stray ']' changes countArgBrackets. Unclosed '[' are counted
+            // on the raw string below.
             int countBrackets = 0; // check whether each open bracket has a respected closing bracket and vice versa
             int countArgBrackets = 0;
             foreach (char c in charEscaped)
@@ -324,6 +325,17 @@ namespace LanteTix.MathNG.EISModels.Parsers.LanteTix
                 if (countArgBrackets < 0)
                 {
                     throw new FormatException("More closing before opening argument brackets.");
+                }
+            }
+            foreach (char c in model)
+            {
+                if (c == '[')
+                {
+                    countArgBrackets++;
+                }
+                else if (c == ']')
+                {
+                    countArgBrackets--;
                 }
             }
             if (countBrackets != 0)
@@ -625,6 +637,10 @@ namespace LanteTix.MathNG.EISModels.Parsers.LanteTix
 
             // The text after the last split point has no '-' after it, so it is added here.
             parts.Add(local.ToString()); // last part always needs to be added to output
+            if (parts.Count == 1 && parts[0] == input)
+            {
+                throw new FormatException("Passed input " + input + " is not a valid element expression");
+            }
             List<ModelElement<T>> elements = new List<ModelElement<T>>();
             foreach (string part in parts)
             {
