@@ -34,12 +34,12 @@ namespace LanteTix.MathNG.EISModels.Parsers.LanteTix
 
         private static void ToStringCallbackBefore(ModelElement<T> element, ToStringState state)
         {
-            if (element.GetType() == typeof(SeriesModel<T>))
+            if (typeof(SeriesModel<T>).IsAssignableFrom(element.GetType()))
             {
                 state.Output.Push(new StringBuilder());
                 state.Types.Push((byte)SeriesParallel.Series);
             }
-            else if (element.GetType() == typeof(ParallelModel<T>))
+            else if (typeof(ParallelModel<T>).IsAssignableFrom(element.GetType()))
             {
                 state.Output.Push(new StringBuilder());
                 state.Types.Push((byte)SeriesParallel.Parallel);
