@@ -26,6 +26,8 @@ namespace LanteTix.MathNG
         private readonly ManualResetEvent runEvent;
 
         private bool disposedValue;
+        private int generation;
+        private bool stopping;
 
         public FastSSR(FitFunction<TX> function, TX[] x, Complex[] y, Complex[] w, int parameterCount, int dataCount, int threadCount, CancellationToken token)
         {
@@ -68,8 +70,8 @@ namespace LanteTix.MathNG
         }
 
         /// <summary>
-        /// Releases the workers; they then stop only if the token has been cancelled, because each
-        /// loop checks it after waking.
+        /// Releases the workers; they stop only when the calculator is disposed, because each
+        /// loop waits for a new parameter set after waking.
         /// </summary>
         public void Close()
         {
@@ -85,6 +87,8 @@ namespace LanteTix.MathNG
             lock (this.parameterSync)
             {
                 Array.Copy(parameters, this.parameters, this.parameterCount);
+                this.generation++;
+                Monitor.PulseAll(this.parameterSync);
             }
 
             this.runEvent.Set();
@@ -93,8 +97,8 @@ namespace LanteTix.MathNG
             {
                 this.finishEvents[i].WaitOne();
             }
-            // The run event is reset only after every thread has finished, so no worker can start
-            // a second pass on the same set.
+            // The run event is reset only after every thread has finished; each worker waits for a
+            // new generation, so no worker can start a second pass on the same set.
             this.runEvent.Reset();
 
             double returnedValue = 0.0;
@@ -121,6 +125,19 @@ namespace LanteTix.MathNG
             {
                 if (disposing)
                 {
+                    lock (this.parameterSync)
+                    {
+                        this.stopping = true;
+                        Monitor.PulseAll(this.parameterSync);
+                    }
+
+                    this.runEvent.Set();
+
+                    for (int i = 0; i < this.threads.Length; i++)
+                    {
+                        this.threads[i].Join();
+                    }
+
                     for (int i = 0; i < this.finishEvents.Length; i++)
                     {
                         this.finishEvents[i].Dispose();
@@ -169,14 +186,25 @@ namespace LanteTix.MathNG
             ThreadSettings ts = s.Value;
 
             double[] p = new double[ts.ParameterCount];
+            int seen = 0;
 
             while (true)
             {
                 ts.RunHandle.WaitOne();
-                ts.Token.ThrowIfCancellationRequested();
 
                 lock (this.parameterSync)
                 {
+                    while (this.generation == seen && !this.stopping)
+                    {
+                        Monitor.Wait(this.parameterSync);
+                    }
+
+                    if (this.generation == seen)
+                    {
+                        return;
+                    }
+
+                    seen = this.generation;
                     Array.Copy(this.parameters, p, ts.ParameterCount);
                 }
 
