@@ -102,6 +102,7 @@ namespace LanteTix.MathNG
 
             double ssr = double.PositiveInfinity;
             bool success = false;
+            var bestP = new double[this.parameterCount];
             int algCount = algorithms.Count;
             for (int i = 0; i < algCount; i++)
             {
@@ -143,6 +144,7 @@ namespace LanteTix.MathNG
                 if (r.Success)
                 {
                     this.CopyPArray(r.Result, pArray);
+                    this.CopyPArray(pArray, bestP);
                     ssr = r.SSR;
                     success = true;
                 }
@@ -154,7 +156,7 @@ namespace LanteTix.MathNG
             }
 
             if (success)
-                return FitResult.Successful(ssr, pArray);
+                return FitResult.Successful(ssr, bestP);
             else
                 return FitResult.Unsuccessful(ssr, pArray);
         }
@@ -507,7 +509,7 @@ namespace LanteTix.MathNG
                 // tolerance 1e-7, diffCrit ≈ 2e-5 > 1e-5, so the fit succeeds. A rejected step
                 // with almost no change also counts as converged.
                 double diffCrit = (Math.Abs(newSSR) + Math.Abs(s)) * tolerance;
-                if (double.IsNaN(diffCrit) || double.IsInfinity(diffCrit))
+                if ((double.IsNaN(diffCrit) || double.IsInfinity(diffCrit)) && !double.IsNaN(newSSR) && !double.IsInfinity(newSSR))
                     return FitResult.Unsuccessful(lastSSR, parameters);
 
                 if (Math.Abs(s - newSSR) < diffCrit)

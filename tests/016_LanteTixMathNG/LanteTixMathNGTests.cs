@@ -127,6 +127,17 @@ public class LanteTixMathNGTests
         Assert.Equal(result.SSR, fitter.CalculateSSR(result.Result, CancellationToken.None), 6);
     }
 
+    [Fact]
+    public void FitterDampsATrialStepWhereTheModelOverflows()
+    {
+        // From p = 1 the first step lands where exp(p x) overflows; it is rejected and damped.
+        var data = Enumerable.Range(1, 10).Select(i => new CPoint<double>(i, new Complex(Math.Exp(2 * i) * (1 + 0.002 * Math.Sin(7.3 * i)), 0), new Complex(1, 1))).ToList();
+        var fitter = new Fitter<double>((x, p) => new Complex(Math.Exp(p[0] * x), 0), data, new List<Parameter> { new Parameter(1, -1e3, 1e3) });
+        var result = fitter.Fit(new[] { AlgorithmDefinition.LM(1e-12, 500, 0.001, DerivativeType.FourPoint) }, new[] { 1.0 }, CancellationToken.None);
+        Assert.True(result.Success);
+        Assert.InRange(result.Result[0], 1.999, 2.001);
+    }
+
     [Theory]
     [InlineData(KKAlgorithm.Complex)]
     [InlineData(KKAlgorithm.ZRealFromZImag)]
