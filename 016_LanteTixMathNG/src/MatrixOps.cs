@@ -6,8 +6,8 @@ namespace LanteTix.MathNG
     internal static class MatrixOps
     {
         /// <summary>
-        /// Gauss-Jordan inversion in place: matrix ends as the inverse of its input. Rows are
-        /// reordered only through index, never physically swapped.
+        /// Gauss-Jordan inversion in place: matrix ends as the inverse of its input. During the
+        /// elimination rows are reordered only through index; the result is put in order at the end.
         /// </summary>
         public static void Inverse(ref double[,] matrix, int size)
         {
@@ -96,6 +96,15 @@ namespace LanteTix.MathNG
                         temp[index[j], k] += q * temp[index[i], k];
                         matrix[index[j], k] += q * matrix[index[i], k];
                     }
+                }
+            }
+
+            Array.Copy(matrix, temp, matrix.Length);
+            for (var i = 0; i < size; i++)
+            {
+                for (var j = 0; j < size; j++)
+                {
+                    matrix[i, j] = temp[index[i], j];
                 }
             }
         }
