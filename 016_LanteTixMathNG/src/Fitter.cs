@@ -538,8 +538,7 @@ namespace LanteTix.MathNG
                 Interlocked.Exchange(ref ssr[this.dataCount + i], newSSRImag);
             });
 
-            var sum = ssr.Sum();
-            return sum;
+            return ssr.Sum();
         }
 
         private void GetJacobiRidder(double[] parameters, double[,] res, CancellationToken token)
@@ -946,8 +945,7 @@ namespace LanteTix.MathNG
             double rip = (factor + 1) / this.parameterCount;
             for (int i = 0; i < this.parameterCount; i++)
             {
-                double tmp = rip * centroid[i] - factor * source[i];
-                res[i] = tmp;
+                res[i] = rip * centroid[i] - factor * source[i];
             }
         }
 
@@ -964,8 +962,7 @@ namespace LanteTix.MathNG
 
                 for (int j = 0; j < this.parameterCount; j++)
                 {
-                    double tmp = simplex[idx][j] + factor * (simplex[i][j] - simplex[idx][j]);
-                    simplex[i][j] = tmp;
+                    simplex[i][j] = simplex[idx][j] + factor * (simplex[i][j] - simplex[idx][j]);
                 }
 
                 ssrs[i] = this.GetSSR(simplex[i], token);

@@ -21,8 +21,7 @@ namespace LanteTix.MathNG.KramersKronig {
                     sumPos += Math.Abs(x[i]);
                 }
             }
-            double Mu = 1 - sumNeg / sumPos;
-            return Mu;
+            return 1 - sumNeg / sumPos;
         }
     }
 }

@@ -318,8 +318,7 @@ namespace LanteTix.MathNG.Statistics
                     var piTemp = Polynomial(c1, n);
                     var zTemp = -Math.Log(piTemp - Math.Log(1 - w));
                     var z = (zTemp - mu) / sigma;
-                    var pnorm = 1 - NormCDF(z, 0, 1);
-                    return pnorm;
+                    return 1 - NormCDF(z, 0, 1);
                 }
                 else
                 {
@@ -328,8 +327,7 @@ namespace LanteTix.MathNG.Statistics
                     var zTemp = Math.Log(1 - w);
                     var z = (zTemp - mu2) / sigma2;
                     var pnorm = NormCDF(z, 0, 1);
-                    var one = 1 - pnorm;
-                    return one;
+                    return 1 - pnorm;
                 }
             }
             catch (Exception ex)
@@ -359,8 +357,7 @@ namespace LanteTix.MathNG.Statistics
 
         private static double NormCDF(double x, double avg, double std)
         {
-            var total = 0.5 * (1 + alglib.errorfunction((x - avg) / (std * Math.Sqrt(2))));
-            return total;
+            return 0.5 * (1 + alglib.errorfunction((x - avg) / (std * Math.Sqrt(2))));
         }
 
         /// <summary>
@@ -377,8 +374,7 @@ namespace LanteTix.MathNG.Statistics
                 var sign = Math.Sign(x);
                 x = Math.Abs(x);
                 var d = Math.Floor(Math.Log10(x)) + 1 - p;
-                var y = sign * Math.Round(Math.Pow(10, -d) * x) * Math.Pow(10, d);
-                return y;
+                return sign * Math.Round(Math.Pow(10, -d) * x) * Math.Pow(10, d);
             }
         }
     }

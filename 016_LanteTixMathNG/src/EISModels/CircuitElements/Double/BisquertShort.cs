@@ -53,8 +53,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             // Z_L is R_ct in parallel with a constant-phase element of Q and alpha.
             Complex Z_L = 1.0 / (1.0 / R_ct + Complex.Pow(jw, alpha) * Q);
 
-            Complex result = Complex.Sqrt(Z_L * R_ion) * Complex.Tanh(T * Complex.Sqrt(R_ion / Z_L));
-            return result;
+            return Complex.Sqrt(Z_L * R_ion) * Complex.Tanh(T * Complex.Sqrt(R_ion / Z_L));
         }
 
         public override Complex InverseImpedance(double frequency, double[] parameters, ref int pIndex)
@@ -71,8 +70,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             Complex Z_L = 1.0 / (1.0 / R_ct + Complex.Pow(jw, alpha) * Q);
 
             // The reciprocal of the shorted impedance, with tanh replaced by coth.
-            Complex result = (1.0 / Complex.Sqrt(Z_L * R_ion)) * Complex.Coth(T * Complex.Sqrt(R_ion / Z_L));
-            return result;
+            return (1.0 / Complex.Sqrt(Z_L * R_ion)) * Complex.Coth(T * Complex.Sqrt(R_ion / Z_L));
         }
     }
 }

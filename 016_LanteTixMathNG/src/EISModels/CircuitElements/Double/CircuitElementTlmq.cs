@@ -56,8 +56,7 @@ public class Tlmqo : CircuitElement<double>
         // A frequency of zero makes aT1 zero and this division non-finite.
         var aT2 = Complex.Sqrt(aR / aT1);
         var aT3 = Complex.Coth(aL * Complex.Sqrt(aR * aT1));
-        var aReturn = aT2 * aT3;
-        return aReturn;
+        return aT2 * aT3;
     }
 
     public override Complex InverseImpedance(double frequency, double[] parameters, ref int pIndex)
@@ -74,8 +73,7 @@ public class Tlmqo : CircuitElement<double>
         var aT3 = Complex.Tanh(aL * Complex.Sqrt(aR * aT1));
         // Admittance is the reciprocal of Impedance, so coth becomes tanh and the prefactor is
         // inverted.
-        var aReturn = (1 / aT2) * aT3;
-        return aReturn;
+        return (1 / aT2) * aT3;
     }
 }
 /// <summary>
@@ -121,8 +119,7 @@ public class Tlmqs : CircuitElement<double>
         var aT1 = aQ * Complex.Pow(aW, aAlpha);
         var aT2 = Complex.Sqrt(aR / aT1);
         var aT3 = Complex.Tanh(aL * Complex.Sqrt(aR * aT1));
-        var aReturn = aT2 * aT3;
-        return aReturn;
+        return aT2 * aT3;
     }
 
     public override Complex InverseImpedance(double frequency, double[] parameters, ref int pIndex)
@@ -138,7 +135,6 @@ public class Tlmqs : CircuitElement<double>
         var aT2 = Complex.Sqrt(aR / aT1);
         var aT3 = Complex.Coth(aL * Complex.Sqrt(aR * aT1));
         // Reciprocal of the shorted-end impedance, so tanh becomes coth.
-        var aReturn = (1 / aT2) * aT3;
-        return aReturn;
+        return (1 / aT2) * aT3;
     }
 }

@@ -44,8 +44,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 
             // Z = (jω)^(alpha-1)/σ. With alpha = 1 this is the constant 1/σ. With alpha = 0.5 it
             // falls off as ω^-½.
-            Complex result = Complex.Pow(jw, alpha - 1.0) / sigma;
-            return result;
+            return Complex.Pow(jw, alpha - 1.0) / sigma;
         }
 
         public override Complex InverseImpedance(double frequency, double[] parameters, ref int pIndex)
@@ -57,8 +56,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             double alpha = parameters[pIndex++];
 
             // The exact reciprocal of the impedance expression.
-            Complex result = sigma / Complex.Pow(jw, alpha - 1.0);
-            return result;
+            return sigma / Complex.Pow(jw, alpha - 1.0);
         }
     }
 }

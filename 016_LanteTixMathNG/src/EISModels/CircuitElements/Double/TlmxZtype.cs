@@ -314,8 +314,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             Complex coth = Complex.Coth(theta);
 
             // The same as the ZA-infinite, ZB-normal case with zb set to zero.
-            Complex result = x2 * (l * x1 + x2 * zPer / coth) / (x1 + x2);
-            return result;
+            return x2 * (l * x1 + x2 * zPer / coth) / (x1 + x2);
         }
 
         private Complex CalculateX2NormZaInfZbZero(Complex za, Complex x1, Complex zZeta, Complex x2, Complex zb, double l)
@@ -326,8 +325,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             Complex coth = Complex.Coth(theta);
 
             // The numerator and denominator share a factor zPer, which is kept here as written.
-            Complex result = (zPer * zPer * x1 * x1 / coth + l * zPer * x1 * x2) / (zPer * xSum);
-            return result;
+            return (zPer * zPer * x1 * x1 / coth + l * zPer * x1 * x2) / (zPer * xSum);
         }
 
         /// <summary>
@@ -394,8 +392,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             Complex theta = l / zPer;
             Complex coth = Complex.Coth(theta);
 
-            Complex result = coth * zPer * x1 * x1 * za / (coth * zPer * x1 * x1 + x1 * za);
-            return result;
+            return coth * zPer * x1 * x1 * za / (coth * zPer * x1 * x1 + x1 * za);
         }
 
         private Complex CalculateX2ZeroZaInfZbInfX1Zero(Complex za, Complex x1, Complex zZeta, Complex x2, Complex zb, double l)
@@ -434,8 +431,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             Complex theta = l / zPer;
             Complex coth = Complex.Coth(theta);
 
-            Complex result = zPer * x1 * za / (coth * (zPer * x1 / coth + za));
-            return result;
+            return zPer * x1 * za / (coth * (zPer * x1 / coth + za));
         }
 
         private Complex CalculateX2ZeroZaZeroZbZero(Complex za, Complex x1, Complex zZeta, Complex x2, Complex zb, double l)
