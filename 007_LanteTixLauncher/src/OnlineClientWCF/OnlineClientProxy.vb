@@ -12,7 +12,7 @@ Public Class OnlineClientProxy
 
         ' Every quota is raised to Integer.MaxValue (2147483647) so large replies are not rejected
         ' by the default limits.
-        ret.MaxReceivedMessageSize = 2147483647
+        ret.MaxReceivedMessageSize = Integer.MaxValue
         ret.ReaderQuotas.MaxDepth = Integer.MaxValue
         ret.ReaderQuotas.MaxStringContentLength = Integer.MaxValue
         ret.ReaderQuotas.MaxArrayLength = Integer.MaxValue
