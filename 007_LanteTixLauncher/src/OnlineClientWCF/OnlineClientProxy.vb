@@ -27,14 +27,10 @@ Public Class OnlineClientProxy
         Return ret
     End Function
     Public Shared Function GetDefaultProxy() As OnlineClientProxy
-        Dim ret As OnlineClientProxy
-
         Dim wcfaddr As New Uri(WCFADDRESS)
         Dim endpoint As New EndpointAddress(wcfaddr)
 
-        ret = New OnlineClientProxy(GetDefaultBinding(), endpoint)
-
-        Return ret
+        Return New OnlineClientProxy(GetDefaultBinding(), endpoint)
     End Function
 
     Public Sub New(ByVal Binding As Channels.Binding, ByVal EndPoint As System.ServiceModel.EndpointAddress)
