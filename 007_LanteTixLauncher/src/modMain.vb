@@ -76,18 +76,18 @@ Module modMain
         Dim lstArgs As String() = Environment.GetCommandLineArgs
         If lstArgs IsNot Nothing Then
             If lstArgs.Count > 1 Then
-                Dim ben As New List(Of String)
+                Dim argsList As New List(Of String)
 
                 For Each strArg As String In lstArgs.Skip(1)
                     Dim work As String = strArg.Replace("""", "\""")
                     If work.Contains(" ") Then
-                        ben.Add("""" & work & """")
+                        argsList.Add("""" & work & """")
                     Else
-                        ben.Add(work)
+                        argsList.Add(work)
                     End If
                 Next
 
-                Return String.Join(" ", ben.ToArray())
+                Return String.Join(" ", argsList.ToArray())
             Else
                 Return ""
             End If
