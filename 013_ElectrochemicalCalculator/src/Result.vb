@@ -43,7 +43,7 @@ Public Class Result
             End Select
             ' The value is divided by 10^Size. For example, 0.002 with Size -3 gives 2 and the
             ' unit "m" + Unit. 5000 with Size 3 gives 5 and "k" + Unit.
-            toReturn.Add(New Result(Title, Letter + Unit, (1 / 10 ^ CDbl(Size)) * value))
+            toReturn.Add(New Result(Title, Letter + Unit, (1 / 10 ^ Size) * value))
         Next
         Return toReturn
     End Function
