@@ -6,12 +6,12 @@ Public Class ConductivityComponent
     Public Sub New()
         InitializeComponent()
 
-        Dim YScale As Double
+        Dim XScale As Double
         Dim AllControls As List(Of Control)
 
         ' Combo widths scale with horizontal DPI over 96. At 144 DPI a 125-pixel box becomes 188.
         Using g As Drawing.Graphics = Me.CreateGraphics
-            YScale = g.DpiX / 96
+            XScale = g.DpiX / 96
         End Using
 
         AllControls = OtherTools.GetAllChildControls(Me)
@@ -21,7 +21,7 @@ Public Class ConductivityComponent
                 AddHandler DirectCast(ctrl, GeneralTools.NumericInputbox).TextChanged, Sub(s, e) RaiseEvent ResultChanged(Me, New EventArgs)
             ElseIf TypeOf ctrl Is ComboBox Then
                 Dim combo As ComboBox = DirectCast(ctrl, ComboBox)
-                combo.Width = CInt(combo.Width * YScale)
+                combo.Width = CInt(combo.Width * XScale)
                 AddHandler combo.SelectedIndexChanged, Sub(s, e) RaiseEvent ResultChanged(Me, New EventArgs)
                 ' The handler is already attached, so this raises ResultChanged, but nothing
                 ' outside can listen yet inside the constructor. Index 0 is the unit the
