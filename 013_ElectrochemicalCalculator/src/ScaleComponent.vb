@@ -54,7 +54,7 @@ Public Class ScaleComponent
 
     Public Function GetResults() As List(Of Result) Implements ECComponent.GetResults
         ' With one shared point on each scale, the slope m is always +1 (proportional) or -1
-        ' (antiproportional), so the division at 656 never divides by zero.
+        ' (antiproportional), so the division never divides by zero.
         Dim VP1 = numVoltScale1.Value
         Dim V1 = VP1 + 0.5
         Dim VP2 = numVoltScale2.Value
