@@ -46,7 +46,7 @@ Public Class Resistance
     Public Event ResultChanged As EventHandler Implements ECComponent.ResultChanged
     Public Function GetResults() As List(Of Result) Implements ECComponent.GetResults
         Dim cellConst As Double = numCellConstCond.Value
-        Dim tempValue As Double
+        Dim sigma As Double
 
         ' Tab indexes 0 to 3 are Direct, Area/Thickness, Diameter/Thickness and Measured Standard;
         ' AdjustConduFormula uses the same order.
@@ -160,19 +160,19 @@ Public Class Resistance
         End If
 
 
-        tempValue = numSig.Value
+        sigma = numSig.Value
         'S/cm
         Select Case Me.cbResiDim.SelectedIndex
             Case 1
-                tempValue *= 0.01 '"S / m"
+                sigma *= 0.01 '"S / m"
             Case 2
-                tempValue *= 0.001 '"mS / cm"
+                sigma *= 0.001 '"mS / cm"
             Case 3
-                tempValue *= 0.00001 '"mS / m"
+                sigma *= 0.00001 '"mS / m"
             Case 4
-                tempValue *= 0.000001 '"µS / cm"
+                sigma *= 0.000001 '"µS / cm"
             Case 5
-                tempValue *= 0.00000001 '"µS / m"
+                sigma *= 0.00000001 '"µS / m"
 
         End Select
 
@@ -180,7 +180,7 @@ Public Class Resistance
 
         results.Add(New Result("K", "1/cm", cellConst))
         ' R = K / sigma, e.g. K = 1 1/cm and sigma = 0.001 S/cm give 1000 Ω.
-        results.AddRange(Result.GetResultList("R", "Ω", New Integer() {0, -3, 3, 6, 9, 12}, 1 / tempValue * cellConst))
+        results.AddRange(Result.GetResultList("R", "Ω", New Integer() {0, -3, 3, 6, 9, 12}, 1 / sigma * cellConst))
 
         Return results
     End Function
