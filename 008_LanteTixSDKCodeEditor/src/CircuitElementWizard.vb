@@ -333,7 +333,7 @@ Public Class CircuitElementWizard
 #Region "Last page of the wizard"
 
     Private Function CanFinish() As Boolean
-        Return (CBool((tbName.Text <> "") And (abbregex.IsMatch(tbAbbreviation.Text)) And (tbCalcCode.Text <> "")))
+        Return ((tbName.Text <> "") And (abbregex.IsMatch(tbAbbreviation.Text)) And (tbCalcCode.Text <> ""))
     End Function
 
     ''' <summary>
