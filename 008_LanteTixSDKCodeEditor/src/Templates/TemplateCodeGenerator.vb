@@ -36,7 +36,7 @@ Public Class TemplateCodeGenerator
         If (match.Success AndAlso match.Groups(2).Success AndAlso className.Length > 0) Then
             Dim a = code.Substring(0, match.Groups(2).Index)
             Dim b = code.Substring(match.Groups(2).Index + match.Groups(2).Length)
-            code = a + className.ToString() + b
+            code = a + className + b
         End If
 
         ' Both sit inside string literals, so they are escaped for the language.
