@@ -239,7 +239,7 @@ Public Class ImpedanceSpectrum_Fitted
 
         ' Only the exact sentinel pair counts. Any other limits, even ones that match no point, go
         ' through the range test below.
-        Dim allinactive = CBool(Me.LowerFrequencyLimit = ALLINACTIVEMINFREQ AndAlso Me.UpperFrequencyLimit = ALLINACTIVEMAXFREQ)
+        Dim allinactive = Me.LowerFrequencyLimit = ALLINACTIVEMINFREQ AndAlso Me.UpperFrequencyLimit = ALLINACTIVEMAXFREQ
 
         spectrum.Data.Clear()
         Dim i As Integer
@@ -249,7 +249,7 @@ Public Class ImpedanceSpectrum_Fitted
             Dim z_im As Double = ZImag(i)
             ' Both limits are inclusive. With the default ±Infinity every point is active, and a
             ' NaN frequency is never active.
-            Dim active As Boolean = CBool(f >= Me.LowerFrequencyLimit AndAlso f <= Me.UpperFrequencyLimit AndAlso Not allinactive)
+            Dim active As Boolean = f >= Me.LowerFrequencyLimit AndAlso f <= Me.UpperFrequencyLimit AndAlso Not allinactive
             spectrum.Data.Add(New EISDatapoint(f, z_re, z_im, active))
         Next
 

@@ -24,7 +24,7 @@ Public Class MetadataCollection
 
     Public Overloads Function Contains(ByVal Name As String) As Boolean
         For Each Item As Metadata In Me.Items
-            If CBool(Item.Name = Name) Then Return True
+            If Item.Name = Name Then Return True
         Next
         Return False
     End Function
@@ -36,7 +36,7 @@ Public Class MetadataCollection
     Default Public Shadows Property Value(ByVal Name As String) As Double
         Get
             For Each Item As Metadata In Me.Items
-                If CBool(Item.Name = Name) Then
+                If Item.Name = Name Then
                     Return Item.Value
                 End If
             Next
@@ -45,7 +45,7 @@ Public Class MetadataCollection
         Set(ByVal value As Double)
             Dim ok As Boolean = False
             For Each Item As Metadata In Me.Items
-                If CBool(Item.Name = Name) Then
+                If Item.Name = Name Then
                     Item.Value = value
                     ok = True
                 End If

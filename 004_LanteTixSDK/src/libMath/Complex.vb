@@ -1436,7 +1436,7 @@ Namespace libMath
                 Return New Complex(1.0R, 0.0R)
             End If
 
-            Dim modul As Double = CType(c1, Double)
+            Dim modul As Double = c1
             Dim aux As Double = Math.Pow(modul, c2.re)
             Dim psi As Double = c2.im * Math.Log(modul)
             Return New Complex(aux * Math.Cos(psi), aux * Math.Sin(psi))
