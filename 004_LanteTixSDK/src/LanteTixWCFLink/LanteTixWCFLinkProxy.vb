@@ -13,9 +13,9 @@ Public Class LanteTixWCFLinkProxy
     ''' </summary>
     ''' <returns></returns>
     Public Shared Function GetDefaultBinding() As NetNamedPipeBinding
-        ' 2147483647 is Integer.MaxValue. Spectrum lists and image data can easily exceed the
-        ' 65536 byte default of the binding, and such calls would fail.
-        Dim binding As New NetNamedPipeBinding With {.MaxReceivedMessageSize = 2147483647L}
+        ' Spectrum lists and image data can easily exceed the 65536 byte default of the binding,
+        ' and such calls would fail.
+        Dim binding As New NetNamedPipeBinding With {.MaxReceivedMessageSize = Integer.MaxValue}
         ' The reader quotas are raised as well. Without them, a message within the size limit
         ' could still fail on array length, string length or depth.
         With binding.ReaderQuotas
