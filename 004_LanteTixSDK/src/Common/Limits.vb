@@ -11,8 +11,8 @@ Public NotInheritable Class Limits
     Implements ICloneable
     Implements IXmlSerializable
 
-    Private l1 As Double = Double.NegativeInfinity
-    Private l2 As Double = Double.PositiveInfinity
+    Private _LowerLimit As Double = Double.NegativeInfinity
+    Private _UpperLimit As Double = Double.PositiveInfinity
 
     ''' <summary>
     ''' Constructor for parameterless creation of Limits.
@@ -29,8 +29,8 @@ Public NotInheritable Class Limits
         If lowerLimit > upperLimit Then
             Throw New ArgumentException("Lower limit must not be larger than the upper limit.")
         Else
-            l1 = lowerLimit
-            l2 = upperLimit
+            _LowerLimit = lowerLimit
+            _UpperLimit = upperLimit
         End If
     End Sub
 
@@ -39,7 +39,7 @@ Public NotInheritable Class Limits
     ''' </summary>
     Public ReadOnly Property LowerLimit() As Double
         Get
-            Return l1
+            Return _LowerLimit
         End Get
     End Property
 
@@ -48,7 +48,7 @@ Public NotInheritable Class Limits
     ''' </summary>
     Public ReadOnly Property UpperLimit() As Double
         Get
-            Return l2
+            Return _UpperLimit
         End Get
     End Property
 
@@ -59,8 +59,8 @@ Public NotInheritable Class Limits
     Public Sub SetLimits(ByVal limits As Limits)
         ' No order check here, because the source object already holds lower <= upper. A Nothing
         ' argument throws.
-        l1 = limits.LowerLimit
-        l2 = limits.UpperLimit
+        _LowerLimit = limits.LowerLimit
+        _UpperLimit = limits.UpperLimit
     End Sub
 
     ''' <summary>
@@ -72,8 +72,8 @@ Public NotInheritable Class Limits
         If lower > upper Then
             Throw New ArgumentException("Lower limit must not be larger than the upper limit.")
         Else
-            l1 = lower
-            l2 = upper
+            _LowerLimit = lower
+            _UpperLimit = upper
         End If
     End Sub
 
