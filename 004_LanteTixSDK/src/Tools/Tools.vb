@@ -133,8 +133,8 @@ Namespace Tools
 
             ' An empty array returns 17. The same sequence gives the same value as the fixed-count
             ' overloads, so callers may mix them.
-            For hashCode As Integer = 0 To hashes.Length - 1
-                AppendHash(result, hashes(hashCode))
+            For i As Integer = 0 To hashes.Length - 1
+                AppendHash(result, hashes(i))
             Next
 
             Return BoundInt(result)

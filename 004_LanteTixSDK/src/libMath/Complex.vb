@@ -705,7 +705,7 @@ Namespace libMath
         ''' <remarks>Implementation taken from Freebsd's libm source code</remarks>
         Public Shared Function ASinh(ByVal c As Complex) As Complex
             Dim rho As Double
-            Dim cx, cy_imaginary_part, cz As Complex
+            Dim cx, cy, cz As Complex
 
             rho = Math.Sqrt(Double.MaxValue) / 4.0
 
@@ -720,11 +720,11 @@ Namespace libMath
                 End If
                 cx.Imaginary = Math.Atan2(c.Imaginary, Math.Abs(c.Real))
             Else
-                ' cy_imaginary_part becomes Sqrt(1 - i·c), and cz below becomes Sqrt(1 + i·c).
+                ' cy becomes Sqrt(1 - i·c), and cz below becomes Sqrt(1 + i·c).
                 ' Both parts of the result are formed from their products.
-                cy_imaginary_part.Real = 1.0 + c.Imaginary
-                cy_imaginary_part.Imaginary = -c.Real
-                cy_imaginary_part = Sqrt(cy_imaginary_part)
+                cy.Real = 1.0 + c.Imaginary
+                cy.Imaginary = -c.Real
+                cy = Sqrt(cy)
 
                 cz.Real = 1.0 - c.Imaginary
                 cz.Imaginary = c.Real
@@ -733,8 +733,8 @@ Namespace libMath
                 ' This calls the Double overload of ASinh. For c = 1, the two roots are about
                 ' (1.0987, ∓0.4551), the argument is 2·0.5 = 1, and ASinh(1) ≈ 0.8814. The
                 ' imaginary part is atan2(0, 1.4142) = 0.
-                cx.Real = ASinh(cy_imaginary_part.Real * cz.Imaginary - cz.Real * cy_imaginary_part.Imaginary)
-                cx.Imaginary = Math.Atan2(c.Imaginary, cy_imaginary_part.Real * cz.Real - cy_imaginary_part.Imaginary * cz.Imaginary)
+                cx.Real = ASinh(cy.Real * cz.Imaginary - cz.Real * cy.Imaginary)
+                cx.Imaginary = Math.Atan2(c.Imaginary, cy.Real * cz.Real - cy.Imaginary * cz.Imaginary)
             End If
 
             Return cx
@@ -749,7 +749,7 @@ Namespace libMath
         ''' <remarks>Implementation taken from Freebsd's libm source code</remarks>
         Public Shared Function ACosh(ByVal c As Complex) As Complex
             Dim rho As Double
-            Dim cx, cy_imaginary_part, cz As Complex
+            Dim cx, cy, cz As Complex
 
             rho = Math.Sqrt(Double.MaxValue) / 4.0
 
@@ -759,19 +759,19 @@ Namespace libMath
                 cx.Real = Math.Log(Hypot(c.Real / 2.0, c.Imaginary / 2)) + M_LN2 * 2.0
                 cx.Imaginary = Math.Atan2(c.Imaginary, c.Real)
             Else
-                ' cy_imaginary_part becomes Sqrt(c - 1), and cz becomes Sqrt(c + 1). For c = 2
+                ' cy becomes Sqrt(c - 1), and cz becomes Sqrt(c + 1). For c = 2
                 ' they are 1 and √3, so the real part is ASinh(1.7321) ≈ 1.3170 and the imaginary
                 ' part is 2·atan2(0, 1.7321) = 0.
-                cy_imaginary_part.Real = c.Real - 1.0
-                cy_imaginary_part.Imaginary = c.Imaginary
-                cy_imaginary_part = Sqrt(cy_imaginary_part)
+                cy.Real = c.Real - 1.0
+                cy.Imaginary = c.Imaginary
+                cy = Sqrt(cy)
 
                 cz.Real = c.Real + 1.0
                 cz.Imaginary = c.Imaginary
                 cz = Sqrt(cz)
 
-                cx.Real = ASinh(cy_imaginary_part.Real * cz.Real + cy_imaginary_part.Imaginary * cz.Imaginary)
-                cx.Imaginary = 2.0 * Math.Atan2(cy_imaginary_part.Imaginary, cz.Real)
+                cx.Real = ASinh(cy.Real * cz.Real + cy.Imaginary * cz.Imaginary)
+                cx.Imaginary = 2.0 * Math.Atan2(cy.Imaginary, cz.Real)
             End If
 
             Return cx
