@@ -66,8 +66,7 @@ Namespace Plugins
 			Dim _Ret = New List(Of Double)
 			For Each Item In impedanceData
 				' converter is passed through to GetValue unchanged.
-				Dim _Val = [GetValue](Item.Impedance.Frequency, Item.Impedance.Real, Item.Impedance.Imaginary, converter)
-				_Ret.Add(_Val)
+				_Ret.Add([GetValue](Item.Impedance.Frequency, Item.Impedance.Real, Item.Impedance.Imaginary, converter))
 			Next
 			Return _Ret
 		End Function
@@ -91,8 +90,7 @@ Namespace Plugins
 			For Each Item In impedanceData
 				' Frequency comes from the EISValue itself; per the remarks, a plug-in cannot
 				' check its unit against the current transfer function.
-				Dim _Val = [GetValue](Item.Frequency, Item.Real, Item.Imaginary, converter)
-				_Ret.Add(_Val)
+				_Ret.Add([GetValue](Item.Frequency, Item.Real, Item.Imaginary, converter))
 			Next
 			Return _Ret
 		End Function
