@@ -59,13 +59,13 @@ Public Class RemoteTests
     Private Shared Function NewJob() As Job
         Dim job As New Job With {.Datasource = "line 3"}
         job.Metadata.Add(New Metadata(MetadataNames.TEMPERATURE, 300))
-        job.Data.ImpedanceSpectra.Add(New ImpedanceSpectrum({EISDatapoint1(), New EISDatapoint(1, 20, -8, False)}))
+        job.Data.ImpedanceSpectra.Add(New ImpedanceSpectrum({ActivePoint(), New EISDatapoint(1, 20, -8, False)}))
         job.Evaluation.Type = Evaluation.enumEvaluationType.Wizard
         job.Evaluation.WizardName = "Semicircles"
         Return job
     End Function
 
-    Private Shared Function EISDatapoint1() As EISDatapoint
+    Private Shared Function ActivePoint() As EISDatapoint
         Return New EISDatapoint(1000, 10.5, -0.25)
     End Function
 

@@ -82,12 +82,12 @@ Public Class SpectrumTests
     Public Sub FileFormatResult_RawDataOfEachSplitModeReadsBackEqual()
         Dim result As New FileFormatResult
         result.Spectra.Add(NewSpectrum())
-        Dim shared1 = {New Metadata(MetadataNames.DCVOLTAGE, 0.5)}
+        Dim sharedMetadata = {New Metadata(MetadataNames.DCVOLTAGE, 0.5)}
         For Each mode As SplitMode In [Enum].GetValues(GetType(SplitMode))
             Dim raw As New EISRawData({10.0, 1.0}, {1.0, 2.0}, {-1.0, -2.0}, New MetadataValueList(MetadataNames.TIME, {3.0, 4.0}))
             raw.SplitMode = mode
             raw.NoDatapointsPerSpectrum = 2
-            raw.Datapoints.Add(New EISMetaDatapoint(100, 3, -3, shared1))
+            raw.Datapoints.Add(New EISMetaDatapoint(100, 3, -3, sharedMetadata))
             raw.Datapoints.Add(New EISMetaDatapoint(New EISDatapoint(1000, 4, -4, False), New MetadataCollection, 1))
             result.RawData.Add(raw)
         Next
