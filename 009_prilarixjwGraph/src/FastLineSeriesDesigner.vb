@@ -95,7 +95,7 @@ Public Class FastLineSeriesDesigner
                     Dim lastX = lastpoint.Item1
                     Dim lastY = lastpoint.Item2
                     'draw only if distance to previous point is > gain
-                    If DistanceLimitHelper.IncludePoint(graph.DistanceLimitMode, graph.DistanceLimit, CType(lastX, Double?), CType(lastY, Double?), XPos, YPos) Then
+                    If DistanceLimitHelper.IncludePoint(graph.DistanceLimitMode, graph.DistanceLimit, lastX, lastY, XPos, YPos) Then
                         Dim t As Tuple(Of Single, Single) = Tuple.Create(Of Single, Single)(XPos, YPos)
                         points.Add(t)
                         pointData.Add(dplist(i))

@@ -16,7 +16,7 @@ Public Class PointLabeller
         If graph.Speedmode AndAlso graph.MaxpointsPerSeries > 0 Then
             ' With 2500 points and MaxpointsPerSeries 1000, speedfactor is ceiling(2.5) = 3, so
             ' about every third point is considered.
-            speedfactor = CInt(Math.Ceiling((CDbl(series.Data.Count) / CDbl(graph.MaxpointsPerSeries))))
+            speedfactor = CInt(Math.Ceiling(series.Data.Count / graph.MaxpointsPerSeries))
         End If
 
         ' Counts every point before any filter, so thinning follows position in the data, not the
@@ -73,14 +73,14 @@ Public Class PointLabeller
                             Dim dy_ = (yt - prevYY.Value)
                             If dx_ <> 0 Then tan = -1 * dy_ / dx_
                         End If
-                        prevXX = CDbl(xt)
-                        prevYY = CDbl(yt)
+                        prevXX = xt
+                        prevYY = yt
 
                         ' dist is infinite when nothing has been labelled yet, so the first
                         ' candidate always passes.
                         If dist < minDistance Then Continue For
-                        prevX = CDbl(xt)
-                        prevY = CDbl(yt)
+                        prevX = xt
+                        prevY = yt
                         'draw
 
                         Dim alpha As Double = 0
