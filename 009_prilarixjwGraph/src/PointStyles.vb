@@ -47,9 +47,8 @@ Public Class PointStyles
                     g.FillRectangle(FillBrush, New RectangleF(CSng(X - R), CSng(Y - R), S, S))
                     g.DrawRectangle(PenBorder, CSng(X - R), CSng(Y - R), S, S)
                 Case Series.enumMarkerStyle.DotRectangle
-                    Dim RS As Single = S
-                    g.FillRectangle(FillBrush, New RectangleF(CSng(X - R), CSng(Y - R), RS, RS))
-                    g.DrawRectangles(PenBorder, {New RectangleF(CSng(X - R), CSng(Y - R), RS, RS)})
+                    g.FillRectangle(FillBrush, New RectangleF(CSng(X - R), CSng(Y - R), S, S))
+                    g.DrawRectangles(PenBorder, {New RectangleF(CSng(X - R), CSng(Y - R), S, S)})
                     Using DotBrush As Brush = New SolidBrush(PenBorder.Color)
                         ' The rectangle's dot is 3 units across, against 2 for the circle and
                         ' the diamond.

@@ -302,16 +302,10 @@ Namespace GraphObjects
     ''' The press point becomes point 1 and the current mouse point becomes point 2.
     ''' </summary>
     Public Overrides Sub UpdateDuringCreate(Startpoint As Point, CurrentPoint As Point)
-      Dim n1, n2, m1, m2 As Double
-      n1 = XAxis.PixelPositionToValue(Startpoint.X)
-      m1 = YAxis.PixelPositionToValue(Startpoint.Y)
-      n2 = XAxis.PixelPositionToValue(CurrentPoint.X)
-      m2 = YAxis.PixelPositionToValue(CurrentPoint.Y)
-
-      X1 = n1
-      Y1 = m1
-      X2 = n2
-      Y2 = m2
+      X1 = XAxis.PixelPositionToValue(Startpoint.X)
+      Y1 = YAxis.PixelPositionToValue(Startpoint.Y)
+      X2 = XAxis.PixelPositionToValue(CurrentPoint.X)
+      Y2 = YAxis.PixelPositionToValue(CurrentPoint.Y)
     End Sub
 
     Public Overrides Function IsMouseNear(MousePixelPosition As Point) As Boolean

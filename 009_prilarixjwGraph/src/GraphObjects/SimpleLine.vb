@@ -181,15 +181,10 @@ Namespace GraphObjects
         ''' Both are recomputed from pixels on each call.
         ''' </summary>
         Public Overrides Sub UpdateDuringCreate(Startpoint As Point, CurrentPoint As Point)
-            Dim startX = XAxis.PixelPositionToValue(Startpoint.X)
-            Dim startY = YAxis.PixelPositionToValue(Startpoint.Y)
-            Dim PointX = XAxis.PixelPositionToValue(CurrentPoint.X)
-            Dim PointY = YAxis.PixelPositionToValue(CurrentPoint.Y)
-
-            X1 = startX
-            Y1 = startY
-            X2 = PointX
-            Y2 = PointY
+            X1 = XAxis.PixelPositionToValue(Startpoint.X)
+            Y1 = YAxis.PixelPositionToValue(Startpoint.Y)
+            X2 = XAxis.PixelPositionToValue(CurrentPoint.X)
+            Y2 = YAxis.PixelPositionToValue(CurrentPoint.Y)
 
         End Sub
 

@@ -198,11 +198,8 @@ Namespace GraphObjects
         ''' not used.
         ''' </summary>
         Public Overrides Sub UpdateDuringCreate(Startpoint As Point, CurrentPoint As Point)
-            Dim PointX = XAxis.PixelPositionToValue(CurrentPoint.X)
-            Dim PointY = YAxis.PixelPositionToValue(CurrentPoint.Y)
-
-            X = PointX
-            Y = PointY
+            X = XAxis.PixelPositionToValue(CurrentPoint.X)
+            Y = YAxis.PixelPositionToValue(CurrentPoint.Y)
         End Sub
 
         Public Overrides Function GetMouseHandles() As ObjectMouseHandle()

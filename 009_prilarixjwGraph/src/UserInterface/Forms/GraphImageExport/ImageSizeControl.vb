@@ -40,9 +40,7 @@ Partial Class ImageSizeControl
     Public Property DefinedSize As Size
         Get
             ' Determine the used resolution ...
-            Dim workingSize = If(IsCustomResolution, CustomSize, PredefinedSize)
-
-            Return workingSize
+            Return If(IsCustomResolution, CustomSize, PredefinedSize)
         End Get
         Set(value As Size)
             ' Matching compares width and height only, and the first matching entry in list order
