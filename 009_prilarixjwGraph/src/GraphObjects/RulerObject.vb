@@ -122,11 +122,11 @@ Namespace GraphObjects
 
       Using BR As New SolidBrush(LineColor),
         p1 As New Pen(BR)
-        Dim w = Me.ArrowSize
-        ' Arrow cap height is the width divided by 1.4; the default ArrowSize of 5 gives about
+        Dim capHeight = Me.ArrowSize
+        ' Arrow cap width is the height divided by 1.4; the default ArrowSize of 5 gives about
         ' 3.57.
-        Dim h = w / 1.4
-        Using acl As New AdjustableArrowCap(h, w)
+        Dim capWidth = capHeight / 1.4
+        Using acl As New AdjustableArrowCap(capWidth, capHeight)
           If StartCap = LineCap.ArrowAnchor Then
             ' SvgGraphics gets the built-in ArrowAnchor cap; every other graphics gets the
             ' AdjustableArrowCap sized by ArrowSize.

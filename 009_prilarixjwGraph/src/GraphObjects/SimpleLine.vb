@@ -111,13 +111,13 @@ Namespace GraphObjects
 
             Using LineBrush = New SolidBrush(LineColor)
                 Using Pen = New Pen(LineBrush)
-                    Dim base = ArrowSize
+                    Dim capHeight = ArrowSize
                     ' The cap is ArrowSize high and ArrowSize / 1.8 wide. ArrowSize = 8 gives a
                     ' width of about 4.44.
-                    Dim withoutheight = ArrowSize / 1.8F
+                    Dim capWidth = ArrowSize / 1.8F
                     ' One cap object serves both ends. It is disposed only after DrawLine because
                     ' the pen still refers to it.
-                    Using ArrowCap = New AdjustableArrowCap(withoutheight, base)
+                    Using ArrowCap = New AdjustableArrowCap(capWidth, capHeight)
                         If StartCap = LineCap.ArrowAnchor Then
                             ' The type test is exact, so only SvgGraphics itself gets the standard
                             ' anchor; there ArrowSize has no effect. Any other graphics, including
