@@ -182,12 +182,12 @@ Public Module modMergeSort
 	Public Sub SortAofAofDoubleUp(ByRef array()() As Double)
 		' The column count is read before the Nothing checks. AndAlso keeps array(0) from being
 		' touched when array is Nothing or empty.
-		Dim acc = If(array IsNot Nothing AndAlso array.Count() > 0, array(0).Count, 0)
+		Dim columnCount = If(array IsNot Nothing AndAlso array.Count() > 0, array(0).Count, 0)
 		If array Is Nothing Then Exit Sub
 		If array.Count() = 0 Then Exit Sub
-		If acc = 0 Then Exit Sub
+		If columnCount = 0 Then Exit Sub
 		' A ragged or all-empty input returns without any change.
-		If array.Any(Function(x) x.Count <> acc) Then Exit Sub ' alle onderliggende arrays moeten de zelfde lengte hebben
+		If array.Any(Function(x) x.Count <> columnCount) Then Exit Sub ' alle onderliggende arrays moeten de zelfde lengte hebben
 		' Sorting runs on the TransposeArray result. Each of its entries is ordered by its element
 		' 0.
 		array = GeneralTools.TransposeArray(array)
@@ -203,11 +203,11 @@ Public Module modMergeSort
 	End Sub
 
 	Public Sub SortAofAofDoubleDown(ByRef array()() As Double)
-		Dim ace = If(array IsNot Nothing AndAlso array.Count() > 0, array(0).Count, 0)
+		Dim columnCount = If(array IsNot Nothing AndAlso array.Count() > 0, array(0).Count, 0)
 		If array Is Nothing Then Exit Sub
 		If array.Count() = 0 Then Exit Sub
-		If ace = 0 Then Exit Sub
-		If array.Any(Function(x) x.Count <> ace) Then Exit Sub ' alle onderliggende arrays moeten de zelfde lengte hebben
+		If columnCount = 0 Then Exit Sub
+		If array.Any(Function(x) x.Count <> columnCount) Then Exit Sub ' alle onderliggende arrays moeten de zelfde lengte hebben
 		array = GeneralTools.TransposeArray(array)
 		Dim arra(array.Count() - 1) As Object
 		array.CopyTo(arra, 0)

@@ -1315,13 +1315,13 @@ Public Class Matrix
         ' Returns a new matrix and leaves this one unchanged. Removing the only row gives a matrix
         ' with 0 rows.
         Dim Res As New Matrix(Rows - 1, Columns)
-        Dim zeie As Integer = 1
+        Dim zeile As Integer = 1
         For lines As Integer = 1 To Rows
             If lines = i Then Continue For
             For spalte As Integer = 1 To Columns
-                Res(zeie, spalte) = Me(lines, spalte)
+                Res(zeile, spalte) = Me(lines, spalte)
             Next
-            zeie += 1
+            zeile += 1
         Next
         Return Res
     End Function

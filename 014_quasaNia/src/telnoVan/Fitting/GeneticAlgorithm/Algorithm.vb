@@ -480,11 +480,11 @@ Namespace telnoVan.Fitting.GeneticAlgorithm
         Dim tournamentSize As Integer = CInt(tau * indivsLeftInPop.Count)
         Dim best As Individual = Nothing
         For j As Integer = 1 To tournamentSize
-          Dim danditate As Individual = indivsLeftInPop(quasaNia.GeneralTools.StaticRandom.Next(0, indivsLeftInPop.Count))
+          Dim candidate As Individual = indivsLeftInPop(quasaNia.GeneralTools.StaticRandom.Next(0, indivsLeftInPop.Count))
 
           ' The strict comparison keeps the earlier draw on ties, and a NaN fitness only wins if
           ' it is drawn first.
-          If best Is Nothing OrElse danditate.Fitness < best.Fitness Then best = danditate
+          If best Is Nothing OrElse candidate.Fitness < best.Fitness Then best = candidate
         Next
         tournamentWinners.Add(best)
 

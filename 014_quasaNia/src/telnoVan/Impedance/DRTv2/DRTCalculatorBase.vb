@@ -115,36 +115,36 @@ Public MustInherit Class DRTCalculatorBase
     ''' </summary>
     Public Function GetLambdaOptimizer() As LambdaOptimizer
         Dim token = CancellationToken.None
-        Dim basts As IBasisFunction
+        Dim basisFunction As IBasisFunction
         ' This basis-function chain is repeated in CalculateLambdaCVScores and Calculate. A new
         ' DiscretizationFunction value must be added to all three or it throws here, although the
         ' display name would still fall back to "Inv. Quadratic".
         If _settings.BasisFunction = DiscretizationFunction.Gaussian Then
-            basts = New GaussianDiscretization
+            basisFunction = New GaussianDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.C6Matern Then
-            basts = New C6MaternDiscretization
+            basisFunction = New C6MaternDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.C4Matern Then
-            basts = New C4MaternDiscretization
+            basisFunction = New C4MaternDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.C2Matern Then
-            basts = New C2MaternDiscretization
+            basisFunction = New C2MaternDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.InverseQuadratic Then
-            basts = New InverseQuadraticDiscretization
+            basisFunction = New InverseQuadraticDiscretization
         Else
             Throw New DRTCalculationException("Invalid discretization function selected.")
         End If
 
         Dim Z = _input.ProcessedData
-        Dim epsilon = GetEpsilon(basts)
+        Dim epsilon = GetEpsilon(basisFunction)
         Dim matrixAssembly = GetMatrixAssembly()
 
 
         Try
             OnProgressUpdate("Assembling data...", 0)
-            Dim matrix_A_real = matrixAssembly.CreateMatrix_A_real(Z, epsilon, basts, _settings, token)
+            Dim matrix_A_real = matrixAssembly.CreateMatrix_A_real(Z, epsilon, basisFunction, _settings, token)
             OnProgressUpdate("Assembling data...", 1)
-            Dim matrix_A_imag = matrixAssembly.CreateMatrix_A_imag(Z, epsilon, basts, _settings, token)
+            Dim matrix_A_imag = matrixAssembly.CreateMatrix_A_imag(Z, epsilon, basisFunction, _settings, token)
             OnProgressUpdate("Assembling data...", 2)
-            Dim matrix_M = matrixAssembly.CreateMatrix_M(Z, epsilon, basts, _settings, token)
+            Dim matrix_M = matrixAssembly.CreateMatrix_M(Z, epsilon, basisFunction, _settings, token)
             Return New LambdaOptimizer(matrix_A_real, matrix_A_imag, matrix_M, Z)
         Catch ex As alglib.alglibexception
             Throw New DRTCalculationException("Failed to assemble data matrizes", ex)
@@ -155,23 +155,23 @@ Public MustInherit Class DRTCalculatorBase
     ''' Calculates lambda CV scores for a given lambda.
     ''' </summary>
     Public Function CalculateLambdaCVScores(ByVal lambda As Double, cancel As CancellationToken) As IReadOnlyCollection(Of LambdaOptimizerResult) Implements IDRTCalculator.CalculateLambdaCVScores
-        Dim basts As IBasisFunction
+        Dim basisFunction As IBasisFunction
         If _settings.BasisFunction = DiscretizationFunction.Gaussian Then
-            basts = New GaussianDiscretization
+            basisFunction = New GaussianDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.C6Matern Then
-            basts = New C6MaternDiscretization
+            basisFunction = New C6MaternDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.C4Matern Then
-            basts = New C4MaternDiscretization
+            basisFunction = New C4MaternDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.C2Matern Then
-            basts = New C2MaternDiscretization
+            basisFunction = New C2MaternDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.InverseQuadratic Then
-            basts = New InverseQuadraticDiscretization
+            basisFunction = New InverseQuadraticDiscretization
         Else
             Throw New DRTCalculationException("Invalid discretization function selected.")
         End If
 
         Dim Z = _input.ProcessedData
-        Dim epsilon = GetEpsilon(basts)
+        Dim epsilon = GetEpsilon(basisFunction)
         Dim matrixAssembly = GetMatrixAssembly()
 
         Dim matrix_A_real As Matrix
@@ -179,15 +179,15 @@ Public MustInherit Class DRTCalculatorBase
         Dim matrix_M As Matrix
         Try
             OnProgressUpdate("Assembling data...", 0)
-            matrix_A_real = matrixAssembly.CreateMatrix_A_real(Z, epsilon, basts, _settings, cancel)
+            matrix_A_real = matrixAssembly.CreateMatrix_A_real(Z, epsilon, basisFunction, _settings, cancel)
             ' Cancellation is checked between the three assembly steps. A cancel request is
             ' therefore honoured only after the running step returns.
             cancel.ThrowIfCancellationRequested()
             OnProgressUpdate("Assembling data...", 1)
-            matrix_A_imag = matrixAssembly.CreateMatrix_A_imag(Z, epsilon, basts, _settings, cancel)
+            matrix_A_imag = matrixAssembly.CreateMatrix_A_imag(Z, epsilon, basisFunction, _settings, cancel)
             cancel.ThrowIfCancellationRequested()
             OnProgressUpdate("Assembling data...", 2)
-            matrix_M = matrixAssembly.CreateMatrix_M(Z, epsilon, basts, _settings, cancel)
+            matrix_M = matrixAssembly.CreateMatrix_M(Z, epsilon, basisFunction, _settings, cancel)
             cancel.ThrowIfCancellationRequested()
         Catch ex As alglib.alglibexception
             Throw New DRTCalculationException("Failed to assemble data matrizes", ex)
@@ -201,23 +201,23 @@ Public MustInherit Class DRTCalculatorBase
     ''' Calculates a DRT result using the given settings.
     ''' </summary>
     Public Function Calculate(ByVal cancel As CancellationToken) As DRTResult Implements IDRTCalculator.Calculate
-        Dim basts As IBasisFunction
+        Dim basisFunction As IBasisFunction
         If _settings.BasisFunction = DiscretizationFunction.Gaussian Then
-            basts = New GaussianDiscretization
+            basisFunction = New GaussianDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.C6Matern Then
-            basts = New C6MaternDiscretization
+            basisFunction = New C6MaternDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.C4Matern Then
-            basts = New C4MaternDiscretization
+            basisFunction = New C4MaternDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.C2Matern Then
-            basts = New C2MaternDiscretization
+            basisFunction = New C2MaternDiscretization
         ElseIf _settings.BasisFunction = DiscretizationFunction.InverseQuadratic Then
-            basts = New InverseQuadraticDiscretization
+            basisFunction = New InverseQuadraticDiscretization
         Else
             Throw New DRTCalculationException("Invalid discretization function selected.")
         End If
 
         Dim Z = _input.ProcessedData
-        Dim epsilon = GetEpsilon(basts)
+        Dim epsilon = GetEpsilon(basisFunction)
         Dim matrixAssembly = GetMatrixAssembly()
 
         Dim matrix_A_real As Matrix
@@ -226,13 +226,13 @@ Public MustInherit Class DRTCalculatorBase
 
         Try
             OnProgressUpdate("Assembling data...", 0)
-            matrix_A_real = matrixAssembly.CreateMatrix_A_real(Z, epsilon, basts, _settings, cancel)
+            matrix_A_real = matrixAssembly.CreateMatrix_A_real(Z, epsilon, basisFunction, _settings, cancel)
             cancel.ThrowIfCancellationRequested()
             OnProgressUpdate("Assembling data...", 1)
-            matrix_A_imag = matrixAssembly.CreateMatrix_A_imag(Z, epsilon, basts, _settings, cancel)
+            matrix_A_imag = matrixAssembly.CreateMatrix_A_imag(Z, epsilon, basisFunction, _settings, cancel)
             cancel.ThrowIfCancellationRequested()
             OnProgressUpdate("Assembling data...", 2)
-            matrix_M = matrixAssembly.CreateMatrix_M(Z, epsilon, basts, _settings, cancel)
+            matrix_M = matrixAssembly.CreateMatrix_M(Z, epsilon, basisFunction, _settings, cancel)
             cancel.ThrowIfCancellationRequested()
         Catch ex As alglib.alglibexception
             Throw New DRTCalculationException("Failed to assemble data matrizes", ex)
@@ -313,7 +313,7 @@ Public MustInherit Class DRTCalculatorBase
         ' mapped to the output frequencies.
         Dim results = GetGammaOnlyResultVector(result_vector)
 
-        Dim resultPoints = ArrayMapping.MapToGamma(ft, Z, results, epsilon, basts, cancel)
+        Dim resultPoints = ArrayMapping.MapToGamma(ft, Z, results, epsilon, basisFunction, cancel)
 
         Return New DRTResult(resultPoints, resultInfo, Settings)
     End Function
