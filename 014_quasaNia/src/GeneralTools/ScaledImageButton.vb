@@ -71,16 +71,16 @@ Public Class ScaledImageButton
         End If
         If BaseImage IsNot Nothing Then
             Dim img_size As Integer
-            Dim gdk As Boolean
-            ' The image is sized to the smaller of the available height and width. gdk is True
+            Dim heightIsLimit As Boolean
+            ' The image is sized to the smaller of the available height and width. heightIsLimit is True
             ' when height is the limit, and the image is then pinned to the top-left margin.
             ' Otherwise it is centred vertically.
             If ClientSize.Height - ImageMargin.Top - ImageMargin.Bottom <= ClientSize.Width - ImageMargin.Right - ImageMargin.Left Then
                 img_size = ClientSize.Height - ImageMargin.Top - ImageMargin.Bottom
-                gdk = True
+                heightIsLimit = True
             Else
                 img_size = ClientSize.Width - ImageMargin.Right - ImageMargin.Left
-                gdk = False
+                heightIsLimit = False
             End If
             Dim img_bounds As Size
             ' Example: a 100x40 client with the default margin of 5 gives 30 available in height
@@ -95,7 +95,7 @@ Public Class ScaledImageButton
             ' 29x14.
             img_bounds = New Size(Math.Max(2, (img_bounds.Width - 1)), Math.Max(2, (img_bounds.Height - 1)))
             Dim rect As Rectangle
-            If gdk Then
+            If heightIsLimit Then
                 rect = New Rectangle(ImageMargin.Left, ImageMargin.Top, img_bounds.Width, img_bounds.Height)
             Else
                 rect = New Rectangle(ImageMargin.Left, CInt(ClientSize.Height / 2 - img_bounds.Height / 2), img_bounds.Width, img_bounds.Height)

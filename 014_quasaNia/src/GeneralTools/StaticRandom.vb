@@ -238,8 +238,8 @@ Public Class StaticRandom
 
             For i As Double = min To max Step step1
 
-                Dim hmm As Double = NextDouble() * ((i + step1) - i) + i
-                vals.Add(10 ^ hmm)
+                Dim exponent As Double = NextDouble() * ((i + step1) - i) + i
+                vals.Add(10 ^ exponent)
 
             Next i
 
@@ -267,20 +267,20 @@ Public Class StaticRandom
 
             For i As Double = min To max Step step1
 
-                Dim hmm As Double = (NextDouble() * ((i + step1) - i)) + i
-                vals.Add(10 ^ hmm)
+                Dim exponent As Double = (NextDouble() * ((i + step1) - i)) + i
+                vals.Add(10 ^ exponent)
 
             Next i
 
-            Dim redort As Double = vals([Next](0, vals.Count)) * sign
+            Dim picked As Double = vals([Next](0, vals.Count)) * sign
 
             ' A draw outside the original bounds is returned with its sign flipped.
-            If redort > savedmax Then
-                Return -redort
-            ElseIf redort < savedmin Then
-                Return -redort
+            If picked > savedmax Then
+                Return -picked
+            ElseIf picked < savedmin Then
+                Return -picked
             Else
-                Return redort
+                Return picked
             End If
 
 
@@ -300,8 +300,8 @@ Public Class StaticRandom
 
         For i As Double = min To max Step Kstep1
 
-            Dim hmm As Double = (NextDouble() * ((i + Kstep1) - i)) + i
-            retVals.Add(10 ^ hmm)
+            Dim exponent As Double = (NextDouble() * ((i + Kstep1) - i)) + i
+            retVals.Add(10 ^ exponent)
 
         Next i
 
