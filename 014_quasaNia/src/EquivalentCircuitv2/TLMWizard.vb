@@ -451,7 +451,7 @@ Public Class TLMWizard
                             ' so drawing at pt lands the bitmap's centre exactly on the spot.
                             ' Every step uses Append, so changing an order flag moves the centre
                             ' of rotation.
-                            G.TranslateTransform(ICeil(-CInt(bmp.Width) / 2), ICeil(-CInt(bmp.Height) / 2))
+                            G.TranslateTransform(ICeil(-bmp.Width / 2), ICeil(-bmp.Height / 2))
                             G.TranslateTransform(ICeil(-pt.X), ICeil(-pt.Y), Drawing2D.MatrixOrder.Append)
 
                             G.RotateTransform(thisloc.Angle, Drawing2D.MatrixOrder.Append)
@@ -463,7 +463,7 @@ Public Class TLMWizard
                             G.DrawImageUnscaled(bmp, New Point(ICeil(pt.X), ICeil(pt.Y)))
                             Using StrFmt = New StringFormat(StringFormat.GenericTypographic)
                                 Dim TextSize = G.MeasureString(Descriptions(n), TextFont, 1000, StrFmt)
-                                G.DrawString(Descriptions(n), TextFont, Brushes.Black, ICeil(pt.X + CInt(bmp.Width) / 2 - TextSize.Width / 2), ICeil(pt.Y + bmp.Height))
+                                G.DrawString(Descriptions(n), TextFont, Brushes.Black, ICeil(pt.X + bmp.Width / 2 - TextSize.Width / 2), ICeil(pt.Y + bmp.Height))
                             End Using
                             ' Each spot builds its transform from identity, so it must be reset
                             ' here; otherwise offsets and rotations from earlier spots would add

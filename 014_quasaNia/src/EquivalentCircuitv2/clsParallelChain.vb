@@ -59,7 +59,7 @@ Namespace EquivalentCircuitv2
                     Dim EleX As Integer = ActX
                     ahead = ahead - Math.Abs(lasteleahead) - dEle - Math.Abs(rect2)
                     g.DrawLine(Cablepen, EleX, ahead, EleX + wCable, ahead)
-                    EleX += CInt(wCable)
+                    EleX += wCable
 
                     Dim EleRect As New Rectangle(EleX, ahead + rect1, wEle, hEle)
                     Element.PaintElement(g, ScalingFactor, EleRect, Cablepen, NameFont, BackBrush)
@@ -79,7 +79,7 @@ Namespace EquivalentCircuitv2
                     Dim EleX As Integer = ActX
                     actahead = CInt(actahead + (Math.Abs(lasteleactahead) + dEle + Math.Abs(rect1)))
                     g.DrawLine(Cablepen, EleX, actahead, EleX + wCable, actahead)
-                    EleX += CInt(wCable)
+                    EleX += wCable
 
                     Dim EleRect As New Rectangle(EleX, CInt(actahead - rect2), wEle, hEle)
                     Element.PaintElement(g, ScalingFactor, EleRect, Cablepen, NameFont, BackBrush)

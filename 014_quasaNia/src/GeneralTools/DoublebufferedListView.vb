@@ -218,10 +218,10 @@ Public Class DoublebufferedListView
         If Not Me Is Nothing AndAlso Me.Groups IsNot Nothing AndAlso Me.Groups.Count <> 0 Then
             For i = 0 To Me.Groups.Count
 
-                Dim lvg As New LVGROUP With {.state = CInt(state), .mask = LVGF_STATE}
-                lvg.cbSize = CInt(Marshal.SizeOf(lvg))
+                Dim lvg As New LVGROUP With {.state = state, .mask = LVGF_STATE}
+                lvg.cbSize = Marshal.SizeOf(lvg)
                 Dim _LVG As New LVGROUP With {.mask = LVGF_GROUPID}
-                _LVG.cbSize = CInt(Marshal.SizeOf(_LVG))
+                _LVG.cbSize = Marshal.SizeOf(_LVG)
 
                 Try
                     SendMessage(Me.Handle, DoublebufferedListView.LVM_GETGROUPINFOBYINDEX, i, _LVG)
@@ -248,10 +248,10 @@ Public Class DoublebufferedListView
     Public Sub SetGroupState(Groupindex As Integer, state As Integer)
         If Not Me Is Nothing AndAlso Me.Groups IsNot Nothing AndAlso Me.Groups.Count <> 0 Then
                 Groupindex += 1
-                Dim lvg As New LVGROUP With {.state = CInt(state), .mask = LVGF_STATE}
-                lvg.cbSize = CInt(Marshal.SizeOf(lvg))
+                Dim lvg As New LVGROUP With {.state = state, .mask = LVGF_STATE}
+                lvg.cbSize = Marshal.SizeOf(lvg)
                 Dim _LVG As New LVGROUP With {.mask = LVGF_GROUPID}
-                _LVG.cbSize = CInt(Marshal.SizeOf(_LVG))
+                _LVG.cbSize = Marshal.SizeOf(_LVG)
 
                 Try
                     SendMessage(Me.Handle, DoublebufferedListView.LVM_GETGROUPINFOBYINDEX, Groupindex, _LVG)
