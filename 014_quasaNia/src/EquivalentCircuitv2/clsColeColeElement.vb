@@ -90,29 +90,25 @@ Namespace EquivalentCircuitv2
                 ' Each getter builds a new array, so a caller may change the result without
                 ' changing the defaults. The order must match the Params offsets used in
                 ' Impedance.
-                Dim L() As Double = {1.0E-015, 1.0E-015, 0.15}
-                Return L
+                Return {1.0E-015, 1.0E-015, 0.15}
             End Get
         End Property
 
         Public Overrides ReadOnly Property StandardParameterNames As String()
             Get
-                Dim L() As String = {"Co Capa", "Co tau", "Co alpha"}
-                Return L
+                Return {"Co Capa", "Co tau", "Co alpha"}
             End Get
         End Property
 
         Public Overrides ReadOnly Property StandardParameterUpperLimits As Double()
             Get
-                Dim L() As Double = {1.0E+15, 1.0E+15, 1}
-                Return L
+                Return {1.0E+15, 1.0E+15, 1}
             End Get
         End Property
 
         Public Overrides ReadOnly Property StandardParameterValues As Double()
             Get
-                Dim L() As Double = {1.0E-06, 0.01, 1}
-                Return L
+                Return {1.0E-06, 0.01, 1}
             End Get
         End Property
 
@@ -216,29 +212,25 @@ Namespace EquivalentCircuitv2
 
         Public Overrides ReadOnly Property StandardParameterLowerLimits As Double()
             Get
-                Dim L() As Double = {1.0E-015, 1.0E-015, 0.15}
-                Return L
+                Return {1.0E-015, 1.0E-015, 0.15}
             End Get
         End Property
 
         Public Overrides ReadOnly Property StandardParameterNames As String()
             Get
-                Dim L() As String = {"Cd Capa", "Cd tau", "Cd beta"}
-                Return L
+                Return {"Cd Capa", "Cd tau", "Cd beta"}
             End Get
         End Property
 
         Public Overrides ReadOnly Property StandardParameterUpperLimits As Double()
             Get
-                Dim L() As Double = {1.0E+15, 1.0E+15, 1}
-                Return L
+                Return {1.0E+15, 1.0E+15, 1}
             End Get
         End Property
 
         Public Overrides ReadOnly Property StandardParameterValues As Double()
             Get
-                Dim L() As Double = {1.0E-06, 0.01, 1}
-                Return L
+                Return {1.0E-06, 0.01, 1}
             End Get
         End Property
 
@@ -443,29 +435,25 @@ Namespace EquivalentCircuitv2
             Get
                 ' An alpha of -1 gives Z = i*w/Q, which is inductive. An alpha of 0 gives Z = 1/Q,
                 ' which is resistive. An alpha of 1 gives a capacitor.
-                Dim L() As Double = {1.0E-015, -1.0}
-                Return L
+                Return {1.0E-015, -1.0}
             End Get
         End Property
 
         Public Overrides ReadOnly Property StandardParameterNames As String()
             Get
-                Dim L() As String = {"CPE Q", "CPE Alpha"}
-                Return L
+                Return {"CPE Q", "CPE Alpha"}
             End Get
         End Property
 
         Public Overrides ReadOnly Property StandardParameterUpperLimits As Double()
             Get
-                Dim L() As Double = {1.0E+15, 1}
-                Return L
+                Return {1.0E+15, 1}
             End Get
         End Property
 
         Public Overrides ReadOnly Property StandardParameterValues As Double()
             Get
-                Dim L() As Double = {0.000001, 0.9}
-                Return L
+                Return {0.000001, 0.9}
             End Get
         End Property
 

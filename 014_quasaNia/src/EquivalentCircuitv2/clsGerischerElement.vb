@@ -84,29 +84,25 @@ Namespace EquivalentCircuitv2
 			Get
 				' Lower limits above zero keep Y and k positive, so neither the square root nor
 				' the product can become zero.
-				Dim d As Double() = {1.0E-15, 1.0E-15}
-				Return d
+				Return {1.0E-15, 1.0E-15}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterNames As String()
 			Get
-				Dim d As String() = {"Gerischer Y", "Gerischer k"}
-				Return d
+				Return {"Gerischer Y", "Gerischer k"}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterUpperLimits As Double()
 			Get
-				Dim d As Double() = {1.0E+15, 1.0E+15}
-				Return d
+				Return {1.0E+15, 1.0E+15}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterValues As Double()
 			Get
-				Dim d As Double() = {0.02, 1.0}
-				Return d
+				Return {0.02, 1.0}
 			End Get
 		End Property
 		

@@ -85,29 +85,25 @@ Namespace EquivalentCircuitv2
 		
 		Public Overrides ReadOnly Property StandardParameterLowerLimits As Double()
 			Get
-				Dim d As Double() = {1.0E-15, 1.0E-15, 0.15, 0.15}
-				Return d
+				Return {1.0E-15, 1.0E-15, 0.15, 0.15}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterNames As String()
 			Get
-				Dim d As String() = {"HvN Capa", "HvN tau", "HvN alpha", "HvN beta"}
-				Return d
+				Return {"HvN Capa", "HvN tau", "HvN alpha", "HvN beta"}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterUpperLimits As Double()
 			Get
-				Dim d As Double() = {1.0E+15, 1.0E+15, 1, 1}
-				Return d
+				Return {1.0E+15, 1.0E+15, 1, 1}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterValues As Double()
 			Get
-				Dim d As Double() = {0.000001, 0.01, 1.0, 1.0}
-				Return d
+				Return {0.000001, 0.01, 1.0, 1.0}
 			End Get
 		End Property
 		

@@ -165,29 +165,25 @@ Namespace EquivalentCircuitv2
 		
 		Public Overrides ReadOnly Property StandardParameterLowerLimits As Double()
 			Get
-				Dim d As Double() = {1.0E-15}
-				Return d
+				Return {1.0E-15}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterNames As String()
 			Get
-				Dim d As String() = {"Inductance"}
-				Return d
+				Return {"Inductance"}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterUpperLimits As Double()
 			Get
-				Dim d As Double() = {1.0E+15}
-				Return d
+				Return {1.0E+15}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterValues As Double()
 			Get
-				Dim d As Double() = {0.00001}
-				Return d
+				Return {0.00001}
 			End Get
 		End Property
 		

@@ -148,22 +148,19 @@ Namespace EquivalentCircuitv2
 		
 		Public Overrides ReadOnly Property StandardParameterNames As String()
 			Get
-				Dim d As String() = {"Resistance"}
-				Return d
+				Return {"Resistance"}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterUpperLimits As Double()
 			Get
-				Dim d As Double() = {1.0E+15}
-				Return d
+				Return {1.0E+15}
 			End Get
 		End Property
 		
 		Public Overrides ReadOnly Property StandardParameterValues As Double()
 			Get
-				Dim d As Double() = {50.0}
-				Return d
+				Return {50.0}
 			End Get
 		End Property
 		
