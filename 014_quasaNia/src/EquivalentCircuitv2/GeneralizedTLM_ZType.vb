@@ -230,8 +230,7 @@ Namespace EquivalentCircuitv2
                         Return 1 / (1 / za + 1 / lam_zeta)
                     End If
                     Dim a As Complex = Complex.Coth(l)
-                    Dim zz As Complex = a * lam * xi1 * xi1 * za / (a * lam * xi1 * xi1 + xi1 * za)
-                    Return zz
+                    Return a * lam * xi1 * xi1 * za / (a * lam * xi1 * xi1 + xi1 * za)
                 ElseIf pZA.Status = ParamStatus.Infinite AndAlso pZB.Status = ParamStatus.Infinite Then
                     'direct solution
                     If (pXi1.Status = ParamStatus.Zero) Then
@@ -247,8 +246,7 @@ Namespace EquivalentCircuitv2
                     'direct solution
                     If (pXi1.Status = ParamStatus.Zero) Then Return 0
                     Dim a As Complex = Complex.Coth(l)
-                    Dim zz As Complex = lam * xi1 * za / (a * (lam * xi1 / a + za))
-                    Return zz
+                    Return lam * xi1 * za / (a * (lam * xi1 / a + za))
                 ElseIf pZA.Status = ParamStatus.Zero AndAlso pZB.Status = ParamStatus.Zero Then
                     'direct solution
                     Return 0
@@ -259,8 +257,7 @@ Namespace EquivalentCircuitv2
                     'direct solution
                     If (pXi1.Status = ParamStatus.Zero) Then Return 0
                     Dim a As Complex = Complex.Coth(l)
-                    Dim zz As Complex = lam * xi1 / a
-                    Return zz
+                    Return lam * xi1 / a
                 ElseIf pXi1.Status = ParamStatus.Zero Then
                     'direct solution
                     Dim lam_zeta = z_zeta / p_z

@@ -290,8 +290,6 @@ Public Class StaticRandom
         Max = Math.Log10(Max)
 
 
-        Dim ToRet As Double
-
         Dim retVals As New List(Of Double)
 
         Dim Kstep1 As Double = (Max - Min) / 29
@@ -305,9 +303,7 @@ Public Class StaticRandom
 
         Next i
 
-        ToRet = retVals([Next](0, retVals.Count))
-
-        Return ToRet
+        Return retVals([Next](0, retVals.Count))
 
     End Function
 

@@ -242,8 +242,7 @@ Public Structure Complex
 #Region "Exponential and logarithmic functions"
     Public Shared Function Exp(ByVal c As Complex) As Complex
         Dim z As Double = Math.Exp(c.re)
-        Dim s1 As Complex = New Complex(z * Math.Cos(c.im), z * Math.Sin(c.im))
-        Return s1
+        Return New Complex(z * Math.Cos(c.im), z * Math.Sin(c.im))
     End Function
     Public Shared Function Exp(ByVal d As Double) As Double
 

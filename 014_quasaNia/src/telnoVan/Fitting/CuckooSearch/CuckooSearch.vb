@@ -250,16 +250,12 @@ Namespace telnoVan.Fitting.CuckooSearch
             ' The step is relative to Value, so a gene at exactly zero never moves in this mode.
             Dim stepsize As Double = 0.01 * [step] * Value
 
-            Dim NewValue = Value + stepsize * StaticRandom.NextNormRnd(1, 0)
-
-            Return NewValue
+            Return Value + stepsize * StaticRandom.NextNormRnd(1, 0)
         End Function
 
         Public Shared Function RandomWalk(Value As Double, Best As Double) As Double
             ' Unlike LevyFlight, the move does not depend on the size of Value.
-            Dim NewValue = Value + StaticRandom.NextNormRnd(1, 0)
-
-            Return NewValue
+            Return Value + StaticRandom.NextNormRnd(1, 0)
         End Function
 
         Public Shared Function GetGradient(SourceGenes As Double(), SourceFitness As Double, Index As Integer, Funct As deleFitnessFunction) As Double

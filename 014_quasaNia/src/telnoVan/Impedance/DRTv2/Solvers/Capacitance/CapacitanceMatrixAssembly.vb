@@ -12,8 +12,7 @@ Namespace telnoVan.Impedance.DRTv2.Solvers.Capacitance
         ''' Real part: adds a column of ones for the series resistance.
         ''' </summary>
         Public Function CreateMatrix_A_real(data As ImpedanceValueReadOnlyCollection, eps As Double, basisFunction As IBasisFunction, settings As DRTSettings, cancel As CancellationToken) As Matrix Implements IMatrixAssembly.CreateMatrix_A_real
-            Dim res = CreateMatrix_A(data, eps, basisFunction, settings, False, cancel)
-            Return res
+            Return CreateMatrix_A(data, eps, basisFunction, settings, False, cancel)
         End Function
 
 		''' <summary>
@@ -21,8 +20,7 @@ Namespace telnoVan.Impedance.DRTv2.Solvers.Capacitance
 		''' enabled.
 		''' </summary>
 		Public Function CreateMatrix_A_imag(data As ImpedanceValueReadOnlyCollection, eps As Double, basisFunction As IBasisFunction, settings As DRTSettings, cancel As CancellationToken) As Matrix Implements IMatrixAssembly.CreateMatrix_A_imag
-            Dim res = CreateMatrix_A(data, eps, basisFunction, settings, True, cancel)
-            Return res
+            Return CreateMatrix_A(data, eps, basisFunction, settings, True, cancel)
         End Function
 
 
