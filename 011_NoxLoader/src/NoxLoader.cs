@@ -214,10 +214,10 @@ namespace NoxLoader
                 for (int i = 0; i < count; i++)
                 {
                     double f = m.Frequency[i];
-                    double im = m.H_Real[i];
-                    double ii = -m.H_Imaginary[i];
+                    double re = m.H_Real[i];
+                    double im = -m.H_Imaginary[i];
 
-                    var point = new EISPoint() { Freq = f, Real = im, Imag = ii };
+                    var point = new EISPoint() { Freq = f, Real = re, Imag = im };
                     currentSpectrum.Data.Add(point);
                 }
             }
