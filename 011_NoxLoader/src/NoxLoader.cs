@@ -131,8 +131,7 @@ namespace NoxLoader
                 {
                     if (File.Exists(sourcePath))
                     {
-                        var succededAssembly = Assembly.LoadFrom(sourcePath);
-                        return succededAssembly;
+                        return Assembly.LoadFrom(sourcePath);
                     }
                 }
                 catch (Exception ex)
