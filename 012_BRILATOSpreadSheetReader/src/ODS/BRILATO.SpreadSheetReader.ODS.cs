@@ -168,12 +168,12 @@ namespace BRILATO.SpreadSheetReader.ODS
 
         static int LastFilledColumnIndex(SerializationTableCell[] cells)
         {
-            var lastFilledRow = 0;
+            var lastFilledColumn = 0;
             var found = false;
-            for (var ir = cells.Length - 1; ir >= 0; --ir)
+            for (var ic = cells.Length - 1; ic >= 0; --ic)
             {
-                lastFilledRow = ir;
-                found = !string.IsNullOrEmpty(cells[ir].Type);
+                lastFilledColumn = ic;
+                found = !string.IsNullOrEmpty(cells[ic].Type);
                 if (found)
                 {
                     break;
@@ -181,12 +181,12 @@ namespace BRILATO.SpreadSheetReader.ODS
             }
 
             //We found actually no filled cell, return -1 instead
-            if (lastFilledRow == 0 && !found)
+            if (lastFilledColumn == 0 && !found)
             {
                 return -1;
             }
 
-            return lastFilledRow;
+            return lastFilledColumn;
         }
 
         static int LastFilledRowIndex(SerializationTableRow[] rows)

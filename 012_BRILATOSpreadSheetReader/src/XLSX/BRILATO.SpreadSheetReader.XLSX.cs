@@ -259,19 +259,19 @@ namespace BRILATO.SpreadSheetReader.XLSX
                                raw,
                                NumberStyles.Integer,
                                CultureInfo.InvariantCulture,
-                               out var otherRow))
+                               out var sharedStringIndex))
                         {
                             throw new BRILATOSpreadSheetException(
                                 $"Invalid int cell value at {rowIndex}x{columnIndex}, {icell.Reference}, '{raw}'");
                         }
 
-                        if (otherRow >= sharedStrings.Count)
+                        if (sharedStringIndex >= sharedStrings.Count)
                         {
                             throw new BRILATOSpreadSheetException(
                                 $"Shared string is not defined {rowIndex}x{columnIndex}, {icell.Reference}, '{raw}'");
                         }
 
-                        cells.Add(new SpreadsheetCell(rowIndex, columnIndex, sharedStrings[otherRow]));
+                        cells.Add(new SpreadsheetCell(rowIndex, columnIndex, sharedStrings[sharedStringIndex]));
                     }
                     else if (icell.CellType == "b")
                     {
@@ -322,9 +322,9 @@ namespace BRILATO.SpreadSheetReader.XLSX
             }
 
             //We must fill empty rows with proper row objects, because they still count, in ODS they don't.
-            var maxRowIdxCount = rows.Max(r => r.Index);
+            var maxRowIdx = rows.Max(r => r.Index);
             var completedRows = new List<SpreadsheetRow>();
-            for (var i = 0; i <= maxRowIdxCount; ++i)
+            for (var i = 0; i <= maxRowIdx; ++i)
             {
                 var row = rows.FirstOrDefault(r => r.Index == i);
                 if (row != null)
