@@ -28,7 +28,7 @@ Public Class frmMain
 	''' <summary>
 	''' While minimized the window has no taskbar button. Double-clicking the tray icon restores it.
 	''' </summary>
-	Private Sub Form1_ResizeEnd(sender As Object, e As EventArgs) Handles Me.Resize
+	Private Sub frmMain_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 		If Me.WindowState = FormWindowState.Minimized Then
 			Me.ShowInTaskbar = False
 		Else
@@ -291,8 +291,8 @@ Public Class frmMain
 		' So we'll open a simple log file directly and write possible startup errors there.
 		Try
 			Dim FormattedMsg As String = msg
-			Dim TypeString As String = Format(Date.Now, "[dd/MM/yyyy, HH:mm:ss:ffff]")
-			File.AppendAllText(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "LanteTixStartupLog.txt"), vbNewLine & TypeString & " (FSWatch) " & FormattedMsg)
+			Dim TimeString As String = Format(Date.Now, "[dd/MM/yyyy, HH:mm:ss:ffff]")
+			File.AppendAllText(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "LanteTixStartupLog.txt"), vbNewLine & TimeString & " (FSWatch) " & FormattedMsg)
 		Catch ex As Exception
 			Console.WriteLine(ex.ToString)
 		End Try
