@@ -244,8 +244,7 @@ Public Class frmMain
 		Try
 			Dim xmls As New XmlSerializer(GetType(FileWatcherSettings))
 			Using sr As New StringReader(My.Settings.Settings)
-				Dim C As FileWatcherSettings = xmls.Deserialize(sr)
-				Settings = C
+				Settings = xmls.Deserialize(sr)
 			End Using
 		Catch ex As Exception
 			Settings = New FileWatcherSettings()
@@ -290,9 +289,8 @@ Public Class frmMain
 		' The default logging did not work because we may depend on settings.
 		' So we'll open a simple log file directly and write possible startup errors there.
 		Try
-			Dim FormattedMsg As String = msg
 			Dim TimeString As String = Format(Date.Now, "[dd/MM/yyyy, HH:mm:ss:ffff]")
-			File.AppendAllText(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "LanteTixStartupLog.txt"), vbNewLine & TimeString & " (FSWatch) " & FormattedMsg)
+			File.AppendAllText(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "LanteTixStartupLog.txt"), vbNewLine & TimeString & " (FSWatch) " & msg)
 		Catch ex As Exception
 			Console.WriteLine(ex.ToString)
 		End Try
