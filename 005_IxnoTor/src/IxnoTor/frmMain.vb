@@ -1122,8 +1122,7 @@ Public Class frmMain
         testCollection.Clear()
 
         Dim waitDialog As New PleaseWaitDialog()
-        Dim current = settings
-        testRunner = New Tests(current, AddressOf CollectLog)
+        testRunner = New Tests(settings, AddressOf CollectLog)
 
         Try
             Me.Enabled = False
