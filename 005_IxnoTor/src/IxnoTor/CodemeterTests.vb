@@ -12,7 +12,7 @@ Public Class CodemeterTests
         'check for the registry view that codemeter is using
         Dim regview As RegistryView = GetCorrectRegView()
         'codemeter not detected
-        If regview = 0 Then
+        If regview = RegistryView.Default Then
             ' RegistryView.Default (0) is what GetCorrectRegView returns when neither the 64-bit
             ' nor the 32-bit view has the CurrentVersion key.
             Return False
