@@ -25,8 +25,8 @@ Public Class frmResetCM
         End If
         ' The "G" pattern has no milliseconds, so they are appended as three digits; 7 ms becomes
         ' ".007".
-        Dim sF = "[" & Date.Now.ToString("G") & "." & Date.Now.Millisecond.ToString("000") & "] " & msg
-        ListBox1.Items.Add(sF)
+        Dim logLine = "[" & Date.Now.ToString("G") & "." & Date.Now.Millisecond.ToString("000") & "] " & msg
+        ListBox1.Items.Add(logLine)
         ' Scrolls so the newest line stays visible.
         ListBox1.TopIndex = ListBox1.Items.Count - 1
     End Sub
