@@ -1207,11 +1207,11 @@ Public Class frmMain
 
         If resetProcess.ExitCode = 0 Then         ' Success
             AddLogMessage("Resetting Codemeter was successful.")
-        ElseIf resetProcess.ExitCode = 1 Then         ' Failed to find Codemeter or rights
+        ElseIf resetProcess.ExitCode = 1 Then         ' Failed to stop codemeter
             AddLogMessage("The Codemeter service could not be stopped.")
-        ElseIf resetProcess.ExitCode = 2 Then     ' Failed to stop codemeter
+        ElseIf resetProcess.ExitCode = 2 Then     ' Failed to restart codemeter
             AddLogMessage("The Codemeter service could not be restarted.")
-        ElseIf resetProcess.ExitCode = 3 Then     ' Failed to start codemeter
+        ElseIf resetProcess.ExitCode = 3 Then     ' Exception while resetting codemeter
             AddLogMessage("An error occured while restarting the Codemeter service. You can check the event log for further details.")
         End If
 
