@@ -101,12 +101,12 @@ Public Class BatteryWizard
         LinearRegression.GetRegression({x.ToArray, y.ToArray}, pp)
 
         Dim doDiffusion As Boolean = pp(0) > 0
-        Dim poh As Double = Math.Atan(pp(0))
+        Dim diffusionAlpha As Double = Math.Atan(pp(0))
         ' Converts the slope angle to a fraction of 90°. For example, slope 1 gives 45°, which
         ' gives an exponent of 0.5.
-        poh = (poh / Math.PI * 180) / 90
+        diffusionAlpha = (diffusionAlpha / Math.PI * 180) / 90
         ' The lowest starting exponent allowed is 0.3.
-        poh = Math.Max(poh, 0.3)
+        diffusionAlpha = Math.Max(diffusionAlpha, 0.3)
 
         Dim ri As Integer
 
@@ -250,7 +250,7 @@ Public Class BatteryWizard
             names.Add("Diffusion CPE Q")
 
 
-            parVals.Add(poh)
+            parVals.Add(diffusionAlpha)
             names.Add("Diffusion CPE Alpha")
 
         End If

@@ -142,16 +142,16 @@ Public Class ConductivityWizard
 
         'Check for inductive features at the end of the data
         Dim idx = datamatrix(0).Count - 1
-        Dim tel As Integer = 0
+        Dim inductiveCount As Integer = 0
         ' Walks back from the last point while the imaginary part is positive, leaving idx on the
         ' last non-positive point.
         Do While datamatrix(2)(idx) > 0
-            If datamatrix(2)(idx) > 0 Then tel += 1
+            If datamatrix(2)(idx) > 0 Then inductiveCount += 1
             idx -= 1
         Loop
         ' Needs more than two positive-imaginary points, so one or two stray points do not add an
         ' inductor.
-        Dim inductivity As Boolean = If(tel > 2, True, False)
+        Dim inductivity As Boolean = If(inductiveCount > 2, True, False)
 
         'Determine the real impedance at the first non-inductive point
         Dim impminfr = datamatrix(1)(idx)

@@ -322,10 +322,10 @@ Namespace EISModels
                 Dim h = RoundGdi(bounds.Height / 2)
                 Dim y1 = y - h
                 Dim y2 = y + h
-                Dim puct As Point() = {New Point(x - s, y1), New Point(x, y), New Point(x - s, y2)}
-                g.DrawLines(pen, puct)
-                puct = {New Point(x2 - s, y1), New Point(x2, y), New Point(x2 - s, y2)}
-                g.DrawLines(pen, puct)
+                Dim arms As Point() = {New Point(x - s, y1), New Point(x, y), New Point(x - s, y2)}
+                g.DrawLines(pen, arms)
+                arms = {New Point(x2 - s, y1), New Point(x2, y), New Point(x2 - s, y2)}
+                g.DrawLines(pen, arms)
             End Using
         End Sub
 

@@ -74,16 +74,16 @@ Public Class PlotStyle
     ''' Deep copy: the area style and every series style are duplicated.
     ''' </summary>
     Public Function Duplicate() As PlotStyle
-        Dim duppe As New PlotStyle(Me.GraphAreaStyle.Duplicate)
+        Dim dup As New PlotStyle(Me.GraphAreaStyle.Duplicate)
         For Each item In Me.SeriesStylesY1
-            duppe.SeriesStylesY1.Add(item.Duplicate)
+            dup.SeriesStylesY1.Add(item.Duplicate)
         Next
         For Each item In Me.SeriesStylesY2
-            duppe.SeriesStylesY2.Add(item.Duplicate)
+            dup.SeriesStylesY2.Add(item.Duplicate)
         Next
-        duppe.Identifier = Me.Identifier
-        duppe.ScalingFactor = Me.ScalingFactor
-        Return duppe
+        dup.Identifier = Me.Identifier
+        dup.ScalingFactor = Me.ScalingFactor
+        Return dup
     End Function
 
 End Class

@@ -147,8 +147,8 @@ Namespace Tools
 		Public Sub LoadFromExecutingAssembly()
 			_Tools = New List(Of T)()
 			' This is the assembly containing the provider, not the calling one.
-			Dim CAss = System.Reflection.Assembly.GetExecutingAssembly
-			Dim P = DoLoad(CAss, False)
+			Dim ownAssembly = System.Reflection.Assembly.GetExecutingAssembly
+			Dim P = DoLoad(ownAssembly, False)
 			_Tools.AddRange(P)
 			_Tools.Sort()
 			BaseCount = _Tools.Count

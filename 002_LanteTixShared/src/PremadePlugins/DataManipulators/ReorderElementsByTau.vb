@@ -159,10 +159,10 @@ Namespace PremadePlugins.DataManipulators
         End Sub
 
         Public Overrides Function ManipulateSpectraAsync(spectra As IList(Of ImpedanceSpectrum), mode As ExecutionMode, parent As Windows.Forms.IWin32Window, cancellation As Threading.CancellationToken) As Task
-            Dim ints As Integer = 0
+            Dim index As Integer = 0
             For Each e In spectra
-                ManipulateSpectrum(ints, e)
-                ints += 1
+                ManipulateSpectrum(index, e)
+                index += 1
             Next
             Return Threading.Tasks.Task.CompletedTask
         End Function

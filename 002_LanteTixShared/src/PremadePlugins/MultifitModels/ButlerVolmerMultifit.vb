@@ -227,15 +227,15 @@ Public Class ButlerVolmerMultifit
         p.Add(New Fitparameter("alpha", False, 0.5, 0, 0, 1))
         If MetadataE0Source IsNot Nothing Then
             Dim E0 As Double = 0
-            Dim les As Integer = 0
+            Dim counter As Integer = 0
             For Each spec In Spectra
                 If spec.Metadata.Contains(MetadataE0Source) Then
                     E0 += spec.Metadata.Value(MetadataE0Source)
-                    les += 1
+                    counter += 1
                 End If
             Next
 
-            E0 /= les
+            E0 /= counter
 
             ' E0 = E1/2 - (RT/nF)·ln(√DRatio), where DRatio = DRed/DOx. Example: T = 293 K, n = 1
             ' and DRatio = 4 give a shift of 0.0252·ln 2 ≈ 0.0175 V.
