@@ -55,7 +55,7 @@ Public Class MyDockPaneCaption
             .Size = New Size(CInt(15 * DPIScaling), CInt(14 * DPIScaling))
             ' Sits one button width plus 5 pixels left of the close button, which is 5 pixels from
             ' the right edge. The Right anchor keeps both there on resize.
-            .Location = New Point(Me.ClientRectangle.Right - .Width * 2 - CInt(10), CInt(5))
+            .Location = New Point(Me.ClientRectangle.Right - .Width * 2 - 10, 5)
             .Anchor = AnchorStyles.Right Or AnchorStyles.Top
             .BackColor = Color.MediumBlue
             .ForeColor = Color.White
@@ -74,7 +74,7 @@ Public Class MyDockPaneCaption
 
         With CloseButton
             .Size = New Size(CInt(15 * DPIScaling), CInt(14 * DPIScaling))
-            .Location = New Point(Me.ClientRectangle.Right - .Width - CInt(5), CInt(5))
+            .Location = New Point(Me.ClientRectangle.Right - .Width - 5, 5)
             .Anchor = AnchorStyles.Right Or AnchorStyles.Top
             .BackColor = Color.MediumBlue
             .ForeColor = Color.White
