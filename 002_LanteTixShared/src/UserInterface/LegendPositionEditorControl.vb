@@ -27,7 +27,7 @@ Public Class LegendPositionEditorControl
                 End If
             Next
             ' Fallback when no button is checked.
-            Return CType(2, Legend.enumLegendPosition)
+            Return Legend.enumLegendPosition.TopRight
         End Get
         Set(value As Legend.enumLegendPosition)
             Dim index As Int32 = value

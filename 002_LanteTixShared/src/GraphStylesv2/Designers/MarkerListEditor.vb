@@ -50,8 +50,8 @@ Public Class MarkerListEditor
     End Sub
 
     Private Sub BtnAdd_Click(sender As Object, e As EventArgs) Handles BtnAdd.Click
-        ' An empty list starts from enum value 1. Otherwise the new entry repeats the last marker.
-        Dim c As enumMarkerStyle = CType(1, enumMarkerStyle)
+        ' An empty list starts from DotCircle. Otherwise the new entry repeats the last marker.
+        Dim c As enumMarkerStyle = enumMarkerStyle.DotCircle
 
         If editors.Count > 0 Then
             c = editors.Last.SelectedMarker
