@@ -44,9 +44,7 @@ Public Class Sigmoidal
         Dim Y0 = Parameters(4)
         ' For b = 1 and x = x0 the curve sits at y0 + A/2, halfway between its plateaus y0 and y0
         ' + A.
-        Dim result = A / (1 + B * Exp(-K * (X - X0))) + Y0
-
-        Return result
+        Return A / (1 + B * Exp(-K * (X - X0))) + Y0
     End Function
 
     Public Overrides Function GetFurtherEvaluations(ResultParameters() As Double, ResultErrors() As Double) As Dictionary(Of String, String)
@@ -118,9 +116,7 @@ Public Class InverseSquareRoot
         Dim Y0 = Parameters(2)
         ' The model is only defined for x > x0. At x = x0 the division gives an infinity, and
         ' below it Sqrt returns NaN.
-        Dim result = A / Sqrt(X - X0) + Y0
-
-        Return result
+        Return A / Sqrt(X - X0) + Y0
     End Function
 
     Public Overrides Function GetFurtherEvaluations(ResultParameters() As Double, ResultErrors() As Double) As Dictionary(Of String, String)
@@ -189,9 +185,7 @@ Public Class SquareRoot
         Dim Y0 = Parameters(2)
 
         ' Sqrt of a negative argument returns NaN, so points with x < x0 cannot be evaluated.
-        Dim result = A * Sqrt(X - X0) + Y0
-
-        Return result
+        Return A * Sqrt(X - X0) + Y0
     End Function
 
     Public Overrides Function GetFurtherEvaluations(ResultParameters() As Double, ResultErrors() As Double) As Dictionary(Of String, String)
@@ -261,9 +255,7 @@ Public Class Logarithm
         Dim Y0 = Parameters(2)
 
         ' Log is the natural logarithm. x = x0 gives negative infinity and x < x0 gives NaN.
-        Dim result = A * Log(X - X0) + Y0
-
-        Return result
+        Return A * Log(X - X0) + Y0
     End Function
 
     Public Overrides Function GetFurtherEvaluations(ResultParameters() As Double, ResultErrors() As Double) As Dictionary(Of String, String)

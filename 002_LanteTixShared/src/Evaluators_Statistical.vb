@@ -164,8 +164,7 @@ Public Class Gaussian
 
         ' The peak height above y0 is A/(Sigma*Sqrt(2*Pi)) and the area under the peak is A. For
         ' example, A = 1 and Sigma = 1 give a height of about 0.399. Sigma = 0 divides by zero.
-        Dim r = A / (Sigma * Sqrt(2 * PI)) * Exp(-(X - X0) ^ 2 / (2 * Sigma ^ 2)) + Y0
-        Return r
+        Return A / (Sigma * Sqrt(2 * PI)) * Exp(-(X - X0) ^ 2 / (2 * Sigma ^ 2)) + Y0
     End Function
 
     Public Overrides Function GetFurtherEvaluations(ResultParameters() As Double, ResultErrors() As Double) As Dictionary(Of String, String)

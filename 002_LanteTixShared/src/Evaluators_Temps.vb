@@ -61,8 +61,7 @@ Public Class ArrheniusSimpleCelsius
         Dim EA = Parameters(0)
         Dim A = Parameters(1)
         ' 8.3144621 is the gas constant R in J/(mol K), so EA is in J/mol.
-        Dim result = A * Exp(-EA / (8.3144621 * X))
-        Return result
+        Return A * Exp(-EA / (8.3144621 * X))
     End Function
 
     Public Overrides Function GetFurtherEvaluations(ResultParameters() As Double, ResultErrors() As Double) As Dictionary(Of String, String)
@@ -142,8 +141,7 @@ Public Class ArrheniusSimpleKelvin
     Public Overrides Function XYFunction(X As Double, Parameters() As Double) As Double
         Dim EA = Parameters(0)
         Dim A = Parameters(1)
-        Dim result = A * Exp(-EA / (8.3144621 * X))
-        Return result
+        Return A * Exp(-EA / (8.3144621 * X))
     End Function
 
     Public Overrides Function GetFurtherEvaluations(ResultParameters() As Double, ResultErrors() As Double) As Dictionary(Of String, String)

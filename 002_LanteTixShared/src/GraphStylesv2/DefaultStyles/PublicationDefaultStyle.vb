@@ -562,9 +562,7 @@ Namespace GraphStylesv2.DefaultStyles
             Dim labelfont As GraphFontStyle = New GraphFontStyle("Arial", 18, FontStyle.Regular)
             Dim ticks As AxisTickStyle = New AxisTickStyle(labelfont)
 
-            Dim style As AxisStyle = New AxisStyle(titleFont, mainLine, gridLines, ticks) With {.GridlinesEnabled = False}
-
-            Return style
+            Return New AxisStyle(titleFont, mainLine, gridLines, ticks) With {.GridlinesEnabled = False}
         End Function
 
         Protected Overrides Function GetLegendStyle() As LegendStyle

@@ -463,8 +463,7 @@ Namespace GraphStylesv2.Designers
                     cdf.ShowControl(lv)
 
                     If cdf.ShowDialog(Me) = DialogResult.OK Then
-                        Dim list = lv.GetList()
-                        Return list
+                        Return lv.GetList()
                     End If
                 End Using
             End Using
@@ -485,8 +484,7 @@ Namespace GraphStylesv2.Designers
                     cdf.ShowControl(lv)
 
                     If cdf.ShowDialog(Me) = DialogResult.OK Then
-                        Dim list = lv.GetList()
-                        Return list
+                        Return lv.GetList()
                     End If
                 End Using
             End Using
@@ -507,8 +505,7 @@ Namespace GraphStylesv2.Designers
                     cdf.ShowControl(lv)
 
                     If cdf.ShowDialog(Me) = DialogResult.OK Then
-                        Dim list = lv.GetList()
-                        Return list
+                        Return lv.GetList()
                     End If
                 End Using
             End Using

@@ -58,9 +58,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
             br.BaseStream.Seek(22, 0)
             br.ReadByte()
             br.ReadByte()
-            Dim addioffset As Integer = 0
-
-            Return addioffset
+            Return 0
         End Function
 
         Private Function GetBaseVariables(ByRef br As BinaryReader, AddiOffset As Integer) As Dictionary(Of String, Double)

@@ -18,10 +18,7 @@ Public Class LanteTixDefaultSeriesStyle
         Dim defaultDescription As String = "The default colored style of LanteTix impedance graphs"
         Dim defaultChangeDate As New Date(2018, 9, 13, 12, 0, 0)
         Dim defaultCreationDate As New Date(2018, 9, 11, 12, 0, 0)
-        Dim defaultStyle = New ImpedancePlotStyle With {.Name = defaultName, .Description = defaultDescription, .UniqueID = uid, .Changed = defaultChangeDate, .Created = defaultCreationDate, .IsDefaultStyle = True}
-
-
-        Return defaultStyle
+        Return New ImpedancePlotStyle With {.Name = defaultName, .Description = defaultDescription, .UniqueID = uid, .Changed = defaultChangeDate, .Created = defaultCreationDate, .IsDefaultStyle = True}
     End Function
 
 End Class
