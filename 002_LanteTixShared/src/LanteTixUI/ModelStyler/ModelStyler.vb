@@ -68,31 +68,31 @@ Public Class ModelStyler
         Using builder As New quasaNia.EquivalentCircuitv2.ModelBuilder.ModelBuilder()
             builder.Setup(Provider, BuiltInLibraryPath, UserLibraryPath)
 
-            Using frm11 As New Form()
-                ' Scales the dialog size for screen DPI. At 120 DPI z11 is 1.25, so 569 x 675
+            Using frm As New Form()
+                ' Scales the dialog size for screen DPI. At 120 DPI dpiScale is 1.25, so 569 x 675
                 ' becomes 711 x 844.
-                Dim z11 As Single = 1.0F
+                Dim dpiScale As Single = 1.0F
                 Using b As Bitmap = New Bitmap(1, 1)
 
-                    Using g11 As Graphics = Graphics.FromImage(b)
-                        z11 = g11.DpiX / 96.0F
+                    Using g As Graphics = Graphics.FromImage(b)
+                        dpiScale = g.DpiX / 96.0F
                     End Using
                 End Using
 
-                frm11.Size = New Size(CInt(569 * z11), CInt(675 * z11))
+                frm.Size = New Size(CInt(569 * dpiScale), CInt(675 * dpiScale))
                 ' ParentForm is read here, so the control must sit on a form before this button is
                 ' used.
-                frm11.Icon = ParentForm.Icon
-                frm11.ForeColor = ParentForm.ForeColor
-                frm11.BackColor = ParentForm.BackColor
-                frm11.StartPosition = FormStartPosition.CenterParent
-                frm11.Text = "Build a model"
-                frm11.Controls.Add(builder)
+                frm.Icon = ParentForm.Icon
+                frm.ForeColor = ParentForm.ForeColor
+                frm.BackColor = ParentForm.BackColor
+                frm.StartPosition = FormStartPosition.CenterParent
+                frm.Text = "Build a model"
+                frm.Controls.Add(builder)
                 builder.Dock = DockStyle.Fill
 
                 ' Closing the dialog with the window's close box also returns Cancel. Any other
                 ' result takes builder.Model as the new model.
-                If frm11.ShowDialog(ParentForm) = DialogResult.Cancel Then
+                If frm.ShowDialog(ParentForm) = DialogResult.Cancel Then
                     Return
                 End If
 
