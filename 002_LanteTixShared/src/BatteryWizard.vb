@@ -120,9 +120,9 @@ Public Class BatteryWizard
             Dim i2 As Integer = 0
 
             ' A four-point window moves by two points until the local slope differs from the first
-            ' one by more than 15%, or the end of the data is near. That index marks where the
+            ' one by more than 15%, or the window would pass izero. That index marks where the
             ' diffusion tail ends.
-            Do
+            Do While i2 <= izero - 5
 
                 i2 += 2
 
@@ -138,7 +138,7 @@ Public Class BatteryWizard
 
                 LinearRegression.GetRegression({x.ToArray, y.ToArray}, pp2)
 
-                If Math.Abs(pp2(0) / pp(0) - 1) > 0.15 OrElse i2 > (dat(1).Count - 6) Then
+                If Math.Abs(pp2(0) / pp(0) - 1) > 0.15 Then
                     Exit Do
                 End If
 

@@ -64,6 +64,19 @@ Public Class BatteryWizardEmpiric : Inherits LanteTixPlugin_Wizard
         Return av
     End Function
 
+    ''' <summary>
+    ''' Mean of -1 / (2*pi*f*Z''), which is the capacitance C for a pure capacitor with Z'' = -1/(omega*C).
+    ''' </summary>
+    Private Function GetAverageC(ByVal data As Double()()) As Double
+        Dim av As Double = 0
+        For i As Integer = 0 To data(0).Count - 1
+            av += -1 / (data(2)(i) * data(0)(i) * 2 * Math.PI)
+        Next
+        av /= data(0).Count
+
+        Return av
+    End Function
+
     Public Overrides Function RetrieveFitSetup(InputSpectrum As ImpedanceSpectrum, OptionValues As Dictionary(Of String, OptionResultBase)) As WizardResult
         '---------------------------------------------------------------------------------------------------
         '--1:--PREPARING DATA---------------------------------------------------------------------
@@ -146,8 +159,8 @@ Public Class BatteryWizardEmpiric : Inherits LanteTixPlugin_Wizard
                     Dim _ps As New List(Of Double)
 
                     _ps.Add(data(1).Average)
-                    _ps.Add(1 / GetAverageL(data))
-                    _ps.Add(-1)
+                    _ps.Add(GetAverageC(data))
+                    _ps.Add(1)
 
                     .ParameterValues = _ps
 
@@ -203,9 +216,9 @@ Public Class BatteryWizardEmpiric : Inherits LanteTixPlugin_Wizard
                 Dim i As Integer = 0
 
                 ' Slides a four-point window by two points until its slope departs more than 15%
-                ' from the first window's slope, or i passes Count - 6. xy(0) is positive here, so
+                ' from the first window's slope, or i passes p - 5. xy(0) is positive here, so
                 ' the ratio is defined.
-                Do
+                Do While Not (Math.Abs(xy2(0) / xy(0) - 1) > 0.15) AndAlso i <= p - 5
                     i += 2
                     myl.Clear()
                     myl2.Clear()
@@ -215,7 +228,7 @@ Public Class BatteryWizardEmpiric : Inherits LanteTixPlugin_Wizard
                     Next
                     LinearRegression.GetRegression({myl.ToArray, myl2.ToArray}, xy2)
 
-                Loop While Not (Math.Abs(xy2(0) / xy(0) - 1) > 0.15) AndAlso i <= data(1).Count - 6
+                Loop
 
                 ' end1Freq holds Z' at end1Idx, not a frequency.
                 end1Freq = data(1)(i)
@@ -288,9 +301,9 @@ Public Class BatteryWizardEmpiric : Inherits LanteTixPlugin_Wizard
                 Dim relpointIndex As Integer = data(1).ToList.IndexOf(relpoint)
                 'get frequency to this point and use it for calculating CPE Q
                 Dim _myPFrequency As Double = data(0)(relpointIndex)
-                ' Q comes from 1 / (omega * Z') at that point, e.g. f = 100 Hz and Z' = 10 give 1
+                ' Q comes from 1 / (omega * R) at that point, e.g. f = 100 Hz and R = 10 give 1
                 ' / (2*pi*100*10) ≈ 1.59e-4.
-                Dim tmpPValue As Double = 1 / (_myPFrequency * 2 * Math.PI * data(1)(relpointIndex))
+                Dim tmpPValue As Double = 1 / (_myPFrequency * 2 * Math.PI * deltaZReal)
 
                 myPValues.Add(tmpPValue) 'relaxation time
                 myPValues.Add(1) 'CPE alpha parameter; n=1

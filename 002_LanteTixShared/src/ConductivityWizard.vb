@@ -177,7 +177,7 @@ Public Class ConductivityWizard
             Dim ans_old = New Double() {0, 0}
             ans.CopyTo(ans_old, 0)
             Dim idx1 = 0
-            Do
+            Do While Not (Math.Abs((ans_old(0) / ans(0)) - 1) > 0.15) AndAlso idx1 <= datamatrix(1).Count - 1 - 5
                 idx1 += 2
                 l_re.Clear()
                 l_im.Clear()
@@ -186,7 +186,7 @@ Public Class ConductivityWizard
                     l_im.Add(-datamatrix(2)(i))
                 Next
                 LinearRegression.GetRegression({l_re.ToArray, l_im.ToArray}, ans_old)
-            Loop While Not (Math.Abs((ans_old(0) / ans(0)) - 1) > 0.15) AndAlso idx1 <= datamatrix(1).Count - 1 - 5
+            Loop
             ind_low = datamatrix(1)(idx1)
 
         Else

@@ -95,7 +95,7 @@ Public Class ConductivityWizardNoInteraction
 			' fit by more than 15 percent, or the window nears the end. For a first slope of 2
 			' that means leaving 1.7 to 2.3. The i <= Count - 6 check keeps the next window's
 			' last index inside the arrays.
-			Do
+			Do While Not Math.Abs(coeffs_next(0) / Coeffs(0) - 1) > 0.15 AndAlso i <= Data(1).Count - 6
 				i += 2
 				LowFreqX.Clear()
 				LowFreqY.Clear()
@@ -104,7 +104,7 @@ Public Class ConductivityWizardNoInteraction
 					LowFreqY.Add(-Data(2)(j))
 				Next
 				quasaNia.telnoVan.Fitting.LinearRegression.GetRegression({LowFreqX.ToArray(), LowFreqY.ToArray()}, coeffs_next)
-			Loop While Not Math.Abs(coeffs_next(0) / Coeffs(0) - 1) > 0.15 AndAlso i <= Data(1).Count - 6
+			Loop
 
 			ResistorBulkX = Data(1)(i)
 		Else

@@ -34,6 +34,15 @@ Public Class WizardAndModelTests
         Assert.Equal("1", battery.AdditionalInfos("Number of semi circles"))
         ' C from ωRC = 1 with the arc's R at its apex (ω = 100 s⁻¹).
         Assert.Equal(1, battery.ParameterValues(2) * 1000, 5)
+        Assert.Equal(1, Result("Battery, Empiric Non-Interactive").ParameterValues(2) * 1000, 5)
+        ' Straight diffusion lines, lowest frequency first, of 5 points and of 14 points ending in
+        ' 3 inductive ones, give a setup instead of an index error.
+        For Each n In {5, 14}
+            Dim line As New ImpedanceSpectrum(Enumerable.Range(0, n).Select(Function(i) 2.0 ^ i).ToArray, Enumerable.Range(0, n).Select(Function(i) 20.0 - i).ToArray,
+                                              Enumerable.Range(0, n).Select(Function(i) i - Math.Min(n, 10.0)).ToArray)
+            Assert.EndsWith("-P", Wizards.GetTool("Battery, Empiric Non-Interactive").RetrieveFitSetup(line, Nothing).Circuit)
+            Assert.EndsWith("-P", Wizards.GetTool("Battery Non-Interactive").RetrieveFitSetup(line, Nothing).Circuit)
+        Next
     End Sub
 
     <Fact>
@@ -58,6 +67,11 @@ Public Class WizardAndModelTests
             Assert.Equal("(R)(C)", r.Circuit)
             Assert.Equal(11, r.ParameterValues(0), 5)
             Assert.Equal(1, r.ParameterValues(1) * 1100, 5)
+        Next
+        ' A 5-point diffusion line, lowest frequency first, gives a setup instead of an index error.
+        Dim line As New ImpedanceSpectrum({1.0, 2, 4, 8, 16}, {20.0, 19, 18, 17, 16}, {-5.0, -4, -3, -2, -1})
+        For Each name In {"Conductivity Non-Interactive", "Conductivity Interactive"}
+            Assert.StartsWith("P", Wizards.GetTool(name).RetrieveFitSetup(line, search).Circuit)
         Next
         Dim fit As New WizardFitResults With {.ParameterNames = New List(Of String) From {"Resistance 1"}, .ParameterValues = New List(Of Double) From {100}}
         Dim s = RcSpectrum()
