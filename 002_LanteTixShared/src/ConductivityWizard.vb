@@ -144,8 +144,8 @@ Public Class ConductivityWizard
         Dim idx = datamatrix(0).Count - 1
         Dim inductiveCount As Integer = 0
         ' Walks back from the last point while the imaginary part is positive, leaving idx on the
-        ' last non-positive point.
-        Do While datamatrix(2)(idx) > 0
+        ' last non-positive point, or on the first point if none is found.
+        Do While idx > 0 AndAlso datamatrix(2)(idx) > 0
             If datamatrix(2)(idx) > 0 Then inductiveCount += 1
             idx -= 1
         Loop
@@ -205,7 +205,7 @@ Public Class ConductivityWizard
                 l_im.Add(-datamatrix(2)(idx))
             End If
             idx -= 1
-        Loop Until idx = 0 Or l_re.Count >= 4
+        Loop Until idx <= 0 Or l_re.Count >= 4
         LinearRegression.GetRegression({l_re.ToArray, l_im.ToArray}, ans)
         ' A falling -Z'' against Z' means the side of a semicircle. The second regression also
         ' requires Z' to fall as frequency rises.

@@ -87,6 +87,11 @@ Public Class WizardAndModelTests
             Dim options As New Dictionary(Of String, OptionResultBase) From {{"CellConstant", cell}}
             Assert.Equal(c.Item4, interactive.GetFurtherEvaluation(s, options, fit).NewSecondaryParameters("FreeVariable").Item2, 12)
         Next
+        ' A fully inductive spectrum gives L and R instead of an index error.
+        Dim coil As New ImpedanceSpectrum({1.0, 2, 4, 8, 16}, {1.0, 1, 1, 1, 1}, {1.0, 2, 4, 8, 16})
+        For Each name In {"Conductivity Non-Interactive", "Conductivity Interactive"}
+            Assert.Equal("IR", Wizards.GetTool(name).RetrieveFitSetup(coil, search).Circuit)
+        Next
     End Sub
 
     <Fact>
