@@ -53,8 +53,8 @@ Public Class ConductivityWizardNoInteraction
 
 
 		' Walks back from the last point while the imaginary part is positive. cIndInd ends on
-		' the last point at or below zero.
-		While Data(2)(cIndInd) > 0
+		' the last point at or below zero, or on index 0 if there is none.
+		While cIndInd > 0 AndAlso Data(2)(cIndInd) > 0
 			If Data(2)(cIndInd) > 0 Then
 				InductivitivyCount += 1
 			End If
@@ -121,14 +121,14 @@ Public Class ConductivityWizardNoInteraction
 		LowFreqY.Clear()
 		Dim ind2 = cIndInd
 		' Collects up to four points with a negative imaginary part, going back from cIndInd.
-		' Index 0 is never taken.
+		' Index 0 is taken only when cIndInd is 0.
 		Do
 			If Data(2)(ind2) < 0 Then
 				LowFreqX.Add(Data(1)(ind2))
 				LowFreqY.Add(-Data(2)(ind2))
 			End If
 			ind2 -= 1
-		Loop Until ind2 = 0 Or LowFreqX.Count >= 4
+		Loop Until ind2 <= 0 Or LowFreqX.Count >= 4
 		quasaNia.telnoVan.Fitting.LinearRegression.GetRegression({LowFreqX.ToArray(), LowFreqY.ToArray()}, Coeffs)
 		Dim BulkCapacitivity As Boolean = If(Coeffs(0) < 0, True, False)
 		' Turns the slope angle into a fraction of 90 degrees. A slope of 1 gives 45 degrees,
