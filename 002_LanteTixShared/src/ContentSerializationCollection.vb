@@ -76,6 +76,7 @@ Public Class ContentSerializationCollection
                 serializer.Serialize(writer, list)
             Catch ex As Exception
                 MessageBox.Show("Could not save the settings due to an error: " & ex.Message)
+                Return
             End Try
         End Using
 
