@@ -107,7 +107,9 @@ Public Class MyDockPaneCaption
         ' 0.17708333 times DPI gives a 17 pixel font at 96 DPI, scaling with the caption height.
         Dim FontSize As Single = CSng(0.17708333333333334 * DPI)
 
-        e.Graphics.DrawString(MyBase.DockPane.CaptionText, New Font("Arial", FontSize, GraphicsUnit.Pixel), Brushes.White, 3, 3)
+        Using CaptionFont As New Font("Arial", FontSize, GraphicsUnit.Pixel)
+            e.Graphics.DrawString(MyBase.DockPane.CaptionText, CaptionFont, Brushes.White, 3, 3)
+        End Using
     End Sub
 
     ''' <summary>
