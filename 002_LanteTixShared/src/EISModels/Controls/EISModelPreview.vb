@@ -133,6 +133,7 @@ Public Class EISModelPreview
                 End If
             Next
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
