@@ -62,6 +62,9 @@ Public Class UiTests
             ' The element buttons show in full above the group buttons.
             Dim elements = Find(Of FlowLayoutPanel)(builder, "flpMainButtons")
             Assert.True(elements.Height >= elements.Controls(0).Bottom, "element area height: " & elements.Height)
+            ' An empty box has no element at the caret.
+            builder.Model = ""
+            Assert.Equal("", Find(Of ModelInputBox)(builder).ElementAtCursor)
             builder.Model = "R"
             Click(Find(Of Button)(builder, "btnRCpar"))
             Assert.Equal("R-(R)(C)", builder.Model)

@@ -85,7 +85,13 @@ Public Class ModelInputBox
 
             Dim fullModelString = Me.Model
 
-            Dim m = provider.Parse(fullModelString)
+            Dim m As Model(Of Double)
+
+            Try
+                m = provider.Parse(fullModelString)
+            Catch ex As Exception
+                Return String.Empty
+            End Try
 
             Dim element = provider.Parser.ElementFromStringIndex(m, fullModelString, position)
 
@@ -403,8 +409,8 @@ Public Class ModelInputBox
     Private Sub tbModel_KeyPress(sender As Object, e As KeyPressEventArgs) Handles tbModel.KeyPress
         Dim validKeys = "()-[],#"
 
-        ' Only letters, digits and "()-[],#" are accepted from typed keys.
-        If (Not Char.IsLetter(e.KeyChar) AndAlso Char.IsDigit(e.KeyChar) = False AndAlso Not validKeys.Contains(e.KeyChar)) Then
+        ' Only letters, digits, control keys and "()-[],#" are accepted from typed keys.
+        If (Not Char.IsControl(e.KeyChar) AndAlso Not Char.IsLetter(e.KeyChar) AndAlso Char.IsDigit(e.KeyChar) = False AndAlso Not validKeys.Contains(e.KeyChar)) Then
             e.Handled = True
         End If
     End Sub
