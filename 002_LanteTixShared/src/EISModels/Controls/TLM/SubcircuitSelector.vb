@@ -37,7 +37,7 @@ Public Class SubcircuitSelector
                                                   ' Shifts the dots up 3 px at 96 dpi (4.5 px at 144)
                                                   ' so they look vertically centred.
                                                   e.Graphics.TranslateTransform(0, e.Graphics.DpiX / 96 * -3)
-                                                  e.Graphics.DrawString("...", f, sb, e.ClipRectangle, stringFormat)
+                                                  e.Graphics.DrawString("...", f, sb, BtnEdit.ClientRectangle, stringFormat)
                                                   e.Graphics.ResetTransform()
                                               End Using
                                           End Using
