@@ -560,9 +560,10 @@ Public Class TLMWizard
 
         Dim TextFontscale = 1
         Dim FontNormal = New Font("Arial", 10 * TextFontscale)
+        Dim FontBold = New Font(FontNormal, FontStyle.Bold)
         Dim RTF As New RTFWriter(FontNormal)
         For Each itm In CI.DescriptionSectionsRTF
-            RTF.AppendLine(itm.Item1, New Font(FontNormal, FontStyle.Bold))
+            RTF.AppendLine(itm.Item1, FontBold)
             Dim text = itm.Item2
             text = text.Replace("\n", vbCrLf)
             ' Section markup: a literal \n becomes a line break, and a leading {BULLETS} (9
@@ -584,13 +585,15 @@ Public Class TLMWizard
                 ElseIf Not ForceBold Then
                     RTF.AppendLine(txtline)
                 Else
-                    RTF.AppendLine(txtline, New Font(FontNormal, FontStyle.Bold))
+                    RTF.AppendLine(txtline, FontBold)
                 End If
             Next
             RTF.AppendLine()
         Next
 
         Me.rbLibraryDescription.Rtf = RTF.RTF
+        FontBold.Dispose()
+        FontNormal.Dispose()
 
     End Sub
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths

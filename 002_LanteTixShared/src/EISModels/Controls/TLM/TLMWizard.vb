@@ -465,9 +465,10 @@ break2:
         Me.pbLibraryImage.Image = TLMDesc.Image
         Me.pbLibraryformula.Image = TLMDesc.Formula
         Dim font = New Font("Arial", 10)
+        Dim boldFont = New Font(font, FontStyle.Bold)
         Dim b = New quasaNia.GeneralTools.RTFWriter(font)
         For Each DescSection In TLMDesc.DescriptionSectionsRTF
-            b.AppendLine(DescSection.Item1, New Font(font, FontStyle.Bold))
+            b.AppendLine(DescSection.Item1, boldFont)
             Dim txt = DescSection.Item2
             ' VB string literals have no escapes, so descriptions mark line breaks with the two
             ' characters \n.
@@ -487,13 +488,15 @@ break2:
                     If Not bold Then
                         b.AppendLine(line)
                     Else
-                        b.AppendLine(line, New Font(font, FontStyle.Bold))
+                        b.AppendLine(line, boldFont)
                     End If
                 End If
             Next
             b.AppendLine()
         Next
         Me.rbLibraryDescription.Rtf = b.RTF
+        boldFont.Dispose()
+        font.Dispose()
     End Sub
     Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
         Me.DialogResult = Windows.Forms.DialogResult.OK
