@@ -106,9 +106,9 @@ Namespace EISModels
         Private Sub MeasureBoundsDrawElementCallback(list As List(Of KeyValuePair(Of Rectangle, CircuitElement(Of T))), element As ElementToPaint(Of T))
             'Offset the bounds according to the padding before adding them to the list
             Dim b = element.Bounds
-            ' The returned rectangles are model bounds shifted by the padding. The scale is not
-            ' applied to them.
-            Dim paddedBounds = b.Offset(Padding.Left, Padding.Top)
+            ' The returned rectangles are model bounds scaled and then shifted by the padding, as
+            ' Render draws them.
+            Dim paddedBounds = b.Scale(scale).Offset(Padding.Left, Padding.Top)
             list.Add(New KeyValuePair(Of Rectangle, CircuitElement(Of T))(paddedBounds, element.Element))
         End Sub
 
@@ -275,15 +275,16 @@ Namespace EISModels
             ' The gap is scaled and rounded to an integer. At scale 1 it is 3, so the plates are 6
             ' px apart and the wires end exactly at them.
             Dim gap As Integer = 3 * scale
+            Dim wireGap As Integer = 3
             Dim cc = originalBounds.Center
 
             'draw line can not use the scale modified bounds as they describe the middle of a white wire, not the capacitor
             DrawLines(g, New Point() {
                       New Point(originalBounds.X, cc.Y),
-                      New Point(cc.X - gap, cc.Y)})
+                      New Point(cc.X - wireGap, cc.Y)})
 
             DrawLines(g, New Point() {
-                      New Point(cc.X + gap, cc.Y),
+                      New Point(cc.X + wireGap, cc.Y),
                       New Point(originalBounds.Location.X + originalBounds.Size.Width, cc.Y)})
 
             ' The plates use the scaled centre and span the full scaled height of the bounds.
