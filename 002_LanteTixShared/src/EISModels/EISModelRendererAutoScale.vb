@@ -47,8 +47,8 @@ Friend Class EISModelRendererAutoScale(Of T)
 
     Dim gfx = New SvgGraphics()
 
-    gfx.TranslateTransform(Padding.Left, Padding.Top)
     gfx.ScaleTransform(scale, scale)
+    gfx.TranslateTransform(Padding.Left, Padding.Top)
 
     Dim callbackArgs = New CallbackArgs(gfx, elementStyles)
 
