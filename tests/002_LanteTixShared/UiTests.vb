@@ -40,6 +40,8 @@ Public Class UiTests
             Dim dark = Enumerable.Range(0, image.Width).SelectMany(Function(x) Enumerable.Range(0, image.Height).Select(Function(y) image.GetPixel(x, y))).Count(Function(c) c.GetBrightness < 0.5)
             Assert.True(dark > 50, "dark pixels: " & dark)
         End Using
+        ' Names are drawn down to the smallest scale.
+        Provider.GetModelImage(model, 0.1, Nothing, Nothing, True).Dispose()
         Dim svg = Provider.GetSVGImage(model, 1, Nothing)
         Assert.StartsWith("<svg", svg.Substring(svg.IndexOf("<svg")))
         Assert.True(svg.Split({"<rect"}, StringSplitOptions.None).Length > 3, svg)

@@ -181,11 +181,11 @@ Namespace EISModels
 
                 If DrawNames Then
                     '   draw abbreviation
-                    Using fnt = New Font("Arial Narrow", RoundGdi(7 * args.Scale))
+                    Using fnt = New Font("Arial Narrow", Math.Max(1, RoundGdi(7 * args.Scale)))
                         Using sf = New StringFormat(StringFormat.GenericTypographic)
                             sf.Alignment = StringAlignment.Center
                             sf.LineAlignment = StringAlignment.Center
-                            Dim r = element.Bounds
+                            Dim r = b
                             Dim moved = r.Offset(0, b.Height)
                             Dim rr = New Rectangle(moved.X, moved.Y, moved.Width, moved.Height)
                             Dim s2 = element.Element.GetType().Name
