@@ -264,7 +264,7 @@ Public Class Logarithm
     End Function
 
     Public Overrides Function GetInitialValues(XValues() As Double, YValues() As Double) As Double()
-        Dim X = XValues.Average
+        Dim X = XValues.Min - (XValues.Max - XValues.Min)
         Dim Y = YValues.Average
         Dim reg() As Double = Nothing
         Fitting.LinearRegression.GetRegression({XValues, YValues}, reg)

@@ -149,6 +149,10 @@ Public Class WizardAndModelTests
             Dim p = e.GetInitialValues(x, y)
             Assert.True(c.Item4.Select(Function(v, i) Math.Abs(p(i) - v) <= 0.000001 * Math.Abs(v) + 0.000000001).All(Function(b) b), c.Item1 & ": " & String.Join(", ", p))
         Next
+        ' The logarithm's start values can be evaluated at every point.
+        Dim log = evaluators.GetTool("Logarithm")
+        Dim start = log.GetInitialValues({1.0, 2, 3, 4, 5}, {1.0, 2.4, 3.2, 3.8, 4.2})
+        Assert.DoesNotContain({1.0, 2, 3, 4, 5}.Select(Function(x) log.XYFunction(x, start)), Function(v) Double.IsNaN(v) OrElse Double.IsInfinity(v))
     End Sub
 
     <Fact>
