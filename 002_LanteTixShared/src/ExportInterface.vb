@@ -511,8 +511,10 @@ Public Class ExportInterface
     End Sub
 
     Private Sub btnSettings_Click(sender As Object, e As EventArgs) Handles btnSettings.Click
-        ' The location is relative to btnSettings, so the menu opens where the button was clicked.
-        cmsOptions.Show(btnSettings, DirectCast(e, MouseEventArgs).Location)
+        ' The location is relative to btnSettings, so a mouse click opens the menu where the button
+        ' was clicked; a keyboard click opens it below the button.
+        Dim MenuPos As Point = If(TypeOf e Is MouseEventArgs, DirectCast(e, MouseEventArgs).Location, New Point(0, btnSettings.Height))
+        cmsOptions.Show(btnSettings, MenuPos)
     End Sub
 
     ''' <summary>

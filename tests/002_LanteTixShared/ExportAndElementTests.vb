@@ -64,6 +64,8 @@ Public Class ExportAndElementTests
             UiTests.Click(button("btnFinishToMultiFiles"))
             Assert.Equal({"Value", "-1"}, Lines(IO.File.ReadAllText(IO.Path.Combine(dir, "each_1.txt"))))
             Assert.Equal(3, IO.Directory.GetFiles(dir).Length)
+            ' A keyboard click (plain event data) on the settings button opens its menu as well.
+            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(button("btnSettings"), {EventArgs.Empty})
         End Using
         IO.Directory.Delete(dir, True)
     End Sub
