@@ -411,7 +411,7 @@ Namespace GraphStylesv2.DefaultStyles
             pl.SeriesStylesY1.Add(New SeriesStyle() With {.Comment = "Source |Z|",
                 .MarkerBorderColor = RxColor.FromGDI(Color.Black),
                 .MarkerBorderWidth = 1,
-                .MarkerFillColor = RxColor.FromGDI(Color.MediumSlateBlue),
+                .MarkerFillColor = RxColor.FromGDI(Color.DarkGray),
                 .MarkerSize = 9,
                 .MarkerStyle = Series.enumMarkerStyle.Circle,
                 .SeriesType = Series.enumSeriesType.Point})
