@@ -37,7 +37,7 @@ Public Class DesignTools
                 Dim klist = kcall.Cast(Of KnownColor).ToList
                 ' These bounds are positions in the list of KnownColor values, not the enum values
                 ' themselves. Changing the range changes which colors come back with a name.
-                For i = 27 To 167  '27=Transparent, the first named color in the list, and skip the system colors at the end
+                For i = 26 To 166  '26=Transparent, the first named color in the list, and skip the system colors at the end
                     Dim Cr = Color.FromKnownColor(klist(i))
                     Dim Ci = Cr.ToArgb
                     ' Several named colors share one ARGB value. The first one in enum order keeps
