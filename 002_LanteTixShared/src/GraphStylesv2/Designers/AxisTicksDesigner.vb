@@ -103,7 +103,7 @@ Public Class AxisTicksDesigner : Implements IGraphStyleDesigner
     End Sub
 
     Public Sub AcceptFactory(factory As GraphStyleControlFactory) Implements IGraphStyleDesigner.AcceptFactory
-        Me.factory = New GraphStyleControlFactory
+        Me.factory = factory
     End Sub
 
     Private Sub BtnEditTickFont_Click(sender As Object, e As EventArgs) Handles BtnEditTickFont.Click
