@@ -338,7 +338,7 @@ Public Class GraphStyleDesigner : Implements IGraphStyleDesigner
     End Sub
 
     Public Sub AcceptFactory(factory As GraphStyleControlFactory) Implements IGraphStyleDesigner.AcceptFactory
-        Me.factory = New GraphStyleControlFactory
+        Me.factory = factory
     End Sub
 
     Private Sub BtnAddPlot_Click(sender As Object, e As EventArgs) Handles BtnAddPlot.Click
