@@ -122,7 +122,7 @@ Public Class LegendDesigner
     End Sub
 
     Public Sub AcceptFactory(factory As GraphStyleControlFactory) Implements IGraphStyleDesigner.AcceptFactory
-        Me.factory = New GraphStyleControlFactory()
+        Me.factory = factory
     End Sub
 
     Private Sub BtnEditTitleFont_Click(sender As Object, e As EventArgs) Handles BtnEditFont.Click
