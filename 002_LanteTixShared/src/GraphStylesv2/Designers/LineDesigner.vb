@@ -115,8 +115,8 @@ Public Class LineDesigner
             p.DashStyle = DashStyle.Solid
             Exit Sub
         End If
-        Dim unit1 = scale * 3
-        Dim unit2 = scale * 1
+        Dim unit1 = 3.0F
+        Dim unit2 = 1.0F
 
         p.DashStyle = DashStyle.Custom
         Select Case Style
