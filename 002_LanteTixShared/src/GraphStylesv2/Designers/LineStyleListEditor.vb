@@ -80,6 +80,7 @@ Public Class LineStyleListEditor
             Dim entry As LineStyleListEditorEntry = editors(idxToRemove)
             Me.FlpItems.Controls.Remove(entry)
             Me.editors.Remove(entry)
+            entry.Dispose()
 
             ' set the checked entry to one before
             idxToRemove = Math.Max(0, idxToRemove - 1)
