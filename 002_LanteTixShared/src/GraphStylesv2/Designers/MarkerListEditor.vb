@@ -80,6 +80,7 @@ Public Class MarkerListEditor
             Dim e2 As MarkerListEditorEntry = editors(currentIndex)
             FlpItems.Controls.Remove(e2)
             editors.Remove(e2)
+            e2.Dispose()
 
             ' Moves the check to the previous entry, or to the new first entry when index 0 was
             ' removed. For example, removing index 2 of 4 checks index 1.
