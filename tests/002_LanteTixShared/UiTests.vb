@@ -183,6 +183,21 @@ Public Class UiTests
     End Sub
 
     <Fact>
+    Public Sub SeriesStyleListTakesAClickOnTheEditHeader()
+        Using f As New Form, editor As New SeriesStyleCollectionEditor With {.Dock = DockStyle.Fill}
+            f.Controls.Add(editor)
+            editor.Bind(New DefaultStyles.LanteTixDefaultStyle().PlotStyles(0).SeriesStylesY1, New GraphStyleControlFactory)
+            f.Show()
+            Dim grid = Find(Of DataGridView)(editor)
+            Assert.Equal("ColEdit", grid.Columns(0).Name)
+            ' A click on the header text of the Edit column comes with row index -1 (Mono's grid
+            ' does not pass it on, so the handler is called as the grid does on Windows).
+            GetType(SeriesStyleCollectionEditor).GetMethod("HandleCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(
+                editor, {grid, New DataGridViewCellEventArgs(0, -1)})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GraphStyleDesignerEditsAPlotStyleThatThenScalesTheGraph()
         Using f As New Form, designer As New GraphStyleDesigner With {.Dock = DockStyle.Fill}
             f.Controls.Add(designer)

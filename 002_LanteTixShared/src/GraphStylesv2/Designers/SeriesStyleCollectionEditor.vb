@@ -165,13 +165,14 @@ Namespace GraphStylesv2.Designers
             newStyle.Comment = "Copy of " & style.Comment
             styles.Add(newStyle)
             Bds.ResetBindings(True)
+            RaiseEvent SeriesStyleChanged(Me, EventArgs.Empty)
         End Sub
 
         Private Sub HandleCellClick(sender As Object, e As DataGridViewCellEventArgs)
 
             ' The column is matched by its Name, which must stay equal to the name given when the
             ' column is added in the constructor.
-            If DgvStyles.Columns(e.ColumnIndex).Name = "ColEdit" Then
+            If e.RowIndex >= 0 AndAlso DgvStyles.Columns(e.ColumnIndex).Name = "ColEdit" Then
                 Dim style = CType(DgvStyles.Rows(e.RowIndex).DataBoundItem, SeriesStyle)
                 DesignTools.EditSeriesStyle(factory, ParentForm, overallStyle, overallScalingFactor, style)
                 ' This assumes grid row i shows styles(i). That only holds while Bds has no sort
