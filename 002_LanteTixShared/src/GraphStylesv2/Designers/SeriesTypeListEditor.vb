@@ -86,6 +86,7 @@ Public Class SeriesTypeListEditor
             Dim editor = editors(index)
             FlpItems.Controls.Remove(editor)
             editors.Remove(editor)
+            editor.Dispose()
             ' Selects the previous entry: removing index 2 checks index 1, removing index 0 checks
             ' the new first entry, and an emptied list checks nothing.
             index = Math.Max(0, index - 1)
