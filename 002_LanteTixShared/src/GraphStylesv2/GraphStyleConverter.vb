@@ -549,7 +549,7 @@ Public Class GraphStyleConverter
         Dim aPhaseSeries = aSmoothedPhaseAngle.Duplicate
         aPhaseSeries.MarkerSize = 4
         aPhaseSeries.Comment = "Source Phase Angle"
-        Dim aSimPhaseAngle = GetSeriesStyle(style.RightFitCurveStyle, "Simulated |Z|")
+        Dim aSimPhaseAngle = GetSeriesStyle(style.RightFitCurveStyle, "Simulated Phase Angle")
         '-------------------------
 
         aR.SeriesStylesY1.Add(aSourceZSeries)
