@@ -251,7 +251,7 @@ Public Class PlotDescription
 
     Private Shared Function Get_RX_DRT_DRT_OVERLAY() As PlotDescription
         Dim ySeriesList As New List(Of String) From {"DRT Data Curve", "DRT Curve Picked Peaks"}
-        Return New PlotDescription("RX_DRT_DRT_PLOT", ySeriesList, True, Nothing, False, String.Empty)
+        Return New PlotDescription("RX_DRT_DRT_OVERLAY", ySeriesList, True, Nothing, False, String.Empty)
     End Function
 
     Private Shared Function Get_RX_DRT_LAMBDA_PLOT() As PlotDescription
@@ -277,7 +277,7 @@ Public Class PlotDescription
 
     Private Shared Function Get_RX_DRTV2_LAMBDA_PLOT() As PlotDescription
         Dim ySeriesList As New List(Of String) From {"Lambda plot data"}
-        Return New PlotDescription("RX_DRTV2_DRT_PLOT", ySeriesList, False, Nothing, False, String.Empty)
+        Return New PlotDescription("RX_DRTV2_LAMBDA_PLOT", ySeriesList, False, Nothing, False, String.Empty)
     End Function
 
     Private Shared Function Get_RX_DRTV2_SPECTRUM_REPRODUCTION() As PlotDescription
@@ -321,7 +321,7 @@ Public Class PlotDescription
         ' is missing.
         Dim gn = gnCol.Where(Function(item) item.Key = "RX_DRTV2_DRT_PLOT").First()
 
-        Return New PlotDescription("RX_DRTV2_FITTED_PEAKS_SINGLE", ySeriesList, True, Nothing, False, $"This style only applies to the peak-fit curves. The general DRT style is determined by the style '{gn.Displayname}'.")
+        Return New PlotDescription("RX_DRTV2_FITTED_PEAKS_MULTI", ySeriesList, True, Nothing, False, $"This style only applies to the peak-fit curves. The general DRT style is determined by the style '{gn.Displayname}'.")
     End Function
 
     Private Shared Function Get_RX_DRTV2_GRAPH_3D() As PlotDescription
