@@ -136,13 +136,16 @@ Namespace GraphStylesv2.StyleManagement
       ' Replacing keeps the list position and raises no event.
       If availableStyles(i).UniqueID = style.UniqueID Then
         availableStyles(i) = style
+        If currentStyle IsNot Nothing AndAlso currentStyle.UniqueID = style.UniqueID Then
+          currentStyle = style
+        End If
         Return
       End If
     Next
     availableStyles.Add(style)
     If availableStyles.Count = 1 OrElse currentStyle.UniqueID = style.UniqueID Then
-      RaiseEvent ActiveStyleChanged(Me, EventArgs.Empty)
       currentStyle = style
+      RaiseEvent ActiveStyleChanged(Me, EventArgs.Empty)
     End If
   End Sub
 
@@ -210,12 +213,12 @@ Namespace GraphStylesv2.StyleManagement
       End If
 
       Dim number = 0
-      Dim zipName = System.IO.Path.Combine(backupDirectory, String.Format("graphstyles_{0:yyyy_MM_dd_hh_mm_ss}_{1:00}.zip", DateTime.UtcNow, number))
+      Dim zipName = System.IO.Path.Combine(backupDirectory, String.Format("graphstyles_{0:yyyy_MM_dd_HH_mm_ss}_{1:00}.zip", DateTime.UtcNow, number))
       ' The suffix counts up from 00 until the name is free, so two backups within the same second
       ' get _00 and _01.
       While File.Exists(zipName)
         number += 1
-        zipName = System.IO.Path.Combine(backupDirectory, String.Format("graphstyles_{0:yyyy_MM_dd_hh_mm_ss}_{1:00}.zip", DateTime.UtcNow, number))
+        zipName = System.IO.Path.Combine(backupDirectory, String.Format("graphstyles_{0:yyyy_MM_dd_HH_mm_ss}_{1:00}.zip", DateTime.UtcNow, number))
       End While
 
       'Here the backup should be created
