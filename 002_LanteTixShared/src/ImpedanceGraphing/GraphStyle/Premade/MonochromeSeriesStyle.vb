@@ -82,7 +82,7 @@ Public Class MonochromeSeriesStyle
                                      .MarkerStyle = enumMarkerStyle.Circle,
                                      .MarkerSize = 4, .MarkerBorderColor = Color.Transparent,
                                      .MarkerBorderWidth = 0.0F, .MarkerFillColor = Color.DarkGray,
-                                     .LineWidth = 1, .LineColor = Color.Brown,
+                                     .LineWidth = 1, .LineColor = Color.DarkGray,
                                      .LineStyle = DashStyle.Solid,
                                      .SeriesEnabled = True}
 
