@@ -21,10 +21,10 @@ Public Class GraphingTools
                 ColorLookup = New Dictionary(Of Integer, Color)
                 Dim knownColorLookup As New Dictionary(Of Integer, Color)
                 Dim knownColorList = [Enum].GetValues(GetType(KnownColor)).Cast(Of KnownColor).ToList
-                ' Only this index range of the KnownColor values is used. When two names share an
+                ' Only this range of the KnownColor values is used. When two names share an
                 ' ARGB value, the first one added is kept.
                 For i = 27 To 167
-                    Dim adding = Color.FromKnownColor(knownColorList(i))
+                    Dim adding = Color.FromKnownColor(CType(i, KnownColor))
                     Dim colorArgb = adding.ToArgb
                     If Not ColorLookup.ContainsKey(colorArgb) Then
                         ColorLookup.Add(colorArgb, adding)
