@@ -178,6 +178,7 @@ Public Class ModelStyler
             PropertyGrid1.Enabled = True
         End If
 
+        RemoveHandler PropertyGrid1.PropertyValueChanged, AddressOf PropertyGridChanged
         AddHandler PropertyGrid1.PropertyValueChanged, AddressOf PropertyGridChanged
 
     End Sub
