@@ -15,8 +15,10 @@ Namespace PluginValidation
         Dim f As New FileInfo(Filename)
         If f.Exists Then
             Dim Bytes = File.ReadAllBytes(Filename)
-            Dim SHA256 As New System.Security.Cryptography.SHA256CryptoServiceProvider
-            Dim Hash = SHA256.ComputeHash(Bytes)
+            Dim Hash As Byte()
+            Using SHA256 As New System.Security.Cryptography.SHA256CryptoServiceProvider
+                Hash = SHA256.ComputeHash(Bytes)
+            End Using
             Dim ToReturn As New KnownPlugin
             ToReturn.Filename = Filename
             ' A 32-byte SHA-256 digest gives a 44-character Base64 string.
