@@ -110,6 +110,8 @@ Public Class PluginTests
                                                                           asked = t
                                                                           t.Unknown.ForEach(Sub(p) p.IsActive = True)
                                                                       End Sub, key, listFile, AddressOf Console.WriteLine)
+        ' With executable plug-ins off, b.dll is not loaded, so b.xml is.
+        Assert.Equal("b.xml", Path.GetFileName(KnownPluginLoading.GeneratePluginFileList(dir, True, True, False, AddressOf Console.WriteLine).Single.Filename))
         ' b.xml is left out because b.dll is there.
         Assert.Equal(2, validate().Count)
         Assert.Equal(2, asked.Unknown.Count)

@@ -36,9 +36,9 @@ Public Class KnownPluginLoading
                         Dim dllVersion = IO.Path.Combine(
                             IO.Path.GetDirectoryName(xmlPlug),
                             IO.Path.GetFileNameWithoutExtension(xmlPlug) & ".dll")
-                        ' The check looks at the DLLs on disk even when LoadExecPlugins is off. It
+                        ' The check looks at the DLLs on disk only when LoadExecPlugins is on. It
                         ' is an exact string match, for example C:\p\Foo.xml against C:\p\Foo.dll.
-                        If Not dllPlugins.Contains(dllVersion) Then
+                        If Not (LoadExecPlugins AndAlso dllPlugins.Contains(dllVersion)) Then
                             allPlugins.Add(xmlPlug)
                         End If
                     Next
