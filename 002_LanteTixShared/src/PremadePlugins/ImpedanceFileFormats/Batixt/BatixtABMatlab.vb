@@ -109,6 +109,7 @@ Namespace PremadePlugins.ImpedanceFileFormats.Batixt
                 If Not descriptDatavariable Is Nothing Then
                     If descriptDatavariable.Value.Count Mod 5 = 0 Then
                         Dim descriptData = descriptDatavariable.Value.ConvertToDoubleArray
+                        If descriptData Is Nothing Then descriptData = New Double() {}
                         ' The first row of each column holds one character code, and reading stops
                         ' at the first zero. A value outside 0 to 255 makes CByte throw. The catch
                         ' below then returns no spectrum for the whole file.
