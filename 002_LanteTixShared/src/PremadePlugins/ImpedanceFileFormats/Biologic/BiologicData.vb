@@ -324,7 +324,7 @@ Namespace PremadePlugins.ImpedanceFileFormats.Biologic
                 cutoff = -1
             Else 'We are here if multiple invalid event columns are encountered. Then we try to limit parsing data points to the known points before scanning encounters the first unknown column (cutoff index).
                 For i = 0 To Columns.Count - 1
-                    If Columns(i).IsInvalid = False Then
+                    If Columns(i).IsInvalid Then
                         cutoff = i
                         Exit For
                     End If
