@@ -73,6 +73,10 @@ Public Class FileFormatTests
         Dim raw = r.RawData.Single(Function(d) d.Datapoints.Count > 0)
         AssertPoints({{100, 12, -3}, {1000, 10, -1}}, raw.Datapoints.Select(Function(p) p.Datapoint.Impedance))
         Assert.Equal(0.01, raw.Datapoints(0).Metadata.First(Function(m) m.Name = "ACVoltage").Value, 9)
+        ' The frequency may come after other columns; the empty last line is skipped.
+        Dim later = Read(String.Join(vbCrLf, "EC-Lab ASCII FILE", "Nb header lines : 3", "Re(Z)/Ohm" & vbTab & "-Im(Z)/Ohm" & vbTab & "freq/Hz",
+                                     "10" & vbTab & "1" & vbTab & "1000", ""), "BiologicExport")
+        AssertPoints({{1000, 10, -1}}, later.RawData.Single.Datapoints.Select(Function(p) p.Datapoint.Impedance))
     End Sub
 
     <Fact>

@@ -128,6 +128,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 Dim ACMetadata As New Metadata("ACVoltage", Voltage)
                 'Process the data
                 For i As Integer = NHL To Lines.Count - 1
+                    If Lines(i).Length = 0 Then Continue For
                     Dim Columns2() As String = Split(Lines(i), vbTab, -1, CompareMethod.Binary)
 
                     'Frequency
