@@ -94,6 +94,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
             Dim fIndex = Array.IndexOf(EQspl, "Freq")
             Dim reZIndex = Array.IndexOf(EQspl, "ReZ")
             Dim imZIndex = Array.IndexOf(EQspl, "ImZ")
+            If fIndex < 0 OrElse reZIndex < 0 OrElse imZIndex < 0 Then Return New FileFormatResult
             Dim tempIndex = Array.IndexOf(EQspl, "Temp")
             Dim hasTempIndex = tempIndex > -1
 
