@@ -19,6 +19,21 @@ Friend Module CommonMethods
         End Sub
     End Structure
     ''' <summary>
+    ''' Returns the length of the longest pattern prefix that ends with value, given that the last
+    ''' matched bytes equal the first matched bytes of the pattern and value did not extend them.
+    ''' </summary>
+    Private Function NextMatchIndex(pattern As Byte(), matched As Integer, value As Byte) As Integer
+        For n = matched To 1 Step -1
+            If pattern(n - 1) <> value Then Continue For
+            Dim k = 0
+            While k < n - 1 AndAlso pattern(k) = pattern(matched - n + 1 + k)
+                k += 1
+            End While
+            If k = n - 1 Then Return n
+        Next
+        Return 0
+    End Function
+    ''' <summary>
     ''' Searches forward from the current stream position. On success the stream is left on the last
     ''' byte of the match; on failure it is left at the end. An empty pattern returns True without
     ''' moving the stream.
@@ -55,7 +70,7 @@ Friend Module CommonMethods
                         Return True
                     End If
                 Else
-                    currentIndex = 0
+                    currentIndex = NextMatchIndex(pattern, currentIndex, buffer(i))
                 End If
             Next
 
@@ -113,7 +128,7 @@ Friend Module CommonMethods
                             pattern.CurrentIndex += 1
                             If pattern.CurrentIndex = pattern.PatternLength Then pattern.WasFound = True 'Found the Pattern => WasFound = True
                         Else
-                            pattern.CurrentIndex = 0
+                            pattern.CurrentIndex = NextMatchIndex(pattern.Pattern, pattern.CurrentIndex, buffer(i))
                         End If
                         If pattern.WasFound Then Exit For
                     Next
