@@ -23,7 +23,7 @@ Public Class MuStatiMultiX
 
 		Dim tempReader As New XmlSerializer(GetType(MTEISPFormat))
 		Try
-            ' Only XmlException is turned into False here.
+            ' Only XmlException and InvalidOperationException are turned into False here.
             Using tempXmlReader = XmlReader.Create(input)
                 If tempReader.CanDeserialize(tempXmlReader) Then
                     Dim tempEcc As MTEISPFormat = tempReader.Deserialize(tempXmlReader)
@@ -37,6 +37,8 @@ Public Class MuStatiMultiX
                 End If
             End Using
 		Catch ex As XmlException
+			Return False
+		Catch ex As InvalidOperationException
 			Return False
 		End Try
 
