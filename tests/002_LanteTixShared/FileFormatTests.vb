@@ -335,6 +335,19 @@ Public Class FileFormatTests
             Next
             Dim raw = Read(scan.ToArray, "NovaNox").RawData.Single
             AssertPoints({{10, 15, -5}, {100, 12, -3}, {1000, 10, -1}}, raw.Datapoints.Select(Function(p) p.Datapoint.Impedance))
+            ' Spectra A, B, B, A: each is kept once.
+            Dim twice As New MemoryStream
+            Dim w2 As New BinaryWriter(twice)
+            w2.Write(Encoding.ASCII.GetBytes("EcoChemie.Shared.ProcedureDescription"))
+            For Each re In {10.0, 20, 20, 10}
+                w2.Write(3) : w2.Write(CByte(0))
+                For Each v In {1.0, 2, 3} : w2.Write(v) : Next
+                For Each block In {({1000.0, 100, 10}), ({re, re + 2, re + 5}), ({1.0, 3, 5})}
+                    w2.Write(New Byte() {8, 6})
+                    For Each v In block : w2.Write(v) : w2.Write(0S) : Next
+                Next
+            Next
+            Assert.Equal(6, Read(twice.ToArray, "NovaNox").RawData.Single.Datapoints.Count)
         Finally
             Environment.CurrentDirectory = dir
         End Try

@@ -222,6 +222,7 @@ LabelExitDo:
 			Next checkIndex
 		Next index
 
+		RemoveList.Sort()
 		For index As Integer = RemoveList.Count - 1 To 0 Step -1
 			returnspectralData.RemoveAt(RemoveList(index))
 		Next index
