@@ -10,12 +10,13 @@ Friend Class NoxFromExternal
 	Private Const PluginFilename As String = "NoxLoader.dll"
 
 	Private Loader As Object = Nothing
+	Private LoaderTried As Boolean = False
 
 
 	Public Function GetSpectra(input As Stream) As FileFormatResult
-		' While no loader is loaded, every call tries again. Nothing makes the caller use the
+		' While no loader library is found, every call tries again. Nothing makes the caller use the
 		' built-in parser.
-		If Loader Is Nothing Then LoadLoader()
+		If Loader Is Nothing AndAlso Not LoaderTried Then LoadLoader()
 		If Loader Is Nothing Then Return Nothing
 		' Found by name through reflection. The result must be exactly List(Of Double()()),
 		' because a subtype fails the type check.
@@ -40,12 +41,13 @@ Friend Class NoxFromExternal
 	End Function
 
 	Private Sub LoadLoader()
-		Dim DLLfilename As String = PluginFilename
-		' The current directory is tried first, then the application startup folder.
+		Dim DLLfilename As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, PluginFilename)
+		' The application base folder is tried first, then the application startup folder.
 		If Not IO.File.Exists(DLLfilename) Then
 			DLLfilename = IO.Path.Combine(Application.StartupPath, PluginFilename)
 		End If
 		If Not IO.File.Exists(DLLfilename) Then Exit Sub
+		LoaderTried = True
 		Try
 			'No permanent lock, creates read-only stream, which will be disposed on load.
 			Dim DymicAssembly = Assembly.Load(IO.File.ReadAllBytes(DLLfilename))
