@@ -429,7 +429,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
                     'exit the loop if the allreadline-list is fully readen and normally incremented
                     readindex += 1
-                    If readindex = matvSize Then Exit Do
+                    If readindex = matvSize OrElse readindex >= allreadlines.Count Then Exit Do
 
                 Loop
 
