@@ -286,7 +286,9 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     End If
                     If curr = 8 Then
                         str.Add("FreeVariable")
+                        Continue For
                     End If
+                    str.Add("Unknown" & i)
                 Next
 
 

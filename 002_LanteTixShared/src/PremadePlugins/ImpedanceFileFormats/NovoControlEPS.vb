@@ -264,6 +264,8 @@ Namespace PremadePlugins.ImpedanceFileFormats
                             ColNamesInOrder.Add("ACCurrent")
                         Case &H8
                             ColNamesInOrder.Add("NoValue")
+                        Case Else
+                            ColNamesInOrder.Add("Unknown" & i)
                     End Select
 
                 Next
