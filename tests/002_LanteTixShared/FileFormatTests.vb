@@ -181,6 +181,9 @@ Public Class FileFormatTests
         Assert.True(raw.IsEpsOnlySpectrum)
         ' ε = 2 - 1i, Z = 1 / (i ω ε) with ω = 2π.
         AssertPoints({{1, 1 / (10 * Math.PI), -2 / (10 * Math.PI)}}, raw.Datapoints.Select(Function(p) p.Datapoint.Impedance))
+        ' LF line ends give the same point.
+        Dim lf = Read(Tabbed("a,b,c", "Sample", "Fixed value(s)  Temp.  x=25", "Freq. [Hz]|Eps'|Eps''", "1|2|1").Replace(vbCrLf, vbLf), "NovocontrolExport")
+        AssertPoints({{1, 1 / (10 * Math.PI), -2 / (10 * Math.PI)}}, lf.RawData.Single.Datapoints.Select(Function(p) p.Datapoint.Impedance))
     End Sub
 
     <Fact>
@@ -197,6 +200,10 @@ Public Class FileFormatTests
                             "1000,0.01,0.5,1,10,-1", "100,0.01,0.5,2,12,-3"), "ZViewZ")
         AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra.Single)
         Assert.Equal(25, r.Spectra(0).Metadata.First(Function(m) m.Name = "Temp").Value)
+        ' LF line ends give the same points.
+        Dim lf = Read(Tabbed("""ZPlotW Data File: Version 2""", """  Freq(Hz)  Ampl  Bias  Time(Sec)  Z'(a)  Z''(b)  """,
+                             "1000,0.01,0.5,1,10,-1", "100,0.01,0.5,2,12,-3").Replace(vbCrLf, vbLf), "ZViewZ")
+        AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, lf.Spectra.Single)
     End Sub
 
     <Fact>
@@ -238,6 +245,13 @@ Public Class FileFormatTests
         AssertSpectrum({{10, 20, -5}}, r.Spectra(1))
         Assert.Equal(303, r.Spectra(1).Metadata.First(Function(m) m.Name = "Temperature").Value)
         Assert.Equal(0.5, r.Spectra(1).Metadata.First(Function(m) m.Name = "Thickness").Value)
+        ' LF line ends give the same spectra.
+        Dim lf = Read(Tabbed("hcDLL Automatized Conductivity Measurement", "#Sample Measurement", "Fit Overview", "",
+                             "Mean Sample Temperature [K]", "Data Point Count", "", "x", "x", "298|2", "303|1", "", "Measurement Overview", "",
+                             "measured Frequency", "measured Impedance, real part", "measured Impedance, imaginary part", "", "Measurement ID 0",
+                             "1000|10|1", "100|12|3", "-", "10|20|5").Replace(vbCrLf, vbLf), "hcDLL")
+        AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, lf.Spectra(0))
+        AssertSpectrum({{10, 20, -5}}, lf.Spectra(1))
     End Sub
 
     <Fact>

@@ -66,9 +66,8 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 ' instead of starting again at the first line.
                 StreamReader.DiscardBufferedData()
 
-                ' Lines are split on CRLF only. A file with bare LF line ends becomes a single
-                ' line.
-                Dim Lines() As String = Split(StreamReader.ReadToEnd, vbCrLf, -1, CompareMethod.Binary)
+                ' Lines are split on CRLF or LF.
+                Dim Lines() As String = Split(StreamReader.ReadToEnd.Replace(vbCrLf, vbLf), vbLf, -1, CompareMethod.Binary)
 
                 'Search for Voltage
                 Dim Voltage As Double

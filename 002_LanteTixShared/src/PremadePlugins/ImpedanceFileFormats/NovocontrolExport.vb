@@ -81,7 +81,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     If Infoelements(i) = "DC Volt" Then
                         If i < Infoelements.Count - 1 Then
                             Dim dcinfo() As String = Split(Infoelements(i + 1), "=")
-                            If dcinfo.Count = 2 And IsNumeric(dcinfo(1)) Then
+                            If dcinfo.Count = 2 AndAlso IsNumeric(dcinfo(1)) Then
                                 lsMetadata.Add(New Metadata("DCVoltage", GeneralTools.StringToDouble(dcinfo(1))))
                             End If
                         End If
@@ -89,7 +89,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     If Infoelements(i) = "AC Volt" Then
                         If i < Infoelements.Count - 1 Then
                             Dim acinfo() As String = Split(Infoelements(i + 1), "=")
-                            If acinfo.Count = 2 And IsNumeric(acinfo(1)) Then
+                            If acinfo.Count = 2 AndAlso IsNumeric(acinfo(1)) Then
                                 lsMetadata.Add(New Metadata("ACVoltage", GeneralTools.StringToDouble(acinfo(1))))
                             End If
                         End If
@@ -97,7 +97,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     If Infoelements(i) = "Temp." Then
                         If i < Infoelements.Count - 1 Then
                             Dim tempinfo() As String = Split(Infoelements(i + 1), "=")
-                            If tempinfo.Count = 2 And IsNumeric(tempinfo(1)) Then
+                            If tempinfo.Count = 2 AndAlso IsNumeric(tempinfo(1)) Then
                                 lsMetadata.Add(New Metadata("Temperature", GeneralTools.StringToDouble(tempinfo(1))))
                             End If
                         End If
@@ -144,8 +144,8 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
             Dim lines() As String
             Using sr As New StreamReader(input)
-                ' Lines are split on CR LF only.
-                lines = Split(sr.ReadToEnd, vbNewLine)
+                ' Lines are split on CR LF or LF.
+                lines = Split(sr.ReadToEnd.Replace(vbCrLf, vbLf), vbLf)
             End Using
 
             Dim nThisLine As Integer = -1

@@ -77,9 +77,9 @@ Public Class ZViewZ
             ' read data
             '
             GeneralTools.Seek(sr, 0, IO.SeekOrigin.Begin)
-            ' Only CR LF breaks lines here. headerRow, counted in firstRows, must point to the
+            ' CR LF or LF break lines here. headerRow, counted in firstRows, must point to the
             ' same line in allLines.
-            Dim allLines() As String = Split(sr.ReadToEnd(), vbNewLine)
+            Dim allLines() As String = Split(sr.ReadToEnd().Replace(vbCrLf, vbLf), vbLf)
             Dim variables As New Dictionary(Of String, Int32)
             ' Header names are separated by double spaces while data rows use commas. Blank and
             ' lone-quote tokens are removed so indices count only real names.

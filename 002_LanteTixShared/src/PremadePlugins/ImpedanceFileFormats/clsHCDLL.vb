@@ -55,9 +55,8 @@ Public Class clsHCDLL
         'Read full content
         Using r As New StreamReader(input)
             content = r.ReadToEnd
-            ' Lines are split on CRLF only. With LF-only line ends the file stays a single line
-            ' and no section header matches.
-            inp = Strings.Split(content, vbCrLf)
+            ' Lines are split on CRLF or LF.
+            inp = Strings.Split(content.Replace(vbCrLf, vbLf), vbLf)
         End Using
 
         'Try to find cell constant
