@@ -117,6 +117,14 @@ Public Class FileFormatTests
                      "{""description"":""ZIm"",""datavalues"":[{""v"":1},{""v"":3}]}]}}]}]}", "Palmsens psession")
         AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra.Single)
         Assert.Equal(2, r.Spectra(0).Metadata.First(Function(m) m.Name = "CellConnection").Value)
+        ' A measurement without an eisdatalist is read from its EIS dataset.
+        Dim plain = "{""type"":""PalmSens.DataFiles.SessionFile"",""measurements"":[{""dataset"":{""type"":""PalmSens.Data.DataSetEIS"",""values"":[" &
+                    "{""description"":""Frequency"",""datavalues"":[{""v"":1000}]},{""description"":""ZRe"",""datavalues"":[{""v"":10}]}," &
+                    "{""description"":""ZIm"",""datavalues"":[{""v"":1}]}]}}]}"
+        AssertSpectrum({{1000, 10, -1}}, Read(plain, "Palmsens psession").Spectra.Single)
+        ' The same file saved as big-endian UTF-16 is recognised.
+        Dim be = Encoding.BigEndianUnicode
+        AssertSpectrum({{1000, 10, -1}}, Read(be.GetPreamble.Concat(be.GetBytes(plain)).ToArray, "Palmsens psession").Spectra.Single)
     End Sub
 
     <Fact>

@@ -116,10 +116,10 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     ' starts at byte 0.
                     input.Seek(0, SeekOrigin.Begin)
                     If lengthread < buffer.Length Then Return False
-                    ' Accept either UTF-16 byte-order mark followed by byte 123, or 123 ('{') as
-                    ' the first byte. Non-seekable streams skip this check and rely on the full
-                    ' parse.
-                    If Not ((buffer(0) = 255 AndAlso buffer(1) = 254 AndAlso buffer(2) = 123) OrElse (buffer(0) = 254 AndAlso buffer(1) = 255 AndAlso buffer(2) = 123) OrElse (buffer(0) = 123)) Then Return False
+                    ' Accept either UTF-16 byte-order mark followed by '{' in that byte order, or
+                    ' 123 ('{') as the first byte. Non-seekable streams skip this check and rely on
+                    ' the full parse.
+                    If Not ((buffer(0) = 255 AndAlso buffer(1) = 254 AndAlso buffer(2) = 123) OrElse (buffer(0) = 254 AndAlso buffer(1) = 255 AndAlso buffer(2) = 0 AndAlso buffer(3) = 123) OrElse (buffer(0) = 123)) Then Return False
                 End If
 
                 Try
@@ -159,7 +159,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
             For Each measurement In psession.measurements
                 ' A non-empty eisdatalist takes precedence, and measurement.dataset is then
                 ' ignored entirely.
-                If measurement.eisdatalist.Count > 0 Then
+                If measurement.eisdatalist IsNot Nothing AndAlso measurement.eisdatalist.Count > 0 Then
                     For Each dataset In measurement.eisdatalist
                         ' A title prefix of "SE vs SE2:" gives CellConnection 2. Any other title
                         ' gives 1.
