@@ -155,8 +155,8 @@ Public Class ZahnerISM
 
     Public Overrides Function GetData(input As IO.Stream) As FileFormatResult
         Dim fr As New FileFormatResult()
-        ' Any read or parse failure is swallowed. RawData is added last, so a failing file returns
-        ' an empty result.
+        ' Any read or parse failure is logged. RawData is added last, so a failing file returns an
+        ' empty result.
         Try
             input.Seek(0, IO.SeekOrigin.Begin)
             Using br = New IO.BinaryReader(input)
@@ -215,7 +215,8 @@ Public Class ZahnerISM
                 fr.RawData.Add(rd)
 
             End Using
-        Catch
+        Catch ex As Exception
+            AddLogMessage(ex)
         End Try
 
 
