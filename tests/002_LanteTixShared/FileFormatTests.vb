@@ -158,6 +158,10 @@ Public Class FileFormatTests
                             "|Pt|Freq|Zreal|Zimag", "|#|Hz|ohm|ohm", "|0|1000|10|-1", "|1|100|12|-3"), "GamryDTA")
         AssertSpectrum({{100, 12, -3}, {1000, 10, -1}}, r.Spectra.Single)
         Assert.Equal(0.01, r.Spectra(0).Metadata.First(Function(m) m.Name = "ACVoltage").Value, 9)
+        ' A second block right after the last row of the first adds its points too.
+        Dim two = Read(Tabbed("ZCURVE|TABLE", "|Pt|Freq|Zreal|Zimag", "|#|Hz|ohm|ohm", "|0|1000|10|-1",
+                              "ZCURVE|TABLE", "|Pt|Freq|Zreal|Zimag", "|#|Hz|ohm|ohm", "|0|10|15|-5"), "GamryDTA")
+        AssertSpectrum({{10, 15, -5}, {1000, 10, -1}}, two.Spectra.Single)
     End Sub
 
     <Fact>

@@ -118,13 +118,13 @@ Public Class clsGamryDTA
                     If splitted.Count - 1 < {index_freq, index_zreal, index_zimag}.Max Then
                         ' Datapoints are missing -> leave curve mode
                         dataReading = False
-                        Continue Do
+                        If Not str.Contains("ZCURVE") Then Continue Do
                     End If
                     'Read data and check for errors. We assume that entries are not readable then the values are displaced
                     Dim freq, zre, zim As Double
                     ' The first row where frequency or impedance does not parse ends the block,
-                    ' and that row is not added.
-                    If TryGetNumericValue(splitted(index_freq), freq) AndAlso TryGetNumericValue(splitted(index_zreal), zre) AndAlso TryGetNumericValue(splitted(index_zimag), zim) Then
+                    ' and that row is not added. A short ZCURVE row has already left curve mode.
+                    If dataReading AndAlso TryGetNumericValue(splitted(index_freq), freq) AndAlso TryGetNumericValue(splitted(index_zreal), zre) AndAlso TryGetNumericValue(splitted(index_zimag), zim) Then
                         spectrum.Data.Add(New EISDatapoint(freq, zre, zim))
                         'Read Metadata
                         Dim crnt, vlt, tmp As Double
@@ -136,7 +136,7 @@ Public Class clsGamryDTA
                     Else
                         'Error while reading the data. Leave curve mode
                         dataReading = False
-                        Continue Do
+                        If Not str.Contains("ZCURVE") Then Continue Do
                     End If
                 End If
 
@@ -144,7 +144,7 @@ Public Class clsGamryDTA
                 If str.Contains("ZCURVE") Then
                     ' Header names are lower-cased with the invariant culture, so "Freq" matches
                     ' "freq".
-                    Dim header As String = reader.ReadLine().ToLower(Globalization.CultureInfo.InvariantCulture)
+                    Dim header As String = reader.ReadLine()?.ToLower(Globalization.CultureInfo.InvariantCulture)
                     ' The line after the header is discarded unparsed.
                     reader.ReadLine()
 
