@@ -327,6 +327,7 @@ Public Class ButlerVolmerMultifit
             LMD = i.GetMetadataFields()
             i.Close()
         Catch ex As Exception
+            i.Abort()
             AddLogMessage("Could not load metadata fields by WCF (couldn't open): " & ex.Message)
             MetadataE0Source = Nothing
             Exit Sub
