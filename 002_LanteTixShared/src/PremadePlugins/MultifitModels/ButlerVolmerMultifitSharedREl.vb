@@ -337,6 +337,7 @@ Namespace PremadePlugins.MultifitModels
                 proxy.Close()
             Catch ex As Exception
                 AddLogMessage("Could not load metadata fields by WCF (couldn't open): " & ex.Message)
+                proxy.Abort()
                 MetadataE0Source = Nothing
                 ' Leaves before the dialog, so E0 starts at 0 and the stored D and T values are
                 ' used.
