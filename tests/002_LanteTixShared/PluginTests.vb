@@ -14,6 +14,10 @@ Public Class PluginTests
     Public Sub ToolProviderFindsBuiltInPluginsAndThePresetsAxisValues()
         Dim weights As New ToolProvider(Of LanteTixPlugin_WeightMode)
         Assert.Equal(8, weights.AvailableTools.Count)
+        ' Removing the selected last tool selects the one before it.
+        weights.Index = 7
+        weights.RemoveTool(weights.Current)
+        Assert.Same(weights.AvailableTools(6), weights.Current)
         Dim axes As New ToolProvider(Of LanteTixPlugin_AxisValue)
         For Each preset In New ToolProvider(Of LanteTixPlugin_PlotPreset)().AvailableTools
             For Each name In {preset.XValueName, preset.Y1ValueName, preset.Y2ValueName, preset.Y1ValueNameNonNegative, preset.Y2ValueNameNonNegative}

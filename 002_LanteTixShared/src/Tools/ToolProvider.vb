@@ -92,13 +92,13 @@ Namespace Tools
 			Dim Old = _Index
 			_Index += 1
 			' Wraps from the last tool back to the first.
-			If Index >= _Tools.Count Then Index = 0
+			If _Index >= _Tools.Count Then _Index = Math.Min(0, _Tools.Count - 1)
 			If Old <> Index Then RaiseEvent CurrentToolChanged(Me, New EventArgs)
 		End Sub
 		Public Sub SelectPrevious()
 			Dim Old As Integer = _Index
 			_Index -= 1
-			If Index < 0 Then Index = _Tools.Count - 1
+			If _Index < 0 Then _Index = _Tools.Count - 1
 			If Old <> Index Then RaiseEvent CurrentToolChanged(Me, New EventArgs)
 		End Sub
 
@@ -158,8 +158,11 @@ Namespace Tools
 
 		Public Sub AddTools(Tools As IEnumerable(Of T))
 			If Tools Is Nothing Then Exit Sub
+			Dim Sel As T = If(_Index >= 0, _Tools(_Index), Nothing)
 			_Tools.AddRange(Tools)
 			_Tools.Sort()
+			If _Index >= 0 Then _Index = _Tools.IndexOf(Sel)
+			RaiseEvent ConverterListChanged(Me, New EventArgs)
 		End Sub
 
 		Private Function DoLoad(a As Reflection.Assembly, DoRaise As Boolean) As List(Of T)
@@ -184,7 +187,7 @@ Namespace Tools
 				Ret.Add(C)
 				Added += 1
 			Next
-			RaiseEvent ConverterListChanged(Me, New EventArgs)
+			If DoRaise Then RaiseEvent ConverterListChanged(Me, New EventArgs)
 			Return Ret
 		End Function
 		Function LoadFromFile(fn As String) As List(Of T)
@@ -192,11 +195,11 @@ Namespace Tools
 			' returns an empty list, where LoadFromAssembly returns Nothing.
 			If Not _IsLoaded OrElse _Tools Is Nothing Then Return New List(Of T)
 			Dim toolAssembly = Reflection.Assembly.LoadFile(fn)
-			Return DoLoad(toolAssembly, True)
+			Return DoLoad(toolAssembly, False)
 		End Function
 		Public Function LoadFromAssembly(a As Reflection.Assembly) As List(Of T)
 			If Not _IsLoaded OrElse _Tools Is Nothing Then Return Nothing
-			Return DoLoad(a, True)
+			Return DoLoad(a, False)
 		End Function
 		''' <summary>Gets the currently selected tool</summary>
 		Public ReadOnly Property Current As T
@@ -216,7 +219,10 @@ Namespace Tools
 
 		Private BaseCount As Integer
 		Sub RemoveTool(Tool As T)
-			If _Tools.Contains(Tool) Then _Tools.Remove(Tool) : RaiseEvent ConverterListChanged(Me, New EventArgs)
+			If Not _Tools.Contains(Tool) Then Exit Sub
+			_Tools.Remove(Tool)
+			If _Index >= _Tools.Count Then _Index = _Tools.Count - 1 : RaiseEvent CurrentToolChanged(Me, New EventArgs)
+			RaiseEvent ConverterListChanged(Me, New EventArgs)
 		End Sub
 	End Class
 End Namespace
