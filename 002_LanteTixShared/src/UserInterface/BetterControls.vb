@@ -164,7 +164,7 @@ Public Class HelpToolstripButton
             ' between them changes nothing.
             If value <> htext Then
                 htext = value
-                Me.Enabled = Not String.IsNullOrEmpty(value)
+                MyBase.Enabled = Not String.IsNullOrEmpty(value)
             End If
         End Set
     End Property
