@@ -134,6 +134,10 @@ Public Class frmSelectAxisValue
         tmrRemoveError.Stop()
     End Sub
 
+    Private Sub cbLogarithmic_CheckedChanged(sender As Object, e As EventArgs) Handles cbLogarithmic.CheckedChanged
+        UpdateError()
+    End Sub
+
     Private Sub frmSelectAxisValue_Load(sender As Object, e As EventArgs) Handles Me.Load
         ErrorProvider1.SetIconAlignment(cbLogarithmic, ErrorIconAlignment.MiddleLeft)
         ErrorProvider1.SetIconPadding(cbLogarithmic, 10)
