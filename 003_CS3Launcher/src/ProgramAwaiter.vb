@@ -32,9 +32,9 @@ Public Class ProgramAwaiter
 
                 If p.HasExited Then
                     ' The splash is used as owner only while it is not disposed.
-                    MessageBox.Show(If(Me.IsDisposed, Nothing, Me), "The CS3 process exited before a window was created. There may have been an error during execution. Please check the LanteTix log file and/or the Windows event log.", "LanteTix failed to start", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Invoke(Sub() MessageBox.Show(If(Me.IsDisposed, Nothing, Me), "The CS3 process exited before a window was created. There may have been an error during execution. Please check the LanteTix log file and/or the Windows event log.", "LanteTix failed to start", MessageBoxButtons.OK, MessageBoxIcon.Error))
                 ElseIf p.MainWindowHandle = IntPtr.Zero Then
-                    MessageBox.Show(If(Me.IsDisposed, Nothing, Me), "The CS3 could not be started during a reasonable time. There may have been an error during execution. Please check the LanteTix log file and/or the Windows event log.", "LanteTix failed to start", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Invoke(Sub() MessageBox.Show(If(Me.IsDisposed, Nothing, Me), "The CS3 could not be started during a reasonable time. There may have been an error during execution. Please check the LanteTix log file and/or the Windows event log.", "LanteTix failed to start", MessageBoxButtons.OK, MessageBoxIcon.Error))
                 End If
 
                 ' The form is closed from the UI thread, which ends Application.Run in Main.

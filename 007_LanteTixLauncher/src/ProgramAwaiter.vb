@@ -41,14 +41,14 @@ Public Class ProgramAwaiter
                      End While
 
                      If p.HasExited Then
-                         MessageBox.Show(If(Me.IsDisposed, Nothing, Me),
+                         Me.Invoke(Sub() MessageBox.Show(If(Me.IsDisposed, Nothing, Me),
                          "The LanteTix process exited before a window was created. There may have been an error during execution. Please check the LanteTix log file and/or the Windows event log.",
-                         "LanteTix failed to start", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                         "LanteTix failed to start", MessageBoxButtons.OK, MessageBoxIcon.Error))
                      ElseIf p.MainWindowHandle = IntPtr.Zero Then
                          ' Die maximale Wartezeit ist überschritten
-                         MessageBox.Show(If(Me.IsDisposed, Nothing, Me),
+                         Me.Invoke(Sub() MessageBox.Show(If(Me.IsDisposed, Nothing, Me),
                          "The LanteTix process could not be started during a reasonable time. There may have been an error during execution. Please check the LanteTix log file and/or the Windows event log.",
-                         "LanteTix failed to start", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                         "LanteTix failed to start", MessageBoxButtons.OK, MessageBoxIcon.Error))
                      End If
 
                      ' Close must run on the UI thread. Invoke works because the handle was
