@@ -227,7 +227,7 @@ Module modMain
                                 ceemsg & If(Not String.IsNullOrEmpty(ceemsg) AndAlso Not String.IsNullOrEmpty(iceemsg), " and " & vbNewLine, "") & iceemsg & vbNewLine &
                                 " and try starting the CS3 Launcher again! Sorry for the inconvenience.",
                                 "CS3 Launcher is unable to start.", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Application.Exit()
+                End
             End If
         End Try
     End Sub

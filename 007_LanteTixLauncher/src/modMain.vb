@@ -199,7 +199,7 @@ Module modMain
                                 If(Not String.IsNullOrEmpty(filename) AndAlso Not String.IsNullOrEmpty(filename2), " and " & vbNewLine, "") & filename2 & vbNewLine &
                                 " and try starting the LanteTix Launcher again! Sorry for the inconvenience.", "LanteTix Launcher is unable to start.",
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Application.Exit()
+                End
             End If
         End Try
     End Sub

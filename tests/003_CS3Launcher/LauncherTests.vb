@@ -34,6 +34,14 @@ Public Class LauncherTests
             r.Click("^Abort$")
             Assert.True(r.Proc.WaitForExit(10000))
             Assert.Null(r.ChildArgs())
+            ' A corrupt settings file that the repair does not delete: the launcher says it cannot start and ends.
+            File.WriteAllText(Directory.GetFiles(Path.Combine(r.Dir, ".local/share/CS3Launcher"), "user.config", SearchOption.AllDirectories).Single(), "<configuration><userSettings")
+            r.Start("")
+            Assert.NotNull(r.WaitWindow("^CS3 Launcher is unable to start.$"))
+            r.Click("^OK$")
+            Assert.True(r.Proc.WaitForExit(10000))
+            Assert.Equal(0, r.Proc.ExitCode)
+            Assert.Null(r.ChildArgs())
         End Using
     End Sub
 
