@@ -162,16 +162,34 @@ Public Class Job
     ''' </summary>
     Public Function UploadByWCF(Address As String, Identifier As String) As Exception
         Try
-            Dim ExitCode = LanteTixRemoteWCF.LanteTixRemoteWCFProxy.GetDefaultProxy(Address, Identifier).AddJob(Me)
-            If ExitCode Then
-                Return Nothing
-            Else
-                Return New InvalidOperationException("The job was not sent successfully due to unknown reasons.")
-            End If
+            Dim Proxy = LanteTixRemoteWCF.LanteTixRemoteWCFProxy.GetDefaultProxy(Address, Identifier)
+            Try
+                Dim ExitCode = Proxy.AddJob(Me)
+                If ExitCode Then
+                    Return Nothing
+                Else
+                    Return New InvalidOperationException("The job was not sent successfully due to unknown reasons.")
+                End If
+            Finally
+                CloseChannel(TryCast(CObj(Proxy), ICommunicationObject))
+            End Try
         Catch ex As Exception
             Return ex
         End Try
     End Function
+
+    Private Shared Sub CloseChannel(Channel As ICommunicationObject)
+        If Channel Is Nothing Then Return
+        Try
+            If Channel.State = CommunicationState.Faulted Then
+                Channel.Abort()
+            Else
+                Channel.Close()
+            End If
+        Catch
+            Channel.Abort()
+        End Try
+    End Sub
 
 End Class
 End Namespace
