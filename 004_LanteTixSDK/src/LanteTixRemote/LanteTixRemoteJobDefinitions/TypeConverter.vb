@@ -26,7 +26,7 @@ Public Class ContactInformationTypeConverter
             Return "(Expand) Contact Information"
         End If
 
-        Return MyBase.ConvertTo(context, destinationType)
+        Return MyBase.ConvertTo(context, culture, value, destinationType)
     End Function
 End Class
 
@@ -53,7 +53,7 @@ Public Class FTPServerOptionsTypeConverter
             Return "(Expand) FTP Server Settings"
         End If
 
-        Return MyBase.ConvertTo(context, destinationType)
+        Return MyBase.ConvertTo(context, culture, value, destinationType)
     End Function
 End Class
 End Namespace
