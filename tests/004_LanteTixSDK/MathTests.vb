@@ -21,6 +21,10 @@ Public Class MathTests
         Near(New Complex(0.12, -0.16), ImpedanceConversion.ToAdmittance(1, a))
         Near(a, ImpedanceConversion.AdmittanceToImpedance(1, ImpedanceConversion.ToAdmittance(1, a)))
         Near(New Complex(1, 0), ImpedanceConversion.ToCapacitance(1 / (2 * Math.PI), New Complex(0, -1)))
+        Assert.Equal(1.0, Complex.Coth(1000.0), 12)
+        Assert.Equal(-Math.Log(2.0E+8), Complex.ASinh(-100000000.0), 10)
+        Assert.Equal(0.0, Complex.ATanh(0.0))
+        Assert.Equal(Double.NegativeInfinity, Complex.ATanh(New Complex(-1, 0)).Real)
     End Sub
 
     <Fact>

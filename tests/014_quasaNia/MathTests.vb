@@ -12,6 +12,8 @@ Public Class MathTests
         Assert.Equal(3.2, z.Real, 10)
         Assert.Equal(-0.4, z.Imaginary, 10)
         Assert.Equal(5.0, New Complex(3, 4).Magnitude, 10)
+        Assert.Equal(1.0, Complex.Coth(1000.0))
+        Assert.Equal(Double.NegativeInfinity, Complex.ATanh(New Complex(-1, 0)).Real)
         Dim m As New Matrix(New Double(,) {{4, 7, 2}, {3, 6, 1}, {2, 5, 3}})
         Dim id = m * Matrix.Inverse(m)
         Dim r As New Matrix(New Double(,) {{1, 2}, {3, 4}, {5, 7}})

@@ -468,8 +468,8 @@ Namespace libMath
         ''' <returns>If d is equal to Double.NaN, Double.NaNInfinity, or DoubleNegativeInfinity, this method returns Double.NaN. If d is equal to DoublePositiveInfinity, it returns +1; if d is equal to DoubleNegativeInfinity, it returns –1.</returns>
         ''' <remarks></remarks>
         Public Shared Function Coth(ByVal d As Double) As Double
-            ' d = 0 gives 2 / 0, which is PositiveInfinity.
-            Return (Math.Exp(d) + Math.Exp(-d)) / (Math.Exp(d) - Math.Exp(-d))
+            ' d = 0 gives 1 / 0, which is PositiveInfinity.
+            Return 1.0 / Math.Tanh(d)
         End Function
 
 #End Region
@@ -569,6 +569,7 @@ Namespace libMath
         ''' <remarks></remarks>
         Public Shared Function ASinh(ByVal d As Double) As Double
             ' For d = 1 this is ln(1 + √2), about 0.8814.
+            If d < 0 Then Return -ASinh(-d)
             Return Math.Log(d + Math.Sqrt(d * d + 1))
         End Function
 
@@ -591,9 +592,9 @@ Namespace libMath
         ''' <returns>The angle whose hyperbolic tangent is d. If d is equal to Double.NaN, Double.NaNInfinity, or DoubleNegativeInfinity, this method returns Double.NaN. The returned angle is in the range DoubleNegativeInfinity through Double.PositiveInfinity.</returns>
         ''' <remarks></remarks>
         Public Shared Function ATanh(ByVal d As Double) As Double
-            ' For nonzero d, (1/d + 1)/(1/d - 1) equals (1 + d)/(1 - d). d = 0.5 gives 3, and
+            ' (1 + d)/(1 - d) for d = 0.5 gives 3, and
             ' ln(3)/2 is about 0.5493.
-            Return (Math.Log((1 / d + 1) / (1 / d - 1))) / 2
+            Return (Math.Log((1 + d) / (1 - d))) / 2
         End Function
 
         ''' <summary>
@@ -618,6 +619,7 @@ Namespace libMath
         ''' <remarks></remarks>
         Private Shared Function Log1p(ByVal x As Double) As Double
             Dim u As Double = 1.0 + x
+            If u = 0.0 Then Return Math.Log(u)
             ' The second term corrects the rounding of 1 + x. For x = 1e-20, u is exactly 1 and
             ' Math.Log(u) is 0, but the correction returns 1e-20.
             Return Math.Log(u) - (((u - 1) - x) / u)

@@ -234,9 +234,8 @@ Public Structure Complex
     End Function
     Public Shared Function Coth(ByVal d As Double) As Double
 
-        ' d = 0 gives 2/0, which is positive infinity. Past |d| ≈ 709 both Exp terms overflow and
-        ' the quotient is NaN.
-        Return (Math.Exp(d) + Math.Exp(-d)) / (Math.Exp(d) - Math.Exp(-d))
+        ' d = 0 gives 1/0, which is positive infinity.
+        Return 1.0 / Math.Tanh(d)
     End Function
 #End Region
 #Region "Exponential and logarithmic functions"
@@ -349,6 +348,7 @@ Public Structure Complex
     End Function
     Private Shared Function Log1p(x As Double) As Double
         Dim y = 1 + x
+        If y = 0.0 Then Return Math.Log(y)
         ' (y - 1) - x is the rounding error made in forming 1 + x, and dividing it by y and
         ' subtracting corrects the log. Example: x = 1E-20 gives y = 1 and returns 1E-20 instead
         ' of 0.
