@@ -449,7 +449,7 @@ Public Class OnlineClient
                         Me._TrialExpiry = newDate
                     End If
                 End If
-                Dim openGroups = Data(2).Split(","c).ToList.Select(Function(s) CInt(s)).ToList
+                Dim openGroups = Data(2).Split({","c}, StringSplitOptions.RemoveEmptyEntries).ToList.Select(Function(s) CInt(s)).ToList
                 Me.openGroupsKeys.Clear()
                 For Each group In openGroups
                     Me.openGroupsKeys.Add(group)
