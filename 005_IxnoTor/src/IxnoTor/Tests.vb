@@ -169,13 +169,14 @@ Public Class Tests
     Public Sub PingServer()
         Logger("Pinging dongle.licensing.example")
         Try
-            Dim ping As New System.Net.NetworkInformation.Ping
+            Using ping As New System.Net.NetworkInformation.Ping
             Dim pingReply As System.Net.NetworkInformation.PingReply = ping.Send(DefaultServer)
             ' RoundtripTime is meaningful only when Status is Success.
             Logger("Ping result: " & pingReply.RoundtripTime & "ms, " & pingReply.Status.ToString)
             If pingReply.Status <> System.Net.NetworkInformation.IPStatus.Success Then
                 AddProblem("Pinging the dongle server failed due to an unexpected return.", "Pinging a server may be blocked by company policy or firewalls.")
             End If
+            End Using
         Catch ex As Exception
             Logger("Error pinging the server: " & ex.Message)
             AddProblem("Pinging the dongle server failed due to an error.", "Pinging a server may be blocked by company policy or firewalls.")

@@ -269,10 +269,10 @@ Public Class frmMain
     ''' its default 5 s per try, so five lost pings can take about 25 s.
     ''' </summary>
     Private Function GetConnectionSpeed(ByVal tries As Integer) As Tuple(Of Integer, Double)
-        Dim p As Ping = New Ping()
         Dim m As New List(Of Long)
         Dim lost As Integer = 0
 
+        Using p As Ping = New Ping()
         For i = 1 To tries
             Dim sw As New Stopwatch
             sw.Start()
@@ -301,6 +301,7 @@ Public Class frmMain
                 Thread.Sleep(30)
             End If
         Next
+        End Using
 
         Dim avgPing = Double.NaN
 
@@ -965,9 +966,9 @@ Public Class frmMain
 
         Catch ex As Exception
             If Me.InvokeRequired Then
-                Me.Invoke(Sub() MessageBox.Show(Me, "An error occured while starting the WCF service", ex.ToString()))
+                Me.Invoke(Sub() MessageBox.Show(Me, ex.ToString(), "An error occured while starting the WCF service"))
             Else
-                MessageBox.Show(Me, "An error occured while starting the WCF service", ex.ToString())
+                MessageBox.Show(Me, ex.ToString(), "An error occured while starting the WCF service")
             End If
 
         Finally
@@ -1024,6 +1025,13 @@ Public Class frmMain
     ''' succeeds. Connections started with the button leave it visible.
     ''' </summary>
     Public Sub DoConnect(ByVal username As String, ByVal Password As String) Implements IOnlineClient.DoConnect
+        If Me.InvokeRequired Then
+            ' Wait for a running IP lookup here, so that Connect does not block the UI thread
+            ' that the lookup needs to finish.
+            ConnectingWaitHandle.WaitOne()
+            Me.Invoke(Sub() DoConnect(username, Password))
+            Return
+        End If
         If Not Me.client.Connected = OnlineClient.ConnectionStatus.Disconnected Then
             MessageBox.Show(Me, "The LanteTix Online Client is already connected! If you still can't access the license, please refer to the FAQ at www.fabrikam.example/lantetix-online-guide or contact Fabrikam Scientific.", "Already connected", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
@@ -1199,7 +1207,13 @@ Public Class frmMain
         ' Only exit codes 0 to 3 produce a log line.
         startInfo.Verb = "runas"
 
-        Dim resetProcess = Process.Start(startInfo)
+        Dim resetProcess As Process
+        Try
+            resetProcess = Process.Start(startInfo)
+        Catch ex As Win32Exception
+            AddLogMessage(Color.Red, "The Codemeter reset process could not be started: " & ex.Message)
+            Return
+        End Try
         AddLogMessage("Waiting for the reset process...")
 
         ' Waiting on a pool thread keeps the UI responsive during the elevated process.
