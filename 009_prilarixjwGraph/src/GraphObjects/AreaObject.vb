@@ -168,7 +168,7 @@ Namespace GraphObjects
     Public Class AreaObject
         Inherits RectangularObject
 
-        Private _OuterColor As Color
+        Private _OuterColor As Color = Color.IndianRed
         <Description("The color around the area")> _
         <Category("Colors")>
         <DisplayName("Outer color")>
@@ -201,7 +201,7 @@ Namespace GraphObjects
                 Dim r As New Rectangle(X1P, Y2P, Math.Abs(X2P - X1P), Math.Abs(Y1P - Y2P))
 
                 'Punch out a rectangle from a bigger rectangle.
-                Dim basecolor As System.Drawing.Color = System.Drawing.Color.IndianRed
+                Dim basecolor As System.Drawing.Color = OuterColor
                 Using s As New SolidBrush(Color.FromArgb(100, basecolor.R, basecolor.G, basecolor.B))
                     ' Top and bottom bands take the full width while side bands cover only
                     ' r.Height, so no pixel is filled twice and the alpha 100 shade stays even.
