@@ -41,8 +41,9 @@ Namespace GraphObjects
         ''' refreshed, so edits made in the dialog show up at once.
         ''' </summary>
         Public Overridable Sub ShowSettings()
-            Dim pa As New GeneralObjectSettings(Parent) With {.SelectedObject = Me}
-            pa.ShowDialog(Parent.FindForm)
+            Using pa As New GeneralObjectSettings(Parent) With {.SelectedObject = Me}
+                pa.ShowDialog(Parent.FindForm)
+            End Using
             Parent.Invalidate()
             Parent.UpdateMouseHandleSelected()
         End Sub
