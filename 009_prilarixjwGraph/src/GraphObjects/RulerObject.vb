@@ -217,7 +217,7 @@ Namespace GraphObjects
         End If
 
         ' With every Show option off there is no text, and no box is drawn.
-        If tx.Length = 0 Then Exit Sub
+        If tx.Length = 0 Then g.EndContainer(gc) : Exit Sub
         Dim tx2 As String = tx.ToString()
         Dim gc2 = g.BeginContainer
 
@@ -233,8 +233,8 @@ Namespace GraphObjects
             ' Offset from the midpoint: half the text height plus 10 scaled pixels, so the box
             ' clears the line.
             Dim m2 As Single = sz.Height / 2 + 10 * ScalingFactor
-            Dim X_Text As Double = mx + m * Math.Cos(a2) * Me.XAxis.PixelDistanceToValueDistance(ScalingFactor * m2)
-            Dim Y_Text As Double = my + m * Math.Sin(a2) * Me.YAxis.PixelDistanceToValueDistance(ScalingFactor * m2)
+            Dim X_Text As Double = mx + m * Math.Cos(a2) * Me.XAxis.PixelDistanceToValueDistance(m2)
+            Dim Y_Text As Double = my + m * Math.Sin(a2) * Me.YAxis.PixelDistanceToValueDistance(m2)
             Using SBr As New SolidBrush(Color.Black)
               ' The angle is negated because screen Y grows downward while a is measured with
               ' values growing upward.
