@@ -90,11 +90,12 @@ Namespace GraphObjects
                 Dim PenEnd As New PointF(pEndX - CSng(Cos(phi) * ArrowPen.Width),
                                      pEndY - CSng(Sin(phi) * ArrowPen.Width))
 
-                Dim acap As New Drawing2D.AdjustableArrowCap(minArrowSize, maxArrowSize)
-                ArrowPen.CustomEndCap = acap
+                Using acap As New Drawing2D.AdjustableArrowCap(minArrowSize, maxArrowSize)
+                    ArrowPen.CustomEndCap = acap
 
-                g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-                g.DrawLine(ArrowPen, pStartX, pStartY, PenEnd.X, PenEnd.Y)
+                    g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
+                    g.DrawLine(ArrowPen, pStartX, pStartY, PenEnd.X, PenEnd.Y)
+                End Using
 
                 '-------------------------
                 ' THE LABEL

@@ -77,10 +77,11 @@ Namespace GraphObjects
       Using p As New Pen(Color.MediumBlue)
         p.Width = 1.5 * ScalingFactor
         p.DashStyle = Drawing2D.DashStyle.Dot
-        Dim acl As New Drawing2D.AdjustableArrowCap(ScalingFactor * 3, ScalingFactor * 5)
-        p.CustomEndCap = acl
-        p.CustomStartCap = acl
-        g.DrawLine(p, r.Left, PositionPixelsY, r.Right, PositionPixelsY)
+        Using acl As New Drawing2D.AdjustableArrowCap(ScalingFactor * 3, ScalingFactor * 5)
+          p.CustomEndCap = acl
+          p.CustomStartCap = acl
+          g.DrawLine(p, r.Left, PositionPixelsY, r.Right, PositionPixelsY)
+        End Using
         ' Flat caps replace the arrows so the two edge lines are drawn without them.
         p.StartCap = Drawing2D.LineCap.Flat
         p.EndCap = Drawing2D.LineCap.Flat
