@@ -98,6 +98,8 @@ Public Class QuickPlot
         Dim mY As Double = If(AllY.Count > 0, AllY.Max, 1)
         Dim mnX As Double = If(AllX.Count > 0, AllX.Min, 0)
         Dim mnY As Double = If(AllY.Count > 0, AllY.Min, 0)
+        If mX = mnX Then mnX -= 0.5 : mX += 0.5
+        If mY = mnY Then mnY -= 0.5 : mY += 0.5
 
         Dim W As Double = mX - mnX
         Dim H As Double = mY - mnY

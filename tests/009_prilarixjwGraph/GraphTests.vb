@@ -333,5 +333,11 @@ Public Class GraphTests
             Assert.True(IsColor(b.GetPixel(85, 83), Color.Red))
         End Using
         Assert.Equal({0.0, 1}, q.PointYData)
+        ' A single point spans no range; it is drawn in the middle.
+        Dim one As New QuickPlot()
+        one.PointXData.Add(2) : one.PointYData.Add(3)
+        Using c = one.GetDataImage(New Size(100, 100), Color.White)
+            Assert.True(IsColor(c.GetPixel(50, 50), Color.Red))
+        End Using
     End Sub
 End Class
