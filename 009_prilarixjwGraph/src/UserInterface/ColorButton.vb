@@ -58,7 +58,7 @@ Public Class ColorButton
 
         Dim controlPadding As Padding
         If Not Me.DrawAsFlat Then
-            Call ButtonRenderer.DrawButton(pevent.Graphics, Me.Bounds, If(isMouseIn, VisualStyles.PushButtonState.Hot, VisualStyles.PushButtonState.Normal))
+            Call ButtonRenderer.DrawButton(pevent.Graphics, Me.ClientRectangle, If(isMouseIn, VisualStyles.PushButtonState.Hot, VisualStyles.PushButtonState.Normal))
             controlPadding = Me.Padding
         Else
             ' Flat mode ignores Padding, so the swatch fills the whole control.
@@ -71,11 +71,11 @@ Public Class ColorButton
         ' The grey squares of the transparency checkerboard, drawn in 5 px cells alternating with
         ' white.
         Using alphaBs As New SolidBrush(Color.FromArgb(191, 191, 191))
-            While y < controlRect.Height
+            While y < controlRect.Bottom
                 Dim x As Integer = controlRect.Left
 
                 Dim xCount As Integer = 0
-                While x < controlRect.Width
+                While x < controlRect.Right
                     If dx Then
                         pevent.Graphics.FillRectangle(alphaBs, New Rectangle(x, y, ALPHA_RECT_SIZE, ALPHA_RECT_SIZE))
                     Else
