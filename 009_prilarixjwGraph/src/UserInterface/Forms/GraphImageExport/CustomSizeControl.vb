@@ -41,12 +41,14 @@ Public Class CustomSizeControl
       If (sender Is tbWidth) Then
          changeWidth = False
 
+         RemoveHandler tbWidth.TextChanged, AddressOf HandleValueTextChanged
          AddHandler tbWidth.TextChanged, AddressOf HandleValueTextChanged
          RemoveHandler tbHeight.TextChanged, AddressOf HandleValueTextChanged
       Else
          changeWidth = True
 
          RemoveHandler tbWidth.TextChanged, AddressOf HandleValueTextChanged
+         RemoveHandler tbHeight.TextChanged, AddressOf HandleValueTextChanged
          AddHandler tbHeight.TextChanged, AddressOf HandleValueTextChanged
       End If
       With CustomSize
