@@ -293,9 +293,11 @@ Public Class GraphTests
             ' What the export does before rendering:
             g.DoOverrideChartArea = True
             g.OverrideChartAreaRectangle = New Rectangle(0, 0, 2000, 1000)
+            g.Series(0).IsVisibleInLegend = False
             g.DoAutoScale()
             t.GetMethod("Restore").Invoke(state, {g})
             Assert.False(g.DoOverrideChartArea)
+            Assert.True(g.Series(0).IsVisibleInLegend)
             Assert.Equal({1.0, 2, 3, 4}, {g.XAxis.Minimum, g.XAxis.Maximum, g.Y1Axis.Minimum, g.Y1Axis.Maximum})
         End Using
     End Sub

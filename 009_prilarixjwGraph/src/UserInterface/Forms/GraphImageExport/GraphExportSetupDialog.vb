@@ -440,6 +440,7 @@ Class GraphExportSetupDialog
                 For Each textEntry In LegendTexts
                     If textEntry.SourceSeries Is s Then
                         s.LegendText = textEntry.Title
+                        s.IsVisibleInLegend = Not textEntry.Exclude
                         Exit For
                     End If
                 Next
