@@ -219,8 +219,6 @@ Partial Class ImageSizeControl
         predefinedSizes.Add(New PredefinedSizeObject(2048, 1536))
         predefinedSizes.Add(New PredefinedSizeObject(3840, 2160))
         predefinedSizes.Add(New PredefinedSizeObject(4000, 3000))
-
-        predefinedSizes.Add(New PredefinedSizeObject(800, 600))
     End Sub
 #End Region
 
