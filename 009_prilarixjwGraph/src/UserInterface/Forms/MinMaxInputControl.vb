@@ -137,10 +137,11 @@ Public Class MinMaxInputControl
         ' and Maximum 2 appear as 0.1 and 100.
         If axis.ShowLogarithmic Then
             ' Set before MinMax so the refresh in its setter already applies the log rule. A
-            ' linear axis leaves IsLog unchanged.
+            ' linear axis clears IsLog.
             IsLog = True
             MinMax = Tuple.Create(10 ^ axis.Minimum, 10 ^ axis.Maximum)
         Else
+            IsLog = False
             MinMax = Tuple.Create(axis.Minimum, axis.Maximum)
         End If
     End Sub
