@@ -106,6 +106,10 @@ Public Class frmMain
 		End If
 	End Sub
 	Private Sub Watcher_Error(sender As Object, e As System.IO.ErrorEventArgs) Handles Watcher.Error
+		If Me.InvokeRequired Then
+			Me.BeginInvoke(Sub() Watcher_Error(sender, e))
+			Exit Sub
+		End If
 		Watcher.EnableRaisingEvents = False
 		MessageBox.Show(Me, "The Filesystem Watcher encountered an error: " & e.GetException.Message & Environment.NewLine & Environment.NewLine & "Please check the settings and try again.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 		Me.ChangeEnable(True)
@@ -118,7 +122,13 @@ Public Class frmMain
 	''' </summary>
 	Private Sub Watcher_Created(sender As Object, e As FileSystemEventArgs) Handles Watcher.Created, Watcher.Changed
 		SyncLock CreatedLock
-			Dim Attr As FileAttributes = File.GetAttributes(e.FullPath)
+			Dim Attr As FileAttributes
+			Try
+				Attr = File.GetAttributes(e.FullPath)
+			Catch ex As IOException
+				' The file was already deleted or renamed.
+				Exit Sub
+			End Try
 			' Exit Sub inside SyncLock still releases the lock.
 			If Attr.HasFlag(FileAttributes.Directory) Then Exit Sub
 			If CheckedFiles.ContainsKey(e.FullPath) AndAlso Not CheckedFiles(e.FullPath).IsUploaded Then
@@ -180,7 +190,7 @@ Public Class frmMain
 					Dim separatorregex = New Regex(GetSplit)
 					Dim newEIS As New ImpedanceSpectrum With {.SourceFilename = Path, .Datasource = "Filesystem Watcher"}
 					For i = 0 To lines.Count - 1
-						Dim parts() As String = separatorregex.Split(lines(i))
+						Dim parts() As String = separatorregex.Split(If(GetSplit() = "\s+", lines(i).Trim(), lines(i)))
 						Dim Freq, ZReal, ZImg As Double
 						' Rows with too few parts, or with any value that does not parse, are
 						' skipped without a message, so header lines drop out. And, not AndAlso,

@@ -165,6 +165,12 @@ Public Class WatcherTests
         Assert.Equal("plain text", job.Data.TextData)
         Assert.Equal("MyFormat", job.Data.TextDataFormatName)
         Assert.Empty(job.Data.ImpedanceSpectra)
+
+        ' Whitespace columns aligned with leading spaces.
+        s.UnknownFormatName = "" : s.Separator = FileWatcherSettings.enumSeparator.Whitespace
+        File.Delete(Directory.GetFiles(ftp.Folder).Single())
+        Drop("u.txt", "  10.5   -0.25   1000" & vbLf)
+        Assert.Equal(1, ftp.Jobs().Single().Data.ImpedanceSpectra.Single().Data.Count)
         StartStop()
     End Sub
 
@@ -178,6 +184,10 @@ Public Class WatcherTests
         Assert.True(WaitFor(Function() Log().Contains("Added file to queue: gone.dat.")), Log())
         File.Delete(gone)
         Assert.True(WaitFor(Function() Log().Contains("Removing file from queue: gone.dat.")), Log())
+        ' An event for a file that is already gone again (e.g. a temporary file) is ignored.
+        Dim w = CType(GetType(frmMain).GetField("_Watcher", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), FileSystemWatcher)
+        GetType(FileSystemWatcher).GetMethod("OnCreated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w, {New FileSystemEventArgs(WatcherChangeTypes.Created, watched, "tmp.dat")})
+        Assert.DoesNotContain("tmp.dat", Log())
         Dim changed = Path.Combine(watched, "changed.dat")
         File.WriteAllText(changed, "first")
         For Each part In {" second", " third"}
