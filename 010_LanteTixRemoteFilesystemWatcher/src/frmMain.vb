@@ -341,7 +341,7 @@ Public Class frmMain
 				MessageBox.Show("The Filesystem Watcher configuration file is irreversably corrupt. Please try to manually delete" & vbNewLine & File1 & If(String.IsNullOrEmpty(File1) OrElse String.IsNullOrEmpty(File2), "", " and " & vbNewLine) & File2 & vbNewLine & " and try starting the Filesystem Watcher again! Sorry for the inconvenience.", "Filesystem Watcher is unable to start.", MessageBoxButtons.OK, MessageBoxIcon.Error)
 				' Only configuration errors end the program. Any other exception is ignored and
 				' startup goes on.
-				Application.Exit()
+				Environment.Exit(1)
 			End If
 		End Try
 	End Sub

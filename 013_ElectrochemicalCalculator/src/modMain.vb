@@ -92,7 +92,7 @@ Module modMain
                                 "Electrochemical Calculator is unable to start.",
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' quit app
-                Application.Exit()
+                Environment.Exit(1)
                 Exit Sub
             End If
         End Try
