@@ -486,9 +486,9 @@ Public Class CircuitEditor
         End If
     End Sub
     Private Sub tbCircuit_KeyPress(sender As Object, e As KeyPressEventArgs) Handles tbCircuit.KeyPress
-        ' Only letters, digits and these chars are accepted from the keyboard.
+        ' Only letters, digits, control keys and these chars are accepted from the keyboard.
         Dim validkeys As String = "()-[]," ' we allow these chars in tbcircuit
-        If Not Char.IsLetter(e.KeyChar) AndAlso Not Char.IsDigit(e.KeyChar) AndAlso Not validkeys.Contains(e.KeyChar) Then
+        If Not Char.IsControl(e.KeyChar) AndAlso Not Char.IsLetter(e.KeyChar) AndAlso Not Char.IsDigit(e.KeyChar) AndAlso Not validkeys.Contains(e.KeyChar) Then
             e.Handled = True
         End If
     End Sub
