@@ -130,7 +130,7 @@ Namespace EquivalentCircuitv2
 
                     ' The label height is the box height divided by 1.1, in pixels. A 22 px box
                     ' gives a 20 px font.
-                    Dim eleFont As New Font("Arial", CInt(TargetRect.Height / 1.1), GraphicsUnit.Pixel)
+                    Using eleFont As New Font("Arial", CInt(TargetRect.Height / 1.1), GraphicsUnit.Pixel)
                     ele_border.Alignment = Drawing2D.PenAlignment.Inset
 
                     Using grad_brush As New Drawing2D.LinearGradientBrush(TargetRect.Location, New Point(TargetRect.X, TargetRect.Bottom), Color.White, Color.LightGray)
@@ -147,6 +147,7 @@ Namespace EquivalentCircuitv2
                         Else
                             g.DrawString(Me.Abbreviation, eleFont, dtext_brush, TargetRect, printformat)
                         End If
+                    End Using
                     End Using
                 End Using
             End Using

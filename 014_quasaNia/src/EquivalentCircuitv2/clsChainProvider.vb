@@ -954,7 +954,7 @@ gotstart:
 
         Private Function GetwEle(c As Chain, hEle As Integer) As Integer
             Dim ew As Double = 0.0
-            Dim fEleNa As Font = New Font("Arial", CSng(hEle), GraphicsUnit.Pixel)
+            Using fEleNa As Font = New Font("Arial", CSng(hEle), GraphicsUnit.Pixel)
             Using bmp4 As Bitmap = New Bitmap(1, 1)
                 Using gr As Graphics = Graphics.FromImage(bmp4)
                     For Each Element1 As CircuitElement In c.GetAllElements()
@@ -975,6 +975,7 @@ gotstart:
                         End If
                     Next
                 End Using
+            End Using
             End Using
 
             Return CInt(ew)
@@ -1006,10 +1007,7 @@ gotstart:
             Dim ul As Integer = 0
             Dim ol As Integer = 0
             Dim fheightofstring As Single = CSng(scalingfactor * 10.0)
-            Dim f As Font = New Font("Arial Narrow", fheightofstring, GraphicsUnit.Pixel)
-            If Not DrawNames Then
-                f = Nothing
-            End If
+            Using f As Font = If(DrawNames, New Font("Arial Narrow", fheightofstring, GraphicsUnit.Pixel), Nothing)
 
             ' The name row height is measured from a sample label and added above the chain only
             ' when names are drawn.
@@ -1061,6 +1059,7 @@ gotstart:
                         End Using
                     End Using
                 End Using
+            End Using
             End Using
         End Function
     End Class
