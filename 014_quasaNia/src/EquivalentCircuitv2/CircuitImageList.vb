@@ -39,10 +39,13 @@ Public Class CircuitImageList
         ' A null or empty list shows only the placeholder bitmap and returns before any circuit
         ' images are built.
         If CircuitsToShow Is Nothing OrElse CircuitsToShow.Count = 0 Then
+            CircuitLocs = New List(Of CircuitLocation)
             Dim bmp = New Bitmap(CInt(250 * sc), CInt(40 * sc))
             Using g = Graphics.FromImage(bmp)
                 g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAliasGridFit
-                g.DrawString("No items in this group.", New Font("Arial", 12, FontStyle.Bold), Brushes.Gray, New PointF(10, 10))
+                Using f = New Font("Arial", 12, FontStyle.Bold)
+                    g.DrawString("No items in this group.", f, Brushes.Gray, New PointF(10, 10))
+                End Using
             End Using
             Me.pbImages.BackgroundImage = bmp
             Me.pbImages.Size = Me.pbImages.BackgroundImage.Size
