@@ -62,6 +62,15 @@ Public Class CircuitTests
         Next
         Assert.True(dark > 20)
         Dim preview As New EquivalentCircuitPreview With {.Provider = provider, .Circuit = "R-(R)(C)"}
+        ' A click on the C (element 2) reports its first parameter, index 2.
+        Dim ele = -1, strPos = -1, firstPar = -1
+        For x = 0 To img.Width - 1 Step 3
+            For y = 0 To img.Height - 1 Step 3
+                If ele <> 2 Then preview.GetElementIndexFromPixelPosition(New Point(x, y), ele, strPos, firstPar)
+            Next
+        Next
+        Assert.Equal(2, ele)
+        Assert.Equal(2, firstPar)
         Using big = preview.GetImage(2.0, Color.Transparent, True)
             Assert.True(big.Width > img.Width)
         End Using

@@ -171,7 +171,7 @@ Public Class EquivalentCircuitPreview
     Public Sub GetElementIndexFromPixelPosition(ByVal Location As Point _
                                                 , ByRef ElementIndex As Integer _
                                                 , ByRef ElementStringPosition As Integer _
-                                                , ByVal FirstRelatedParameterIndex As Integer)
+                                                , ByRef FirstRelatedParameterIndex As Integer)
 
         Dim C As Chain = GetChain(False)
         If C IsNot Nothing Then
@@ -351,7 +351,9 @@ Public Class EquivalentCircuitPreview
                 'show the "NotOK"-sign
                 Dim G As Graphics = Graphics.FromImage(pbPreview.Image)
                 G.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-                G.DrawLine(New Pen(New SolidBrush(Color.Red), width:=4), 0, 0, pbPreview.Image.Width, pbPreview.Image.Height)
+                Using RedBrush As New SolidBrush(Color.Red), RedPen As New Pen(RedBrush, width:=4)
+                    G.DrawLine(RedPen, 0, 0, pbPreview.Image.Width, pbPreview.Image.Height)
+                End Using
                 G.Dispose()
                 pbPreview.Invalidate()
                 Me.lblNoPreviewAvailable.Visible = False
@@ -380,10 +382,8 @@ Public Class EquivalentCircuitPreview
         allEles = C.GetAllElements()
 
         'set selection in the chain
-        For Each i As Integer In SelectedIndizes
-            If i >= 0 AndAlso i < allEles.Count Then
-                allEles(i).IsSelected = True
-            End If
+        For i As Integer = 0 To allEles.Count - 1
+            allEles(i).IsSelected = SelectedIndizes.Contains(i)
         Next
 
         ' The old bitmap is disposed here because it is replaced on every refresh, including each
