@@ -197,7 +197,7 @@ Namespace EquivalentCircuitv2.ExpressionGenerator
                 ' The real and imaginary parts are sigma/sqrt(omega) with opposite signs. Example:
                 ' sigma = 10 and omega = 100 give 1 - 1j.
                 sb.AppendLine($"    __w = 2.*pi().*{FunctionCallFrequencyName};")
-                sb.AppendLine($"    __s = {FunctionCallParametersName}(__pIdx + 1)./sqrt(__w)")
+                sb.AppendLine($"    __s = {FunctionCallParametersName}(__pIdx + 1)./sqrt(__w);")
                 sb.AppendLine($"    __res = __s - I.*__s;")
             Else
                 sb.AppendLine($"    # Implement impedance function!")
