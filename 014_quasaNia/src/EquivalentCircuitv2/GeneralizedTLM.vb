@@ -182,9 +182,10 @@ Namespace EquivalentCircuitv2
                     Me.SubChain = prov.ChainFromString("R")
                     Me.Status = ParamStatus.Zero
                 Else
-                    ' Status is not touched here and keeps its earlier value. False means the
+                    ' Any other string makes the branch Normal. False means the
                     ' provider could not build a chain from s.
                     Me.SubChain = prov.ChainFromString(s)
+                    Me.Status = ParamStatus.Normal
                     Return Not Me.SubChain Is Nothing
                 End If
                 Return True
