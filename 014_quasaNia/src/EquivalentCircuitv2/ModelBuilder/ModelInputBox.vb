@@ -420,8 +420,8 @@ Public Class ModelInputBox
         ' This only filters typed keys. Pasted text bypasses KeyPress and is filtered by
         ' CleanInvalidCharacters on TextChanged.
         Dim ChElems = "()-[],#" ' Additional accepted characters
-        ' Block everything that is not a letter, a digit or defined above
-        If (Not Char.IsLetter(e.KeyChar) AndAlso Not Char.IsDigit(e.KeyChar)) AndAlso Not ChElems.Contains(e.KeyChar) Then
+        ' Block everything that is not a letter, a digit, a control character or defined above
+        If (Not Char.IsLetter(e.KeyChar) AndAlso Not Char.IsDigit(e.KeyChar)) AndAlso Not ChElems.Contains(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) Then
             e.Handled = True
         End If
     End Sub
