@@ -34,9 +34,9 @@ Public Class CategoryName
                 Return 1
             ElseIf Me.Name = UserDefinedName Then
                 'User-defined is always at the end
-                Return -1
-            ElseIf other.Name = UserDefinedName Then
                 Return 1
+            ElseIf other.Name = UserDefinedName Then
+                Return -1
             Else
                 'Sort alphabetically
                 Return Me.Name.CompareTo(DirectCast(obj, CategoryName).Name)
