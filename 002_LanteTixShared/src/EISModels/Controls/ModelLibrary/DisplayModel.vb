@@ -160,8 +160,7 @@ Public Class DisplayModel
             Dim animFactor As Double = timeDeltaMS / animationDurationMS
             animFactor = Math.Max(Math.Min(animFactor, 1.0), 0.0)
             Dim animPortion As Integer = CInt(animFactor * Height)
-            Using attr As New Imaging.ImageAttributes
-                Dim image As Bitmap = My.Resources.ItemOK
+            Using attr As New Imaging.ImageAttributes, image As Bitmap = My.Resources.ItemOK
 
                 'scale checkmark to 16x16
                 Dim imgwidth As Integer = 16
