@@ -29,8 +29,8 @@ Public Class ModelGroupTabpage
     ''' Removes and disposes every tile so the page can be filled again.
     ''' </summary>
     Public Sub ClearControls()
-        For Each ctl As Control In flc.Controls
-            ctl.Dispose()
+        For i As Integer = flc.Controls.Count - 1 To 0 Step -1
+            flc.Controls(i).Dispose()
         Next
         flc.Controls.Clear()
     End Sub
