@@ -78,6 +78,12 @@ Public Class UiTests
             Assert.Equal("R-(R)(P)-W", builder.Model)
         End Using
         IO.File.Delete(builtin)
+        ' A library file that cannot be parsed is kept as it is when a model is added.
+        Dim broken = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".xml")
+        IO.File.WriteAllText(broken, "<?xml version=""1.0""?><SerializedModelLibrary><Models><LibraryModel><M>R</M>")
+        Assert.False(New ModelLibraryLoader(New LibraryFile(broken, True)).AddModel(New LibraryModel With {.Model = "RC", .Group = "G"}))
+        Assert.EndsWith("<M>R</M>", IO.File.ReadAllText(broken))
+        IO.File.Delete(broken)
     End Sub
 
     <Fact>

@@ -93,6 +93,12 @@ Public Class CircuitTests
         Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "q014lib")
         IO.Directory.CreateDirectory(dir)
         Dim builtIn = IO.Path.Combine(dir, "builtin.xml"), user = IO.Path.Combine(dir, "user.xml")
+        ' A library file that cannot be parsed is kept as it is when a model is added.
+        Dim broken = IO.Path.Combine(dir, "broken.xml")
+        IO.File.WriteAllText(broken, "<?xml version=""1.0""?><SerializedModelLibrary><Models><LibraryModel><M>R</M>")
+        Dim loader As New ModelLibrary.ModelLibraryLoader(New ModelLibrary.LibraryFile(broken, True))
+        Assert.False(loader.AddModel(New ModelLibrary.LibraryModel With {.Model = "RC", .Group = "G"}))
+        Assert.EndsWith("<M>R</M>", IO.File.ReadAllText(broken))
         Using f As New Form()
             Dim mb As New ModelBuilder.ModelBuilder()
             f.Controls.Add(mb)

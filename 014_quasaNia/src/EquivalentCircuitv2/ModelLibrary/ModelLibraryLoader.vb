@@ -70,6 +70,9 @@ Public Class ModelLibraryLoader
 
     Public Function AddModel(model As LibraryModel) As Boolean
         Dim [Lib] = LoadLibrary()
+        If Not [Lib].Loaded AndAlso File.Exists(library.Filename) Then
+            Return False
+        End If
         [Lib].Models.Add(model)
         Return Not String.IsNullOrEmpty(SaveModels([Lib].Models))
     End Function
