@@ -84,6 +84,11 @@ Public Class UiTests
         Assert.False(New ModelLibraryLoader(New LibraryFile(broken, True)).AddModel(New LibraryModel With {.Model = "RC", .Group = "G"}))
         Assert.EndsWith("<M>R</M>", IO.File.ReadAllText(broken))
         IO.File.Delete(broken)
+        ' An empty library lists no categories and no rows.
+        Using l As New ModelList
+            l.ShowModels(New List(Of LibraryModel))
+            Assert.Equal(0, Find(Of DataGridView)(l).Rows.Count)
+        End Using
     End Sub
 
     <Fact>

@@ -125,5 +125,10 @@ Public Class CircuitTests
             d.Show()
             Assert.Equal("", provider.CheckForErrors(d.SelectedModel))
         End Using
+        ' An empty library lists no categories and no rows.
+        Using l As New ModelLibrary.ModelList()
+            l.ShowModels(New List(Of ModelLibrary.LibraryModel))
+            Assert.Equal(0, CType(l.Controls.Find("MarkedDGV1", True)(0), DataGridView).Rows.Count)
+        End Using
     End Sub
 End Class

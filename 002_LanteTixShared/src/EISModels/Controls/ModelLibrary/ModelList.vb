@@ -64,12 +64,14 @@ Public Class ModelList
         cbCategory.Items.Clear()
         cbCategory.Items.AddRange(items)
         ' Items.Clear resets the selection to -1, so this always raises SelectedIndexChanged,
-        ' which fills the grid. It needs at least one model, or index 0 is out of range.
-        cbCategory.SelectedIndex = 0
+        ' which fills the grid. With no models nothing is selected and the grid is emptied.
+        If items.Length > 0 Then
+            cbCategory.SelectedIndex = 0
+        End If
     End Sub
 
     Private Sub ShowCurrentCategory()
-        Dim group As String = cbCategory.Items(cbCategory.SelectedIndex).ToString
+        Dim group As String = If(cbCategory.SelectedIndex < 0, "", cbCategory.Items(cbCategory.SelectedIndex).ToString)
         ShowModelGroup(group)
     End Sub
 
