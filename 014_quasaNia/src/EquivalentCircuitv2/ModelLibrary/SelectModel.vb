@@ -41,6 +41,7 @@ Public Class SelectModel
             modelNode.Tag = myModel
         Next
 
+        RemoveHandler Me.tvModels.AfterCheck, AddressOf Me.tvModels_AfterCheck
         AddHandler Me.tvModels.AfterCheck, AddressOf Me.tvModels_AfterCheck
     End Sub
 

@@ -40,6 +40,7 @@ Public Class SelectModel
 
             groupnodes_dict(item.Group).Nodes.Add(item.Model).Tag = item
         Next
+        RemoveHandler tvModels.AfterCheck, AddressOf tvModels_AfterCheck
         AddHandler tvModels.AfterCheck, AddressOf tvModels_AfterCheck
     End Sub
 
