@@ -29,6 +29,9 @@ Public Class CircuitTests
         Dim z = c.Impedance(159.1549, p)
         Assert.Equal(expected.Real, z.Real, 6)
         Assert.Equal(expected.Imaginary, z.Imaginary, 6)
+        ' Two inductive points of 1 mH each: their mean, raised three decades, bounds L at 1 H.
+        Dim inductive As New ImpedanceSpectrum With {.Frequencies = {1000.0, 10000.0}, .ZReal = {1.0, 2.0}, .ZImag = {2 * Math.PI, 20 * Math.PI}}
+        Assert.Equal(1.0, New NonIdealInductor().GetTightLimits(inductive)(1)(0), 9)
     End Sub
 
     <Fact>

@@ -192,7 +192,7 @@ Public Class NonIdealInductor
             Dim BestamImag, BestamReal, BestFreq As New List(Of Double)
             ' Walks back from the last point over at most five points and stops at the first
             ' non-positive imaginary value, so only the trailing positive run is used.
-            For ccount = Spectrum.ZImag.Count - 1 To Spectrum.ZImag.Count - 1 - 4 Step -1
+            For ccount = Spectrum.ZImag.Count - 1 To Math.Max(0, Spectrum.ZImag.Count - 1 - 4) Step -1
                 If Spectrum.ZImag(ccount) <= 0 Then Exit For
                 BestamReal.Add(Spectrum.ZReal(ccount))
                 BestamImag.Add(Spectrum.ZImag(ccount))
@@ -209,7 +209,7 @@ Public Class NonIdealInductor
             'Calculate initial L
             Dim L As Double = 0
             ' Adds Z''/ω for every collected point. Example: Z'' = 6.283 Ω at 1000 Hz adds 0.001
-            ' H. The total then goes into the limits after dividing by 3.
+            ' H. The total then goes into the limits after dividing by the number of points.
             For ccount = 0 To BestamImag.Count - 1
                 L += BestamImag(ccount) / (2 * Math.PI * BestFreq(ccount))
             Next
@@ -218,8 +218,8 @@ Public Class NonIdealInductor
             ' 0.8 and 1.
             Dim slope As Double = quasaNia.telnoVan.Fitting.LinearRegression.GetRegression(BestamReal, BestamImag).Item1
             If Double.IsNaN(slope) Then
-                R(0) = {L / 3 / 1000, 0.8}
-                R(1) = {L / 3 * 1000, 1}
+                R(0) = {L / BestamImag.Count / 1000, 0.8}
+                R(1) = {L / BestamImag.Count * 1000, 1}
             Else
                 ' Converts the slope angle to a fraction of 90°. Example: slope 1 → 45° → alpha
                 ' 0.5. A nearly vertical line gives alpha near 1.
@@ -242,8 +242,8 @@ Public Class NonIdealInductor
                 Dim upperMult As Double = Math.Min(100000, 1000 * mult)
 
                 ' Alpha band is the estimate ±0.3, clipped to [0.3, 1]. Example: 0.95 → [0.65, 1].
-                R(0) = {L / 3 / lowerMult, Math.Max(0.3, alpha - 0.3)}
-                R(1) = {L / 3 * upperMult, Math.Min(1, alpha + 0.3)}
+                R(0) = {L / BestamImag.Count / lowerMult, Math.Max(0.3, alpha - 0.3)}
+                R(1) = {L / BestamImag.Count * upperMult, Math.Min(1, alpha + 0.3)}
             End If
         Else
             R(0) = {0.000000000000001, 0.3}

@@ -201,7 +201,7 @@ Namespace EquivalentCircuitv2
 				Dim ListTmpFrequencies As New List(Of Double)
 				Dim ListTmpZImag As New List(Of Double)
 				' Scans at most the last three points and stops at the first non-positive one.
-				For iz As Integer = Spectrum.ZImag.Count - 1 To Spectrum.ZImag.Count - 1 - 2 Step -1
+				For iz As Integer = Spectrum.ZImag.Count - 1 To Math.Max(0, Spectrum.ZImag.Count - 1 - 2) Step -1
 					If Spectrum.ZImag(iz) > 0 Then
 						ListTmpZImag.Add(Spectrum.ZImag(iz))
 						ListTmpFrequencies.Add(Spectrum.Frequencies(iz))
