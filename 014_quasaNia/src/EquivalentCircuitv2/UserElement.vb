@@ -103,7 +103,7 @@ Namespace EquivalentCircuitv2
 
         ''' <summary>
         ''' The constructor resets the working arrays to the defaults, so the current working names,
-        ''' values and limits are copied over afterwards. The clone shares the delegates and default
+        ''' values, limits and fixed states are copied over afterwards. The clone shares the delegates and default
         ''' arrays with this instance.
         ''' </summary>
         Public Overrides Function Clone() As Object
@@ -122,6 +122,7 @@ Namespace EquivalentCircuitv2
             ParameterValues.CopyTo(NewTmp.ParameterValues, 0)
             LowerLimits.CopyTo(NewTmp.LowerLimits, 0)
             UpperLimits.CopyTo(NewTmp.UpperLimits, 0)
+            FixedStates.CopyTo(NewTmp.FixedStates, 0)
             Return NewTmp
         End Function
 
