@@ -32,6 +32,11 @@ Public Class CircuitTests
         ' Two inductive points of 1 mH each: their mean, raised three decades, bounds L at 1 H.
         Dim inductive As New ImpedanceSpectrum With {.Frequencies = {1000.0, 10000.0}, .ZReal = {1.0, 2.0}, .ZImag = {2 * Math.PI, 20 * Math.PI}}
         Assert.Equal(1.0, New NonIdealInductor().GetTightLimits(inductive)(1)(0), 9)
+        ' An ideal 1 uF capacitor: the capacitance bounds lie three decades either side of 1 uF.
+        Dim capacitive As New ImpedanceSpectrum With {.Frequencies = {10.0, 100.0, 1000.0}, .ZReal = {0.0, 0.0, 0.0}, .ZImag = {-1 / (2 * Math.PI * 0.00001), -1 / (2 * Math.PI * 0.0001), -1 / (2 * Math.PI * 0.001)}}
+        Assert.Equal(0.001, New clsHavriliakNegamiElement().GetTightLimits(capacitive)(1)(0), 9)
+        Assert.Equal(0.001, New clsColeColeElement().GetTightLimits(capacitive)(1)(0), 9)
+        Assert.Equal(0.001, New clsColeDavidsonElement().GetTightLimits(capacitive)(1)(0), 9)
     End Sub
 
     <Fact>

@@ -121,12 +121,11 @@ Namespace EquivalentCircuitv2
         Public Overrides Function GetTightLimits(Spectrum As ImpedanceSpectrum) As Double()()
             Dim DS As Double()() = ImpedanceHelpers.ToCapacitance({Spectrum.Frequencies, Spectrum.ZReal, Spectrum.ZImag})
 
-            ' Max and Min throw on an empty spectrum. A flat DS(1) gives zero for both capacitance
-            ' bounds.
-            Dim CapRange As Double = DS(1).Max - DS(1).Min
-            ' Capacitance bounds lie three decades either side of the spread of DS(1). Tau bounds
-            ' lie three decades beyond 1/(2*pi*f) at the ends of the spectrum: for 1 Hz to 1 MHz,
-            ' tau runs from about 1.6e-10 to 159. Alpha is kept between 0.3 and 1.
+            ' Max and Min throw on an empty spectrum.
+            Dim CapRange As Double = Math.Max(Math.Abs(DS(1).Max), Math.Abs(DS(1).Min))
+            ' Capacitance bounds lie three decades either side of the largest magnitude in DS(1).
+            ' Tau bounds lie three decades beyond 1/(2*pi*f) at the ends of the spectrum: for 1 Hz
+            ' to 1 MHz, tau runs from about 1.6e-10 to 159. Alpha is kept between 0.3 and 1.
             Dim L As Double() = {CapRange / 1000.0, 1 / (Spectrum.Frequencies.Max * 2 * Math.PI) / 1000.0, 0.3}
             ' A zero minimum frequency makes the upper tau bound infinite.
             Dim H As Double() = {CapRange * 1000.0, 1 / (Spectrum.Frequencies.Min * 2 * Math.PI) * 1000.0, 1}
@@ -243,7 +242,7 @@ Namespace EquivalentCircuitv2
         Public Overrides Function GetTightLimits(Spectrum As ImpedanceSpectrum) As Double()()
             Dim DS As Double()() = ImpedanceHelpers.ToCapacitance({Spectrum.Frequencies, Spectrum.ZReal, Spectrum.ZImag})
 
-            Dim CapRange As Double = DS(1).Max - DS(1).Min
+            Dim CapRange As Double = Math.Max(Math.Abs(DS(1).Max), Math.Abs(DS(1).Min))
             Dim L As Double() = {CapRange / 1000.0, 1 / (Spectrum.Frequencies.Max * 2 * Math.PI) / 1000.0, 0.3}
             Dim H As Double() = {CapRange * 1000.0, 1 / (Spectrum.Frequencies.Min * 2 * Math.PI) * 1000.0, 1}
             Return {L, H}

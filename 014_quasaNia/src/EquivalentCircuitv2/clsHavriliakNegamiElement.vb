@@ -122,9 +122,9 @@ Namespace EquivalentCircuitv2
 			' about 1.6e-9 s.
 			Dim MaxTau As Double = (1 / (Spectrum.Frequencies.Max * 2 * Math.PI)) / 1000
 			Dim TightLimits As Double()() = New Double(1)() {}
-			' The capacitance limits lie three decades either side of the spread of the second
-			' array returned by ToCapacitance. If that array is constant, both limits are 0.
-			Dim CapaRange As Double = C_data(1).Max - C_data(1).Min
+			' The capacitance limits lie three decades either side of the largest magnitude in the
+			' second array returned by ToCapacitance.
+			Dim CapaRange As Double = Math.Max(Math.Abs(C_data(1).Max), Math.Abs(C_data(1).Min))
 			' The tight limits narrow alpha and beta to 0.3..1, against 0.15..1 in the standard
 			' limits.
 			TightLimits(0) = {CapaRange / 1000, MaxTau, 0.3, 0.3}
