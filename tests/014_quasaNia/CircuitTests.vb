@@ -37,6 +37,7 @@ Public Class CircuitTests
         Assert.Equal(0.001, New clsHavriliakNegamiElement().GetTightLimits(capacitive)(1)(0), 9)
         Assert.Equal(0.001, New clsColeColeElement().GetTightLimits(capacitive)(1)(0), 9)
         Assert.Equal(0.001, New clsColeDavidsonElement().GetTightLimits(capacitive)(1)(0), 9)
+        Assert.Equal(1.0, New clsInductor().GetTightLimits(inductive)(1)(0), 9)
     End Sub
 
     <Fact>

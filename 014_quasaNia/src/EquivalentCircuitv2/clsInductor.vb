@@ -225,9 +225,9 @@ Namespace EquivalentCircuitv2
 					Dim RangeArray As Double()() = New Double(1)() {}
 					' The lower limit is a single 0.
 					RangeArray(0) = New Double(0) {}
-					' The sum is divided by 3 and raised three decades. Three points of 1e-5 H
+					' The sum is divided by the number of points and raised three decades. Three points of 1e-5 H
 					' give an upper bound of 0.01 H.
-					RangeArray(1) = {(AverageInductor / 3) * 1000}
+					RangeArray(1) = {(AverageInductor / ListTmpZImag.Count) * 1000}
 					Return RangeArray
 				End If
 			Else
