@@ -55,6 +55,21 @@ Namespace EquivalentCircuitv2
             For Each Element In ElementList
                 Dim rect1 As Integer = 0 - CInt(hEle / 2)
                 Dim rect2 As Integer = CInt(hEle / 2)
+                ' A description adds its measured text height to the element's lower extent, as in
+                ' ChainHeight.
+                If Not Element.ElementStyles Is Nothing Then
+                    If Not String.IsNullOrEmpty(Element.ElementStyles.Description) Then
+                        Using bm As New Bitmap(1, 1)
+                            Using gm As Graphics = Graphics.FromImage(bm)
+                                Dim str As New StyledTextRenderer
+                                Using font As New Font(Element.ElementStyles.DescriptionFontName, Element.ElementStyles.DescriptionFontSize * ScalingFactor, Element.ElementStyles.DescriptionFontStyle)
+                                    Dim rcc As RectangleF = str.MeasureStringBounds(gm, Element.ElementStyles.Description, font)
+                                    rect2 += CInt(rcc.Height)
+                                End Using
+                            End Using
+                        End Using
+                    End If
+                End If
                 If iahead Then
                     Dim EleX As Integer = ActX
                     ahead = ahead - Math.Abs(lasteleahead) - dEle - Math.Abs(rect2)
@@ -81,7 +96,7 @@ Namespace EquivalentCircuitv2
                     g.DrawLine(Cablepen, EleX, actahead, EleX + wCable, actahead)
                     EleX += wCable
 
-                    Dim EleRect As New Rectangle(EleX, CInt(actahead - rect2), wEle, hEle)
+                    Dim EleRect As New Rectangle(EleX, CInt(actahead + rect1), wEle, hEle)
                     Element.PaintElement(g, ScalingFactor, EleRect, Cablepen, NameFont, BackBrush)
                     DrawElementDescription(Element, g, ScalingFactor, EleRect)
                     If EleRect.Contains(CheckPoint) Then EleAtPos = EleCounter
