@@ -162,7 +162,7 @@ Public Class frmBuildDebye
 
         'Composite image
         Dim img As New Bitmap(CInt(Math.Ceiling(imgWidth)), CInt(imgAbove + imgBelow))
-        Dim center = img.Height / 2.0
+        Dim center = imgAbove
 
         Using gp As Graphics = Graphics.FromImage(img)
             Dim x As Single = 0
