@@ -205,7 +205,8 @@ Public Class frmEquiCircuitImageExportSettings
   End Sub
 
   Private Sub frmEquiCircuitImageExportSettings_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-    ' Closing only hides the form, so the same instance can be shown again with its settings kept.
+    ' Closing by the user only hides the form, so the same instance can be shown again with its settings kept.
+    If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
     e.Cancel = True
     Me.Hide()
   End Sub
