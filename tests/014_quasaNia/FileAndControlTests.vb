@@ -14,6 +14,7 @@ Public Class FileAndControlTests
         Dim x As Double = 0
         old.SetValueToKeyValue(x, "A", "x")
         Assert.Equal(2.5, x)
+        Assert.Equal({"A", "B"}, New IniFile("[A]" & vbCrLf & "x=1" & vbCrLf & "[B]").Sections)
 
         Dim file = IO.Path.GetTempFileName()
         IO.File.WriteAllText(file, "1" & vbTab & "2,5" & vbTab & "a" & vbCrLf & "3" & vbTab & "4.5" & vbTab & "b" & vbCrLf)

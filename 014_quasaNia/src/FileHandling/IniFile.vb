@@ -169,6 +169,7 @@ Namespace FileHandling
                 Do
                     line = Trim(r.ReadLine)
                 Loop Until (Left(line, 1) = "[" Or r.EndOfStream)
+                If Left(line, 1) <> "[" Then Exit Try
 
                 Do
                     header = ReadHeader(line)
@@ -202,9 +203,14 @@ Namespace FileHandling
                         End If
                     End If
                 Loop Until r.EndOfStream
+                If Left(line, 1) = "[" AndAlso Not secs.ContainsKey(ReadHeader(line)) Then
+                    secs.Add(ReadHeader(line), New Dictionary(Of String, String))
+                End If
                 r.Close()
                 r = Nothing
             Catch
+            Finally
+                If r IsNot Nothing Then r.Close()
             End Try
         End Sub
 
