@@ -30,6 +30,10 @@ Public Class FileAndControlTests
         exp.Columns.AddRange({c1, c2})
         Assert.True(exp.DoExport(file))
         Assert.Equal("Title" & vbCrLf & "f" & vbTab & "Z" & vbCrLf & "1" & vbTab & "9" & vbCrLf & "2" & vbTab & vbCrLf, IO.File.ReadAllText(file))
+        IO.File.WriteAllText(file, "  1  20" & vbCrLf & " 10   2" & vbCrLf)
+        Dim nct As New NumericColTextfile(file, NumericColTextfile.enDelimiter.Whitespace)
+        Assert.Equal(2, nct.Columns.Count)
+        Assert.Equal({1.0, 10.0}, nct.Columns(0).ToArray)
         IO.File.Delete(file)
     End Sub
 

@@ -36,10 +36,8 @@ Public Class ColTextfile
     ''' <summary> Splits this line into columns using the specified delimiter </summary>
     Private Function Split(Line As String) As String()
         If Delimiter = enDelimiter.Whitespace Then
-            ' Leading whitespace gives an empty first field, so " 1 2" splits into {"", "1", "2"}.
-            ' A line of only spaces splits into two empty fields and therefore counts as data, not
-            ' header.
-            Return Regex.Split(Line, "\s+")
+            ' Leading and trailing whitespace is trimmed first, so it yields no empty edge fields.
+            Return Regex.Split(Line.Trim, "\s+")
         ElseIf Delimiter = enDelimiter.Tab Then
             Return Strings.Split(Line, Delimiter:=vbTab)
         ElseIf Delimiter = enDelimiter.Comma Then

@@ -21,9 +21,8 @@ Public Class NumericColTextfile
     ''' <summary> Splits this line into columns using the specified delimiter </summary>
     Private Function Split(Line As String) As String()
         If Delimiter = enDelimiter.Whitespace Then
-            ' Leading whitespace yields an empty first field, which then goes through the numeric
-            ' check like any other field.
-            Return Regex.Split(Line, "\s+")
+            ' Leading and trailing whitespace is trimmed first, so it yields no empty edge fields.
+            Return Regex.Split(Line.Trim, "\s+")
         ElseIf Delimiter = enDelimiter.Tab Then
             Return Strings.Split(Line, Delimiter:=vbTab)
         ElseIf Delimiter = enDelimiter.Comma Then
