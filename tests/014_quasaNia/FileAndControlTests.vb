@@ -22,6 +22,7 @@ Public Class FileAndControlTests
         Assert.Equal({1.0, 3.0}, cols(0))
         Assert.Equal({2.5, 4.5}, cols(1))
         Assert.True(Double.IsNaN(cols(2)(0)))
+        Assert.Empty(TabbedImport.TabbedDataToDouble("a" & vbCrLf & "b", vbTab, 2))
 
         Dim exp As New TabbedExporter.TabbedExporter()
         exp.Header.Add("Title")

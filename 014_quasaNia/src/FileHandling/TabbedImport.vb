@@ -31,7 +31,7 @@ Public Module TabbedImport
                 content.Add(split)
             End If
         Next
-        Dim max As Integer = content.Select(Function(l) l.Length).Max
+        Dim max As Integer = content.Select(Function(l) l.Length).DefaultIfEmpty(0).Max
         Dim ret(max - 1)() As Double
 
         For i As Integer = 0 To max - 1
