@@ -72,6 +72,9 @@ Public Class GeneralNetworking
 			Catch ex As TimeoutException
 				Throw
 			End Try
+			If GotLength = 0 Then
+				Throw New EndOfStreamException("Stream closed before line end")
+			End If
 			Result.Add(buffer(0))
 			GotLength = Result.Count
 			' Compare only once as many bytes as the terminator are collected. For example, with
