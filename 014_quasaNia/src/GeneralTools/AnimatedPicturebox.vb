@@ -30,6 +30,16 @@ Public Class AnimatedPicturebox
         ImageList.Clear()
         MyBase.Dispose()
     End Sub
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If disposing Then
+            For Each i In ImageList
+                i.Dispose()
+            Next
+            ImageList.Clear()
+            tmr.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
     WithEvents tmr As System.Windows.Forms.Timer
     Public Property Interval As Integer
         Get
@@ -68,7 +78,12 @@ Public Class AnimatedPicturebox
     End Sub
     Public Sub RemoveFrame(index As Integer)
         If ImageList.Count > index Then
+            Dim frame As Image = ImageList(index)
             ImageList.RemoveAt(index)
+            If Me.Image Is frame Then
+                Me.Image = Nothing
+            End If
+            frame.Dispose()
         End If
     End Sub
     Dim imageindex As Integer
@@ -78,7 +93,7 @@ Public Class AnimatedPicturebox
             ' The index advances before display, so after ResetImageList the first tick shows
             ' frame 1. It wraps to 0 at the end of the list.
             imageindex += 1
-            If imageindex = ImageList.Count Then
+            If imageindex >= ImageList.Count Then
                 imageindex = 0
             End If
             Me.Image = ImageList(imageindex)
