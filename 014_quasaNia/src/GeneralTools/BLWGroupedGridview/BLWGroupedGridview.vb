@@ -181,8 +181,11 @@ Public Class BLWGroupedGridview(Of T)
         Me.Items.RaiseListChangedEvents = False
         For Each item In Items
             Try
-                Me.Items.Remove(item)
+                If Not Me.Items.Remove(item) Then Throw New ItemNotFoundException
             Catch ex As Exception
+                Me.Items.RaiseListChangedEvents = True
+                Me.Items.ResetBindings()
+                UpdateGroups()
                 Throw New ItemNotFoundException
             End Try
         Next
