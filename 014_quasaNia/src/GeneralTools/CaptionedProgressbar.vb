@@ -49,17 +49,17 @@ Public Class CaptionedProgressbar
             ProgressBarRenderer.DrawHorizontalBar(g, Rect)
             ' Moves the chunks inside the frame that DrawHorizontalBar draws.
             Rect.Inflate(-3, -3)
-            If Value > 0 Then
-                ' The fill width is Value/Maximum of the inner width. For example, Value 30 with
-                ' Maximum 120 on a width of 200 gives 50 px.
-                Dim progressRect As New Rectangle(Rect.X, Rect.Y, CInt((CSng(Value) / Maximum * Rect.Width)), Rect.Height)
+            If Value > Minimum Then
+                ' The fill width is (Value - Minimum)/(Maximum - Minimum) of the inner width. For example, Value 30 with
+                ' Minimum 0 and Maximum 120 on a width of 200 gives 50 px.
+                Dim progressRect As New Rectangle(Rect.X, Rect.Y, CInt((CSng(Value - Minimum) / (Maximum - Minimum) * Rect.Width)), Rect.Height)
                 ProgressBarRenderer.DrawHorizontalChunks(g, progressRect)
             End If
         Else
             ' Without visual styles, a plain green fill is used inside a 1 px inset.
             Rect.Inflate(-1, -1)
-            If Value > 0 Then
-                Dim progressRect As New Rectangle(Rect.X, Rect.Y, CInt((CSng(Value) / Maximum * Rect.Width)), Rect.Height)
+            If Value > Minimum Then
+                Dim progressRect As New Rectangle(Rect.X, Rect.Y, CInt((CSng(Value - Minimum) / (Maximum - Minimum) * Rect.Width)), Rect.Height)
                 Using Brush As New SolidBrush(Color.ForestGreen)
                     g.FillRectangle(Brush, progressRect)
                 End Using
