@@ -80,6 +80,14 @@ Public Class CheckedCombobox
         Return CInt(DPIScale * initial)
     End Function
 
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If disposing Then
+            If DropDown IsNot Nothing Then DropDown.Dispose()
+            If list IsNot Nothing Then list.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
     Private Sub SetupDropdown()
         ' Keeps the hosted list from being shrunk below its configured size inside the drop-down.
         list.MinimumSize = list.Size
@@ -91,7 +99,7 @@ Public Class CheckedCombobox
     End Sub
     Private Sub SetupList()
         list = New CheckedListBox With {
-            .MaximumSize = New Size(0, 150),
+            .MaximumSize = New Size(0, GetScaledSize(150)),
             .Width = GetScaledSize(200),
             .Height = GetScaledSize(150)
         }
