@@ -16,7 +16,7 @@ Public MustInherit Class EnumComboBox(Of T As {Structure})
     Public Overloads Property Items() As ComboBox.ObjectCollection
         Get
             ' Built fresh from idxItems on every read; assignments to Items are ignored.
-            Dim col As New ComboBox.ObjectCollection(Me)
+            Dim col As New ComboBox.ObjectCollection(New ComboBox())
             For Each v As T In idxItems.Values
                 col.Add(DisplayName(v))
             Next
