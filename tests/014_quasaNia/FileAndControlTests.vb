@@ -53,6 +53,9 @@ Public Class FileAndControlTests
         nib.Value = 7
         Assert.Equal("7", nib.Text)
         Assert.Equal(7, nib.IntValue)
+        Dim nib2 As New CustomControls.NumericInputBoxV2 With {.UseInvariantCulture = True}
+        nib2.Text = "1,234.5"
+        Assert.Equal(1234.5, nib2.Value)
     End Sub
 
     <Fact>

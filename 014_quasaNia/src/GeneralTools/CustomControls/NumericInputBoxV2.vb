@@ -134,7 +134,7 @@ Namespace GeneralTools.CustomControls
 
             Dim c As CultureInfo = GetCulture()
 
-            If Double.TryParse(Text, NumberStyles.Float, c, returnValue) = False OrElse returnValue < Minimum OrElse returnValue > Maximum Then
+            If Double.TryParse(Text, NumberStyles.Float Or NumberStyles.AllowThousands, c, returnValue) = False OrElse returnValue < Minimum OrElse returnValue > Maximum Then
                 If UseValueFallback Then
                     value = Minimum
                 Else
