@@ -161,6 +161,7 @@ Public Class DoublebufferedListView
                         m)
             End Select
         Catch
+            Throw
         End Try
 
 
