@@ -236,15 +236,18 @@ Public Class GroupsDatagridView(Of T As {Class, IGroup})
                 ' they are written to temp files named with TemporaryFileDropPrefix.
                 Dim filenames = iwantedue.Windows.Forms.OutlookDataObject.GetTempFilesnamesFromDropEvent(e, TemporaryFileDropPrefix)
                 If filenames.Count > 0 Then
-                    RaiseEvent FilesDropped(Me, filenames.ToArray)
-                    ' The temp files are deleted as soon as FilesDropped returns, so handlers must
-                    ' read or copy them inside the event.
-                    For Each fn In filenames
-                        IO.File.Delete(fn)
-                    Next
+                    Try
+                        RaiseEvent FilesDropped(Me, filenames.ToArray)
+                    Finally
+                        ' The temp files are deleted as soon as FilesDropped returns, so handlers must
+                        ' read or copy them inside the event.
+                        For Each fn In filenames
+                            IO.File.Delete(fn)
+                        Next
+                    End Try
                 End If
             Catch ex As Exception
-
+                MessageBox.Show(Me, "The dropped files could not be processed: " & ex.Message)
             End Try
         End If
     End Sub
@@ -299,6 +302,7 @@ Public Class GroupsDatagridView(Of T As {Class, IGroup})
 
     Public Property Items As BindingList(Of T)
         Set(value As BindingList(Of T))
+            If _Items IsNot Nothing Then RemoveHandler _Items.ListChanged, AddressOf Items_ListChanged
             _Items = value
             ' Removing first keeps a single subscription when the same list is assigned again.
             RemoveHandler _Items.ListChanged, AddressOf Items_ListChanged
@@ -569,6 +573,7 @@ Public Class GroupsDatagridView(Of T As {Class, IGroup})
     ''' </summary>
     Private Function CompareGroups(x As String, y As String) As Integer
         ' the FirstGroup, if set, always goes first.
+        If x = y Then Return 0
         If Not String.IsNullOrEmpty(FirstGroup) Then
             If x = FirstGroup Then Return -1
             If y = FirstGroup Then Return 1
@@ -707,7 +712,9 @@ Public Class GroupsDatagridView(Of T As {Class, IGroup})
             RaiseEvent ItemGroupChanged(Me, New ItemGroupChangedEventArgs With {.Item = Item})
         ElseIf e.ListChangedType = ListChangedType.ItemAdded Or e.ListChangedType = ListChangedType.ItemDeleted Then
             UpdateGroups()
-            If e.NewIndex > 0 AndAlso Items.Count > e.NewIndex Then
+            If e.ListChangedType = ListChangedType.ItemDeleted Then
+                If ShownItems.Any(Function(i) Not Items.Contains(i)) Then ChangeGroup(_CurrentGroup)
+            ElseIf e.NewIndex >= 0 AndAlso Items.Count > e.NewIndex Then
                 If Items.Item(e.NewIndex) IsNot Nothing Then
                     If Items(e.NewIndex).Group = _CurrentGroup Then
                         ChangeGroup(_CurrentGroup)
@@ -1170,14 +1177,16 @@ Public Class GroupsDatagridView(Of T As {Class, IGroup})
 #End Region
 
     ''' <summary>
-    ''' The query runs on a thread-pool thread and reads _Items from there.
+    ''' The query runs on a thread-pool thread over a copy of _Items taken on the calling thread.
     ''' </summary>
     Public Async Function GetGroupNamesAsync() As Task(Of List(Of String))
-        Return Await Task.Run(Function() (From i In _Items Select i.Group).Distinct.ToList)
+        Dim snapshot = _Items.ToList
+        Return Await Task.Run(Function() (From i In snapshot Select i.Group).Distinct.ToList)
     End Function
 
     Public Async Function GetItemsFromGroupAsync(Group As String) As Task(Of List(Of T))
-        Return Await Task.Run(Function() ItemsFromGroup(Group))
+        Dim snapshot = If(Items Is Nothing OrElse Group Is Nothing, New List(Of T), Items.ToList)
+        Return Await Task.Run(Function() (From i In snapshot Where i IsNot Nothing AndAlso i.Group = Group).ToList)
     End Function
 End Class
 End Namespace
