@@ -87,4 +87,27 @@ Public Class FileAndControlTests
         Next
         IO.File.Delete(file)
     End Sub
+
+    <Fact>
+    Public Sub JobQueueRunsOnAfterAFailedJobAndRestartsAfterStopAfterComplete()
+        Dim results As New Concurrent.BlockingCollection(Of Integer)
+        Dim r As Integer
+        Using q As New JobQueue(Of Integer, Integer)(Function(i)
+                                                         If i = 1 Then Throw New InvalidOperationException()
+                                                         Return i
+                                                     End Function) With {.MaximumConcurrentThreads = 1, .ResultHandler = Sub(v) results.Add(v)}
+            q.AddJob(1) : q.AddJob(2) : q.Start()
+            Assert.True(results.TryTake(r, 5000))
+            Assert.Equal(2, r)
+            q.Pause() : q.Start() : q.AddJob(4)
+            Assert.True(results.TryTake(r, 5000))
+            Assert.Equal(4, r)
+            Dim stopped As New Threading.ManualResetEvent(False)
+            q.StopAfterComplete(stopped)
+            Assert.True(stopped.WaitOne(5000))
+            q.AddJob(3) : q.Start()
+            Assert.True(results.TryTake(r, 5000))
+            Assert.Equal(3, r)
+        End Using
+    End Sub
 End Class

@@ -56,6 +56,7 @@ Public Class JobQueue(Of TJob, TResult)
         QueueWaitHandle.Set()
     End Sub
     Private _IsRunning As Boolean = False
+    Private RunTask As System.Threading.Tasks.Task
     ReadOnly Property IsRunning As Boolean
         Get
             Return _IsRunning
@@ -71,6 +72,7 @@ Public Class JobQueue(Of TJob, TResult)
                 If DoStopAfterCompleteWaitHandle IsNot Nothing Then
                     SyncLock DoStopAfterCompleteWaitHandle
                         If DoStopAfterComplete = True AndAlso Jobs.Count = 0 Then
+                            _IsRunning = False
                             DoStopAfterCompleteWaitHandle.Set()
                             Return
                         End If
@@ -87,9 +89,9 @@ Public Class JobQueue(Of TJob, TResult)
 
                 ' The handle is auto-reset, so each finished job releases this wait once. Pause,
                 ' Stop and Dispose also set it so the loop can reach the cancellation check.
-                If CurrentActiveJobs >= MaximumConcurrentThreads Then
+                Do While CurrentActiveJobs >= MaximumConcurrentThreads AndAlso Not TokenSource.IsCancellationRequested
                     MaxThreadsWaitHandle.WaitOne()
-                End If
+                Loop
 
                 ' Without this check, a paused or stopped queue would start one more job after
                 ' being woken.
@@ -99,6 +101,9 @@ Public Class JobQueue(Of TJob, TResult)
 
                 Dim CurrentJob As TJob
                 SyncLock AddJobSynclock
+                    If Jobs.Count = 0 Then
+                        Exit Do
+                    End If
                     CurrentJob = Jobs.Dequeue
 
                 End SyncLock
@@ -129,14 +134,16 @@ Public Class JobQueue(Of TJob, TResult)
     ''' </summary>
     Private Sub JobCompleted(ByVal JobTask As System.Threading.Tasks.Task(Of TResult))
 
-        If ResultHandler IsNot Nothing Then
-            ResultHandler(JobTask.Result)
-        End If
+        Try
+            If ResultHandler IsNot Nothing Then
+                ResultHandler(JobTask.Result)
+            End If
+        Finally
+            Threading.Interlocked.Decrement(CurrentActiveJobs)
 
-        Threading.Interlocked.Decrement(CurrentActiveJobs)
-
-        ' Wakes the run loop if it is waiting at the thread cap.
-        MaxThreadsWaitHandle.Set()
+            ' Wakes the run loop if it is waiting at the thread cap.
+            MaxThreadsWaitHandle.Set()
+        End Try
 
     End Sub
     ''' <summary>
@@ -156,6 +163,9 @@ Public Class JobQueue(Of TJob, TResult)
     ''' new loop early.
     ''' </summary>
     Sub Start()
+        ' After Pause or Stop the old loop may still be winding down; waiting for it lets this
+        ' Start run the queue instead of being ignored.
+        If IsRunning AndAlso TokenSource.IsCancellationRequested Then RunTask.Wait()
         If IsRunning = False Then
 
             If JobHandler Is Nothing Then
@@ -166,7 +176,8 @@ Public Class JobQueue(Of TJob, TResult)
             QueueWaitHandle.Reset()
             MaxThreadsWaitHandle.Reset()
 
-            System.Threading.Tasks.Task.Run(Sub() Run())
+            _IsRunning = True
+            RunTask = System.Threading.Tasks.Task.Run(Sub() Run())
 
         End If
     End Sub
@@ -190,7 +201,9 @@ Public Class JobQueue(Of TJob, TResult)
             MaxThreadsWaitHandle.Set()
 
             ' Unlike Pause, Stop discards every job not yet started.
-            Jobs.Clear()
+            SyncLock AddJobSynclock
+                Jobs.Clear()
+            End SyncLock
         End If
     End Sub
     Sub New()
