@@ -16,6 +16,20 @@ Public Class ProcessorLoadDiagram
         tmrUpdate.Stop()
     End Sub
 
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If disposing Then
+            If tmrUpdate IsNot Nothing Then
+                tmrUpdate.Stop()
+                tmrUpdate.Dispose()
+            End If
+            If cpuCounter IsNot Nothing Then
+                cpuCounter.Dispose()
+                cpuCounter = Nothing
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
     Private _TimeSteps As Integer
     Public Property TimeSteps As Integer
         Get
