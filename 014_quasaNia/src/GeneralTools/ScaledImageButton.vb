@@ -118,7 +118,7 @@ Public Class ScaledImageButton
                     ' unchanged.
                     Dim matrix()() As Single = {New Single() {0.3F, 0.3F, 0.3F, 0, 0},
                                                 New Single() {0.59F, 0.59F, 0.59F, 0, 0},
-                                                New Single() {0.11F, 0.11F, 0.1F, 0, 0},
+                                                New Single() {0.11F, 0.11F, 0.11F, 0, 0},
                                                 New Single() {0, 0, 0, 1, 0},
                                                 New Single() {0, 0, 0, 0, 1}}
                     Using atr As New System.Drawing.Imaging.ImageAttributes()
