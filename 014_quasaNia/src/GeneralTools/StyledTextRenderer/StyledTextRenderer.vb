@@ -187,14 +187,14 @@ Namespace GeneralTools.StyledTextRenderer
         End Function
 
         ''' <summary>
-        ''' Lines here are separated by CR LF. Null or empty text gives an empty rectangle.
+        ''' Lines here are separated by LF. Null or empty text gives an empty rectangle.
         ''' </summary>
         Public Function MeasureStringBounds(g As Graphics, Text As String, Font As Font, Location As PointF) As RectangleF
             If String.IsNullOrEmpty(Text) Then
                 Return New RectangleF(0, 0, 0, 0)
             End If
 
-            Dim Lines() As String = Split(Text, vbCrLf)
+            Dim Lines() As String = Split(Text, vbLf)
 
 
             If Lines.Count = 1 Then
@@ -214,7 +214,7 @@ Namespace GeneralTools.StyledTextRenderer
                         lr = New RectangleF(Location.X + rec.Left, Location.Y + rec.Top, rec.Width, rec.Height)
                     Else
                         ' Heights add up line by line, and the width keeps the widest line.
-                        lr = New RectangleF(lr.Left, lr.Top, Math.Max(lr.Width, rec.Width - rec.Left), lr.Height + rec.Height)
+                        lr = New RectangleF(lr.Left, lr.Top, Math.Max(lr.Width, rec.Width), lr.Height + rec.Height)
                     End If
 
                     Offset = New PointF(Location.X, Offset.Y + rec.Height)
@@ -260,7 +260,7 @@ Namespace GeneralTools.StyledTextRenderer
             Dim miny As Single = Single.PositiveInfinity
             Dim maxy As Single = Single.NegativeInfinity
 
-            ' Only a backslash before ")" is dropped here. That ")" then fails the stop test
+            ' A backslash before "(" or ")" is dropped here. A ")" then fails the stop test
             ' because of the backslash, and is buffered.
             While index < length
                 If chars(index) = "\" AndAlso index < length - 2 AndAlso Me.Tags.Contains(chars(index) & chars(index + 1)) AndAlso chars(index + 2) = "(" Then
@@ -285,9 +285,9 @@ Namespace GeneralTools.StyledTextRenderer
 
                     index += 1
 
-                ElseIf chars(index) = "\" AndAlso index < length - 1 AndAlso chars(index + 1) = ")" Then
+                ElseIf chars(index) = "\" AndAlso index < length - 1 AndAlso (chars(index + 1) = ")" OrElse chars(index + 1) = "(") Then
 
-                    'escape closing
+                    'escape
                     index += 1
 
                 Else

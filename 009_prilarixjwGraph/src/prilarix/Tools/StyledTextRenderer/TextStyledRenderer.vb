@@ -207,8 +207,8 @@ Public Class TextStyledRenderer
                 Dim Tag = StyleStack.Pop
                 StopTagAction(Tag)
                 i += 1
-            ElseIf chars(i) = "\" AndAlso i < l - 1 AndAlso chars(i + 1) = ")" Then
-                'escaped )
+            ElseIf chars(i) = "\" AndAlso i < l - 1 AndAlso (chars(i + 1) = ")" OrElse chars(i + 1) = "(") Then
+                'escaped ( or )
                 i += 1
             Else
                 sb.Append(chars(i))
