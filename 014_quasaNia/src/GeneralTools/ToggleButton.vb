@@ -80,7 +80,7 @@ Namespace GeneralTools
         ''' the image draws at its pixel size.
         ''' </summary>
         Private Sub DrawImageColorMapped(g As Graphics, location As Point, image As Image)
-            Dim imgattr As New ImageAttributes()
+            Using imgattr As New ImageAttributes()
             Dim r(1) As ColorMap
 
             r(0) = New ColorMap()
@@ -93,6 +93,7 @@ Namespace GeneralTools
             imgattr.SetRemapTable(r)
             Dim rc As Rectangle = New Rectangle(0, 0, image.Width, image.Height)
             g.DrawImage(image, {location, New Point(location.X + image.Width, location.Y), New Point(location.X, location.Y + image.Height)}, rc, GraphicsUnit.Pixel, imgattr)
+            End Using
         End Sub
         Protected Overrides Sub OnMouseEnter(e As EventArgs)
             MyBase.OnMouseEnter(e)
