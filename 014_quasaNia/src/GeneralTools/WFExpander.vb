@@ -229,7 +229,7 @@ Namespace GeneralTools
                 e.Graphics.SmoothingMode = SmoothingMode.AntiAlias
                 Dim ButtonSize As Integer = CInt(12.0F * e.Graphics.DpiX / 96.0)
 
-                Dim btnRect As New Rectangle(ButtonX, 0, ButtonX + ButtonSize, ButtonSize)
+                Dim btnRect As New Rectangle(ButtonX, 0, ButtonSize, ButtonSize)
 
                 Using fill As New SolidBrush(BorderColor)
                     e.Graphics.FillRectangle(fill, btnRect)
@@ -287,6 +287,15 @@ Namespace GeneralTools
             IsExpanded = True
         End Sub
 
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing AndAlso Not IsExpanded AndAlso ControlBuffer IsNot Nothing Then
+                For Each ctl As Control In ControlBuffer
+                    ctl.Dispose()
+                Next
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
+
         Private ControlBuffer As List(Of Control)
         Private VisibleStates As Dictionary(Of Control, Boolean)
 
@@ -322,7 +331,7 @@ Namespace GeneralTools
         Private Sub WFExpander_ControlAdded(sender As Object, e As ControlEventArgs) Handles MyBase.ControlAdded
             ' A control added while collapsed goes straight into the buffer, so it appears on the
             ' next expand.
-            If Not IsExpanded Then
+            If Not IsExpanded AndAlso Not Me.DesignMode Then
                 ControlBuffer.Add(e.Control)
                 Controls.Remove(e.Control)
             End If
