@@ -57,6 +57,7 @@ Public Class jwDropDown
             _DataSource = value
             ' Every new data source starts at the first item, or at -1 when the list is empty.
             SelectedIndex = 0
+            Invalidate()
         End Set
     End Property
 
@@ -223,7 +224,7 @@ Public Class jwDropDown
                     ' falls back to ToString.
                     Dim prop = Item.GetType.GetProperty(DisplayMember)
                     If prop IsNot Nothing Then
-                        Text = prop.GetValue(Item).ToString
+                        Text = Convert.ToString(prop.GetValue(Item))
                     Else
                         Text = Item.ToString
                     End If
