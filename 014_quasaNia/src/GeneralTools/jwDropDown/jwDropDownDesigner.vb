@@ -8,7 +8,7 @@ Public Class jwDropDownDesigner
     ''' <summary>
     ''' Only horizontal handles are offered, because the control computes its own height.
     ''' </summary>
-    Private Sub New()
+    Public Sub New()
         Me.AutoResizeHandles = True
     End Sub
 
