@@ -36,7 +36,7 @@ Public Class jwDropDown_Dropdown
             Height += row.Height - 2
         Next
         Me.Height = Math.Min(Height + SystemInformation.HorizontalScrollBarHeight, 330)
-        dgvItems.UpdateRowHeightInfo(0, True)
+        If dgvItems.Rows.Count > 0 Then dgvItems.UpdateRowHeightInfo(0, True)
 
         ' The width is the sum of preferred column widths and dividers, plus the scrollbar and
         ' border.
@@ -49,7 +49,7 @@ Public Class jwDropDown_Dropdown
     End Sub
 
     Private Sub dgvItems_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvItems.CellMouseClick
-        RaiseEvent ItemSelected(sender, e)
+        If e.RowIndex >= 0 Then RaiseEvent ItemSelected(sender, e)
     End Sub
 
     ''' <summary>
