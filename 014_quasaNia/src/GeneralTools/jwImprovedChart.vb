@@ -704,12 +704,15 @@ Namespace GeneralTools
         ''' <summary>
         ''' On a linear axis each end moves out by margin times the span, so with DataMargin 5 the
         ''' range 0 to 100 becomes -5 to 105. On a log axis the limits are divided and multiplied by
-        ''' LogBase / 4 whatever DataMargin is, so base 10 turns 1 to 100 into 0.4 to 250.
+        ''' LogBase / 4 whatever DataMargin is, so base 10 turns 1 to 100 into 0.4 to 250. For bases
+        ''' up to 4, where that factor would not exceed 1, LogBase itself is used.
         ''' </summary>
         Private Sub AddMarginToAxis(ByRef minx As Double, ByRef maxx As Double, isLog As Boolean, LogBase As Double, margin As Double)
             If isLog Then
-                minx /= LogBase / 4
-                maxx *= LogBase / 4
+                Dim LogFactor = LogBase / 4
+                If LogFactor <= 1 Then LogFactor = LogBase
+                minx /= LogFactor
+                maxx *= LogFactor
             Else
                 Dim NewMin = minx - Math.Abs((minx - maxx) * margin)
                 Dim NewMax = maxx + Math.Abs((minx - maxx) * margin)
@@ -1146,7 +1149,7 @@ Namespace GeneralTools
                 Y = (Height - ChartBorderBottom) - DYStart * (Logab(e.Item2, Base) - Logab(Yaxis.Minimum, Base))
             Else
                 Dim DyStart = (EHeight) / (Yaxis.Maximum - Yaxis.Minimum)
-                Y = (Height - ChartBorderBottom) - DyStart * Math.Abs(e.Item2 - Yaxis.Minimum)
+                Y = (Height - ChartBorderBottom) - DyStart * (e.Item2 - Yaxis.Minimum)
             End If
 
             Return New Tuple(Of Double, Double)(X, Y)
@@ -1846,6 +1849,7 @@ Namespace GeneralTools
                 ' turns that nested call into a no-op.
                 If Not isResizing Then
                     isResizing = True
+                    Try
                     ' Keeps at least 10 px of plot in each direction, so the percentage widths
                     ' stay positive.
                     MinimumSize = New Size(ChartBorderLeft + ChartBorderRight + 10, ChartBorderTop + ChartBorderBottom + 10)
@@ -1875,7 +1879,9 @@ Namespace GeneralTools
                         .Legends(0).Position.X = 5
                         .Legends(0).Position.Width = 90
                     End If
-                    isResizing = False
+                    Finally
+                        isResizing = False
+                    End Try
                 End If
             End With
         End Sub
