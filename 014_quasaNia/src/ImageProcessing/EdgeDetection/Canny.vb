@@ -273,12 +273,12 @@ Namespace ImageProcessing.EdgeDetection
                 For y As Integer = 0 To InitialImageSize.Height - 1 'Span
                     If ImageInformation(x)(y).OOB Then Continue For
                     Dim NewValue As Double = 0
-                    Dim i As Integer = 1
+                    Dim i As Integer = Math.Max(x - kernelwidth, 0) - (x - kernelwidth) + 1
                     Dim j As Integer = 1
                     Dim px As PixelContent = ImageInformation(x)(y)
                     ' The window is clipped at the image border, so edge pixels sum fewer terms.
                     For col As Integer = Math.Max(x - kernelwidth, 0) To Math.Min(x + kernelwidth, InitialImageSize.Width - 1)
-                        j = 1
+                        j = Math.Max(y - kernelheight, 0) - (y - kernelheight) + 1
                         For row As Integer = Math.Max(y - kernelheight, 0) To Math.Min(y + kernelheight, InitialImageSize.Height - 1)
                             Dim temp As Double
 
@@ -462,8 +462,8 @@ Namespace ImageProcessing.EdgeDetection
 
                             .SobelX = sobelX
                             .SobelY = sobelY
-                            'don't square below - math says to but sobel effect is unsatisfying
-                            .Sobel = Math.Sqrt((sobelX * sobelX) + (sobelY + sobelY))
+                            'magnitude is the root of the summed squares
+                            .Sobel = Math.Sqrt((sobelX * sobelX) + (sobelY * sobelY))
 
                             Dim angle As Double
                             ' Atan2 returns (-pi, pi]; adding pi shifts it to (0, 2pi]. The zero
@@ -548,7 +548,7 @@ Namespace ImageProcessing.EdgeDetection
                         If Not .OOB Then
                             Dim value As Double = CDbl(.SobelX)
                             Dim grayChannel As Double
-                            grayChannel = (255.0 / (MaxValue - MinValue)) * (value - MinValue)
+                            grayChannel = If(MaxValue > MinValue, (255.0 / (MaxValue - MinValue)) * (value - MinValue), 0.0)
                             Dim col As Color = Color.FromArgb(CInt(grayChannel), CInt(grayChannel), CInt(grayChannel))
                             bm.SetPixel(i, j, col)
                         End If
@@ -580,7 +580,7 @@ Namespace ImageProcessing.EdgeDetection
                         If Not .OOB Then
                             Dim value As Double = CDbl(.SobelY)
                             Dim grayChannel As Double
-                            grayChannel = (255.0 / (MaxValue - MinValue)) * (value - MinValue)
+                            grayChannel = If(MaxValue > MinValue, (255.0 / (MaxValue - MinValue)) * (value - MinValue), 0.0)
                             Dim col As Color = Color.FromArgb(CInt(grayChannel), CInt(grayChannel), CInt(grayChannel))
                             bm.SetPixel(i, j, col)
                         End If
@@ -615,7 +615,7 @@ Namespace ImageProcessing.EdgeDetection
                         If Not .OOB Then
                             Dim value As Double = CDbl(.Sobel)
                             Dim grayChannel As Double
-                            grayChannel = (255.0 / (MaxValue - MinValue)) * (value - MinValue)
+                            grayChannel = If(MaxValue > MinValue, (255.0 / (MaxValue - MinValue)) * (value - MinValue), 0.0)
                             Dim col As Color = Color.FromArgb(CInt(grayChannel), CInt(grayChannel), CInt(grayChannel))
                             If DoColorCode Then
                                 Select Case .Direction
