@@ -65,15 +65,17 @@ Namespace ImageProcessing
 
         Public Sub Draw(g As Graphics, col As Color, width As Integer, DrawCenter As Boolean)
             Using p = New Pen(col, width)
+                Dim state = g.Save()
+                ' The move is prepended to the caller's transform and the rotation is prepended after it,
+                ' so the rotation applies first and the ellipse turns about its own centre rather than
+                ' the image origin.
+                g.TranslateTransform(X, Y)
                 ' Graphics expects degrees, so a RotateAngle of Math.PI / 2 becomes 90.
                 g.RotateTransform(RotateAngle / Math.PI * 180)
-                ' Append applies the move after the rotation, so the ellipse turns about its own
-                ' centre rather than the image origin.
-                g.TranslateTransform(X, Y, Drawing2D.MatrixOrder.Append)
                 g.DrawEllipse(p, CSng(-RadiusA), CSng(-RadiusB), CSng(2 * RadiusA), CSng(2 * RadiusB))
-                ' This clears every transform on g, including any set by the caller, so the centre
-                ' point below lands at untransformed (X, Y).
-                g.ResetTransform()
+                ' This restores the transform set by the caller, so the centre point below lands at
+                ' (X, Y) under that transform.
+                g.Restore(state)
                 If DrawCenter Then
                     ImageTools.DrawPoint(g, X, Y, col)
                 End If
