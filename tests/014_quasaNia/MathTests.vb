@@ -105,6 +105,11 @@ Public Class MathTests
                 Assert.True(pts.All(Function(p) Math.Abs(p.X - 9.5) <= 2 OrElse Math.Abs(p.X - 29.5) <= 2 OrElse Math.Abs(p.Y - 9.5) <= 2 OrElse Math.Abs(p.Y - 29.5) <= 2))
             End Using
         End Using
+        Using b24 As New Bitmap(3, 2, Imaging.PixelFormat.Format24bppRgb)
+            b24.SetPixel(2, 1, Color.Red)
+            Dim pm As New quasaNia.ImageProcessing.PixelManipulator(b24)
+            Assert.Equal(Color.Red.ToArgb(), pm(2, 1).Color.ToArgb())
+        End Using
         Dim a = {5.0, 1, 4, 2, 3}
         quasaNia.MergeSort.modMergeSort.SortDblUp(a)
         Assert.Equal({1.0, 2, 3, 4, 5}, a)

@@ -108,6 +108,7 @@ Namespace ImageProcessing
                 If PixelX = Image.Width Then
                     PixelX = 0
                     PixelY += 1
+                    Value = PixelY * imageData.Stride - Bytes
                 End If
             Next
             Image.UnlockBits(imageData)
