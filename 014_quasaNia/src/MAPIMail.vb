@@ -69,6 +69,7 @@ Public Class MAPIMail
             mapiMsg.noteText = Message
             mapiMsg.recips = RecipTo
             mapiMsg.recipCount = 1
+            mapiMsg.originator = RecipFrom
             ' Flags 1 and 8 are MAPI_LOGON_UI and MAPI_DIALOG, so the user's mail program may
             ' prompt for logon and shows the message for editing instead of sending it silently.
             MAPISendMail(IntPtr.Zero, IntPtr.Zero, mapiMsg, 0 _
