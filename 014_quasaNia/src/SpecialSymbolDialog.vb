@@ -68,6 +68,11 @@ Public Class SpecialSymbolDialog
                         Me.TextBox1.Text += CType(s, PictureBox).Tag.ToString
                     End Sub
 
+                AddHandler pb.Disposed,
+                    Sub(s As Object, e As EventArgs)
+                        bm.Dispose()
+                    End Sub
+
                 flp.Controls.Add(pb)
                 lastPictureBox = pb
             Next
