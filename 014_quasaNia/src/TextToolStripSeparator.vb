@@ -20,11 +20,16 @@ Public Class TextToolStripSeparator
     End Property
 
     Private _SeparatorTextFont As Font
+    Private _OwnSeparatorTextFont As Font
     Public Property SeparatorTextFont As Font
         Get
             Return _SeparatorTextFont
         End Get
         Set(value As Font)
+            If _OwnSeparatorTextFont IsNot Nothing AndAlso value IsNot _OwnSeparatorTextFont Then
+                _OwnSeparatorTextFont.Dispose()
+                _OwnSeparatorTextFont = Nothing
+            End If
             _SeparatorTextFont = value
             Me.Invalidate()
         End Set
@@ -45,8 +50,20 @@ Public Class TextToolStripSeparator
 
         MyBase.New
         ' Each instance gets its own Arial 10 font unless replaced.
-        _SeparatorTextFont = New Font("Arial", 10)
+        _OwnSeparatorTextFont = New Font("Arial", 10)
+        _SeparatorTextFont = _OwnSeparatorTextFont
 
+    End Sub
+
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If disposing AndAlso _OwnSeparatorTextFont IsNot Nothing Then
+            If _SeparatorTextFont Is _OwnSeparatorTextFont Then
+                _SeparatorTextFont = Nothing
+            End If
+            _OwnSeparatorTextFont.Dispose()
+            _OwnSeparatorTextFont = Nothing
+        End If
+        MyBase.Dispose(disposing)
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
