@@ -187,8 +187,8 @@ Public Class Wizard
 
 
     Public Sub UpdateTitles()
-        For Each comp As Control In tlpTitles.Controls
-            comp.Dispose()
+        For i As Integer = tlpTitles.Controls.Count - 1 To 0 Step -1
+            tlpTitles.Controls(i).Dispose()
         Next
 
         tlpTitles.Controls.Clear()
