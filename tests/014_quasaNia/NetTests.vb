@@ -35,6 +35,10 @@ Public Class NetTests
             server.Stop()
             IO.Directory.Delete(dir, True)
         End Try
+        Dim refused As New clsClientFunctions()
+        refused.Connect("127.0.0.1", 1, "jwProgramServer")
+        Assert.False(refused.IsConnected)
+        refused.Dispose()
     End Sub
 
     <Fact>

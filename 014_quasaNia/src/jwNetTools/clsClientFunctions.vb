@@ -250,6 +250,7 @@ Namespace jwNetTools
       ''' <param name="identifier">Type of connection</param>
       ''' <remarks>Use only "jwBenchmark" or "jwProgramServer" as an identifier!</remarks>
       Public Sub Connect(ip As String, port As Integer, identifier As String)
+         If Client IsNot Nothing Then Client.Close()
          Client = New TcpClient()
          Client.ReceiveTimeout = 5000
          Client.SendTimeout = 5000
@@ -344,7 +345,7 @@ Namespace jwNetTools
             If Answer = "Go ahead" Then
                Send(stream, FileKey)
                Answer = ReadAll(stream)
-               If Answer = "NOTFOUND" Then Return False
+               If Answer = "NOTFOUND" OrElse Answer = "" Then Return False
                RemoteChecksum = Answer
                Return True
             Else
@@ -363,7 +364,7 @@ Namespace jwNetTools
             If Answer = "Go ahead" Then
                Send(stream, InfoKey)
                Answer = ReadAll(stream)
-               If Answer = "NOTFOUND" Then Return False
+               If Answer = "NOTFOUND" OrElse Answer = "" Then Return False
                GottenInformation = Answer
                Return True
             Else
@@ -480,7 +481,7 @@ Namespace jwNetTools
       Protected Overridable Sub Dispose(disposing As Boolean)
          If Not Me.disposedValue Then
             If disposing AndAlso Client IsNot Nothing Then
-               Me.Client.GetStream.Close()
+               If _IsConnected AndAlso Client.Connected Then Me.Client.GetStream.Close()
                Client.Close()
             End If
          End If
