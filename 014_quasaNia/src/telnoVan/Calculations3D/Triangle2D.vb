@@ -43,12 +43,14 @@ Namespace telnoVan.Calculations3D
         End Sub
         Private Function FindCenter() As Point2D
             ' The centre is the circumcentre, found by intersecting the perpendicular bisectors of
-            ' AB and BC using their slopes.
-            Dim m_AB As Double = (B.Y - A.Y) / (B.X - A.X)
-            Dim m_BC As Double = (C.Y - B.Y) / (C.X - B.X)
+            ' AB and BC in determinant form.
+            Dim d As Double = 2 * (A.X * (B.Y - C.Y) + B.X * (C.Y - A.Y) + C.X * (A.Y - B.Y))
+            Dim sA As Double = A.X * A.X + A.Y * A.Y
+            Dim sB As Double = B.X * B.X + B.Y * B.Y
+            Dim sC As Double = C.X * C.X + C.Y * C.Y
 
-            Dim c_x As Double = (m_AB * m_BC * (A.Y - C.Y) + m_BC * (A.X + B.X) - m_AB * (B.X + C.X)) / (2 * (m_BC - m_AB))
-            Dim c_y As Double = ((-1 / m_AB) * (c_x - (A.X + B.X) * 0.5)) + ((A.Y + B.Y) * 0.5)
+            Dim c_x As Double = (sA * (B.Y - C.Y) + sB * (C.Y - A.Y) + sC * (A.Y - B.Y)) / d
+            Dim c_y As Double = (sA * (C.X - B.X) + sB * (A.X - C.X) + sC * (B.X - A.X)) / d
             Return New Point2D(c_x, c_y)
         End Function
         Public Function CircumContainsPoint(p As Point2D) As Boolean
