@@ -25,6 +25,10 @@ Public Class MathTests
         Assert.Equal(-Math.Log(2.0E+8), Complex.ASinh(-100000000.0), 10)
         Assert.Equal(0.0, Complex.ATanh(0.0))
         Assert.Equal(Double.NegativeInfinity, Complex.ATanh(New Complex(-1, 0)).Real)
+        Assert.Equal(Math.PI / 2, Complex.ATanh(New Complex(1.0E+200, 0)).Imaginary, 12)
+        Assert.Equal(Math.Log(2.0E+200), Complex.ASinh(New Complex(0, 1.0E+200)).Real, 10)
+        Near(New Complex(0, 0), New Complex(0, 0) ^ New Complex(2, 0))
+        Near(New Complex(0, 0), Complex.Pow(0.0, New Complex(2, 0)))
     End Sub
 
     <Fact>

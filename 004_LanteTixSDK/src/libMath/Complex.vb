@@ -605,8 +605,9 @@ Namespace libMath
         ''' <returns></returns>
         ''' <remarks></remarks>
         Private Shared Function Copysign(ByVal x As Double, ByVal y As Double) As Double
-            ' A zero y returns 0, because Math.Sign(0) is 0. A NaN y makes Math.Sign throw
-            ' ArithmeticException.
+            ' A zero y takes its sign from 1/y, so -0.0 gives -|x| and +0.0 gives |x|. A NaN y
+            ' makes Math.Sign throw ArithmeticException.
+            If y = 0.0 Then Return If(1.0 / y < 0.0, -Math.Abs(x), Math.Abs(x))
             Return Math.Sign(y) * Math.Abs(x)
         End Function
 
@@ -667,7 +668,7 @@ Namespace libMath
             Dim imaginary_part As Double = Math.Abs(A)
 
             ' For large |z|, atanh(z) ≈ 1/z ± i·PI/2, with the sign taken from c.Imaginary. A zero
-            ' c.Imaginary gives 0 through Copysign.
+            ' c.Imaginary gives +PI/2 for +0.0 and -PI/2 for -0.0.
             If (R > rho OrElse imaginary_part > rho) Then
                 R = (1.0R / c).Real
                 I = Copysign(Math.PI / 2.0, A)
@@ -1110,12 +1111,12 @@ Namespace libMath
         ''' <remarks></remarks>
         Public Shared Function Pow(ByVal C1 As Complex, ByVal C2 As Complex) As Complex
             ' With z = r·e^(iθ), w = a + bi and ψ = a·θ + b·ln r, z^w = r^a·e^(-b·θ)·(cos ψ +
-            ' i·sin ψ). Sqrt here is the Double overload. The base must not be zero, because ln 0
-            ' is -Infinity inside psi.
+            ' i·sin ψ). Sqrt here is the Double overload. With a non-real exponent the base must
+            ' not be zero, because ln 0 is -Infinity inside psi.
             Dim modul As Double = Sqrt(C1.re * C1.re + C1.im * C1.im)
             Dim theta As Double = Math.Atan2(C1.im, C1.re)
             Dim aux As Double = Math.Pow(modul, C2.re) * Math.Exp(-C2.im * theta)
-            Dim psi As Double = C2.re * theta + C2.im * Math.Log(modul)
+            Dim psi As Double = C2.re * theta + If(C2.im = 0.0, 0.0, C2.im * Math.Log(modul))
             Return New Complex(aux * Math.Cos(psi), aux * Math.Sin(psi))
         End Function
 
@@ -1155,11 +1156,11 @@ Namespace libMath
                 Return New Complex(1.0R, 0.0R)
             End If
 
-            ' C1 serves as the modulus with angle 0, so it must be positive; a negative C1 makes
+            ' C1 serves as the modulus with angle 0. With a non-real exponent a negative C1 makes
             ' Math.Log return NaN. 2^i gives (cos ln 2, sin ln 2), about (0.7692, 0.6390).
             Dim modul As Double = C1
             Dim aux As Double = Math.Pow(modul, C2.re)
-            Dim psi As Double = C2.im * Math.Log(modul)
+            Dim psi As Double = If(C2.im = 0.0, 0.0, C2.im * Math.Log(modul))
             Return New Complex(aux * Math.Cos(psi), aux * Math.Sin(psi))
         End Function
 
@@ -1258,7 +1259,7 @@ Namespace libMath
             Dim modul As Double = Sqrt(c1.re * c1.re + c1.im * c1.im)
             Dim theta As Double = Math.Atan2(c1.im, c1.re)
             Dim aux As Double = Math.Pow(modul, c2.re) * Math.Exp(-c2.im * theta)
-            Dim psi As Double = c2.re * theta + c2.im * Math.Log(modul)
+            Dim psi As Double = c2.re * theta + If(c2.im = 0.0, 0.0, c2.im * Math.Log(modul))
             Return New Complex(aux * Math.Cos(psi), aux * Math.Sin(psi))
         End Operator
 
@@ -1440,7 +1441,7 @@ Namespace libMath
 
             Dim modul As Double = c1
             Dim aux As Double = Math.Pow(modul, c2.re)
-            Dim psi As Double = c2.im * Math.Log(modul)
+            Dim psi As Double = If(c2.im = 0.0, 0.0, c2.im * Math.Log(modul))
             Return New Complex(aux * Math.Cos(psi), aux * Math.Sin(psi))
         End Operator
 

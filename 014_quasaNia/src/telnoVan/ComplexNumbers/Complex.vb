@@ -320,6 +320,7 @@ Public Structure Complex
     Public Shared Function ASinh(ByVal value As Double) As Double
 
         Dim result As Double
+        If value < 0.0 Then Return -ASinh(-value)
         result = Math.Log(value + Math.Sqrt(value * value + 1.0))
         Return result
     End Function
@@ -340,10 +341,11 @@ Public Structure Complex
         Return result
     End Function
     ''' <summary>
-    ''' Math.Sign returns 0 for a zero y, including -0.0, so the result is then 0, not |x|. A NaN y
+    ''' A zero y takes its sign from 1/y, so -0.0 gives -|x| and +0.0 gives |x|. A NaN y
     ''' makes Math.Sign throw ArithmeticException.
     ''' </summary>
     Private Shared Function Copysign(x As Double, y As Double) As Double
+        If y = 0.0 Then Return If(1.0 / y < 0.0, -Math.Abs(x), Math.Abs(x))
         Return Math.Sign(y) * Math.Abs(x)
     End Function
     Private Shared Function Log1p(x As Double) As Double
@@ -559,12 +561,12 @@ Public Structure Complex
     '
     Public Shared Function Pow(ByVal C1 As Complex, ByVal C2 As Complex) As Complex
         ' z^w = |z|^a·e^(-bθ)·e^(i(aθ + b·ln|z|)), with w = a + bi and θ = Arg z. Sqrt here is the
-        ' Double overload. A zero base makes Math.Log(p) negative infinity, and every part becomes
-        ' NaN.
+        ' Double overload. A zero base with a non-real exponent makes Math.Log(p) negative
+        ' infinity, and every part becomes NaN.
         Dim p As Double = Sqrt(C1.re * C1.re + C1.im * C1.im)
         Dim q As Double = Math.Atan2(C1.im, C1.re)
         Dim s As Double = Math.Pow(p, C2.re) * Math.Exp(-C2.im * q)
-        Dim t As Double = C2.re * q + C2.im * Math.Log(p)
+        Dim t As Double = C2.re * q + If(C2.im = 0.0, 0.0, C2.im * Math.Log(p))
         Return (New Complex(s * Math.Cos(t), s * Math.Sin(t)))
     End Function
     Public Shared Function Pow(ByVal C1 As Complex, ByVal C2 As Double) As Complex
@@ -586,14 +588,14 @@ Public Structure Complex
     Public Shared Function Pow(ByVal C1 As Double, ByVal C2 As Complex) As Complex
 
 
-        ' A base of exactly 1 returns 1 with no rounding. A negative base makes Math.Log NaN, and
-        ' zero gives NaN through 0·(-∞) or the Cos of an infinite angle, so both yield NaN parts.
+        ' A base of exactly 1 returns 1 with no rounding. With a non-real exponent, a negative base
+        ' makes Math.Log NaN and zero gives the Cos of an infinite angle, so both yield NaN parts.
         If C1 = 1 Then
             Return New Complex(1, 0)
         End If
         Dim lnr As Double
         Dim p = C1
-        lnr = Math.Log(p)
+        lnr = If(C2.im = 0.0, 0.0, Math.Log(p))
 
         Return (New Complex(Math.Pow(p, C2.re) * Math.Cos(C2.im * lnr), Math.Pow(p, C2.re) * Math.Sin(C2.im * lnr)))
 
@@ -632,7 +634,7 @@ Public Structure Complex
         Dim p As Double = Sqrt(c1.re * c1.re + c1.im * c1.im)
         Dim q As Double = Math.Atan2(c1.im, c1.re)
         Dim s As Double = Math.Pow(p, c2.re) * Math.Exp(-c2.im * q)
-        Dim t As Double = c2.re * q + c2.im * Math.Log(p)
+        Dim t As Double = c2.re * q + If(c2.im = 0.0, 0.0, c2.im * Math.Log(p))
         Return (New Complex(s * Math.Cos(t), s * Math.Sin(t)))
     End Operator
 
@@ -703,7 +705,7 @@ Public Structure Complex
         End If
         Dim lnr As Double
         Dim p = c1
-        lnr = Math.Log(p)
+        lnr = If(c2.im = 0.0, 0.0, Math.Log(p))
 
         Return (New Complex(Math.Pow(p, c2.re) * Math.Cos(c2.im * lnr), Math.Pow(p, c2.re) * Math.Sin(c2.im * lnr)))
     End Operator
