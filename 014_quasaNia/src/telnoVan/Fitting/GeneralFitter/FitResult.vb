@@ -90,6 +90,7 @@ Namespace telnoVan.Fitting.GeneralFitter
             res.Message = Me.Message
             res.Success = Me.Success
             res.SuccessfulIterations = Me.SuccessfulIterations
+            res.CovarianceMatrix = Me.CovarianceMatrix
 
             Return res
         End Function
