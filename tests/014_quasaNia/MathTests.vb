@@ -58,6 +58,8 @@ Public Class MathTests
         Dim nm As New GeneralFitter.Fitter(TestFunctions.Eckerle4Data(), 1, Nothing, AddressOf TestFunctions.Eckerle4, {1.5, 5, 450}, Nothing, Nothing, 1)
         Dim r2 = nm.FitNM(1.0E-14, 5000, 3)
         Assert.Equal(451.54121844, r2.FitParams(2), 2)
+        nm.SetFixedIndizes(New List(Of Integer) From {0})
+        Assert.Equal(1.5, nm.FitNM(1.0E-14, 5000, 3).FitParams(0))
     End Sub
 
     <Fact>

@@ -92,11 +92,12 @@ Public Class Fitter
         FitToParamDict = GetFixedDictionary(InitialParameters, FixedIndizes)
     End Sub
     ''' <summary>
-    ''' Only the map is rebuilt here; RealParamCount keeps the value set in SetupData.
+    ''' The map and RealParamCount are rebuilt here to match the new fixed list.
     ''' </summary>
     Public Sub SetFixedIndizes(ByVal NewValues As List(Of Integer))
         FixedIndizes = NewValues
         FitToParamDict = GetFixedDictionary(InitialParameters, FixedIndizes)
+        RealParamCount = InitialParameters.Count - If(FixedIndizes Is Nothing, 0, FixedIndizes.Count)
     End Sub
     Public ReadOnly Property LastNelderMeadStats As NelderMeadFitStats
         Get
@@ -202,7 +203,7 @@ Public Class Fitter
         Dim iInitialData As Tuple(Of Double(), List(Of Integer), Double()()) = GetCorrectInitialParameters()
         Dim Output As FitResult
         If Not iInitialData Is Nothing Then
-            ' Nelder-Mead also receives RealParamCount, taken from SetupData.
+            ' Nelder-Mead also receives RealParamCount, taken from SetupData or SetFixedIndizes.
             Output = mFitter.Fit(Data, nIndependentVariables, Weights, FitFunction, iInitialData.Item1, iInitialData.Item2, iInitialData.Item3, Iterations, Restarts, Tolerance, CalculateR2, DataIndexLookUp, FitToParamDict, RealParamCount)
         Else
             Output = mFitter.Fit(Data, nIndependentVariables, Weights, FitFunction, InitialParameters, FixedIndizes, Constraints, Iterations, Restarts, Tolerance, CalculateR2, DataIndexLookUp, FitToParamDict, RealParamCount)
