@@ -199,6 +199,7 @@ Namespace telnoVan.Fitting.GeneralFitter.FittingShared
 
                 For j As Integer = 1 To i
                     a(j, i) = (a(j - 1, i) * fac - a(j - 1, i - 1)) / (fac - 1)
+                    fac = 1.4 * 1.4 * fac
                     errt = Math.Max(Math.Abs(a(j, i) - a(j - 1, i)), Math.Abs(a(j, i) - a(j - 1, i - 1)))
                     If errt <= err Then
                         err = errt
@@ -542,7 +543,7 @@ Namespace telnoVan.Fitting.GeneralFitter.FittingShared
                     'außerhalb oder genau auf der Wand
                     If NewParameters(i) < Constraints(0)(i) Then
                         '[neueparameter] kleiner wand 0, alter größer ----> Schnitt unten
-                        MinimumNewOldi = OldParameters(i) - DeltaInOldMin(i)
+                        MinimumNewOldi = DeltaInOldMin(i)
                     Else
                         '[neueparameter] größer wand 1, alter weniger ---> Schnitt mit Wand 1
                         MinimumNewOldi = DeltaInOldMax(i)
