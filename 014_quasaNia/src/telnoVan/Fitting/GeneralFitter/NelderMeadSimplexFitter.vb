@@ -325,7 +325,7 @@ Public Class NelderMeadSimplexFitter
         ' Convergence is reached when the population standard deviation of the vertex errors,
         ' relative to their mean, falls below Tolerance. For errors 0.9, 1.0 and 1.1 the mean is
         ' 1.0, the deviation is about 0.0816 and the ratio is about 0.0816.
-        If ((Math.Sqrt(DistFromMean / fqses.Count)) / MeanFQS) < Tolerance Then
+        If (DistFromMean = 0 AndAlso MeanFQS = 0) OrElse ((Math.Sqrt(DistFromMean / fqses.Count)) / MeanFQS) < Tolerance Then
             Return True
         Else
             Return False
@@ -408,7 +408,7 @@ Public Class NelderMeadSimplexFitter
                 If HasConstrains Then
                     ' A vertex outside a bound is moved just inside it. A lower bound of 2 gives
                     ' 2.1, and an upper bound of 10 gives about 9.524.
-                    If NewSimplex(i)(i - 1) < constrains(0)(FitToParam(i - 1)) Then NewSimplex(i)(i - 1) = constrains(0)(FitToParam(i - 1)) * Dist
+                    If NewSimplex(i)(i - 1) < constrains(0)(FitToParam(i - 1)) Then NewSimplex(i)(i - 1) = constrains(0)(FitToParam(i - 1)) + Math.Abs(constrains(0)(FitToParam(i - 1))) * (Dist - 1)
                     If NewSimplex(i)(i - 1) > constrains(1)(FitToParam(i - 1)) Then NewSimplex(i)(i - 1) = constrains(1)(FitToParam(i - 1)) / Dist
                 End If
             End If
