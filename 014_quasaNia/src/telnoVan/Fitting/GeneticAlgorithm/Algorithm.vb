@@ -177,7 +177,7 @@ Namespace telnoVan.Fitting.GeneticAlgorithm
                                                                    End Function).Count > 0
       ' AlgorithmStopped is raised before the exception so listeners learn of the stop even on
       ' failure.
-      If impossible >= 10 Then
+      If Not Population.Individuals.Any(Function(d) Not Double.IsInfinity(d.Fitness) AndAlso Not Double.IsNaN(d.Fitness)) Then
         RaiseEvent AlgorithmStopped(Me, New EventArgs())
         Throw New InvalidOperationException("A valid population could not be created after 10 tries.")
       End If
@@ -630,8 +630,8 @@ Namespace telnoVan.Fitting.GeneticAlgorithm
         indiv1genes(1) = indiv2.Genes(1)
         indiv2genes(1) = indiv1.Genes(1)
       Else
-        Dim breakpoint1 As Integer = quasaNia.GeneralTools.StaticRandom.Next(1, Math.Min(indiv1.Genecount - 2, 2))
-        Dim breakpoint2 As Integer = quasaNia.GeneralTools.StaticRandom.Next(breakpoint1 + 1, Math.Min(indiv1.Genecount, breakpoint1 + 2))
+        Dim breakpoint1 As Integer = quasaNia.GeneralTools.StaticRandom.Next(0, indiv1.Genecount - 1)
+        Dim breakpoint2 As Integer = quasaNia.GeneralTools.StaticRandom.Next(breakpoint1 + 1, indiv1.Genecount)
 
         For n As Integer = 0 To indiv1.Genecount - 1
           ' swaps into individual 1
