@@ -76,6 +76,11 @@ Public Class MathTests
         gf.CancellationFunction = Function(a) a.GenerationCount >= 500
         gf.StartEvolution()
         Assert.InRange(gf.BestIndividual.Fitness, 0, 0.5)
+        ' An earthquake on a population whose every fitness is NaN keeps its size.
+        Dim nanPop As New GeneticAlgorithmFree.Population(Of Double)(gf, 4)
+        nanPop.Individuals.ForEach(Sub(ind) ind.Fitness = Double.NaN)
+        nanPop.Earthquake(gf)
+        Assert.Equal(4, nanPop.Size)
 
         Dim cs As New CuckooSearch.CuckooSearch With {.MaxGenerations = 500}
         cs.FitnessFunction = Function(g) -((g(0) - 3) ^ 2 + (g(1) + 1) ^ 2)

@@ -88,8 +88,8 @@ Namespace telnoVan.Fitting.GeneticAlgorithm
             Dim N = Size
             Individuals.Clear()
 
-            Individuals.Add(fittest)
-            For i = 1 To N - 1
+            If fittest IsNot Nothing Then Individuals.Add(fittest)
+            For i = Individuals.Count + 1 To N
                 Individuals.Add(Individual.Create(Algorithm, token))
             Next
 

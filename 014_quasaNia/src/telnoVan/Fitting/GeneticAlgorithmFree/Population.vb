@@ -53,11 +53,11 @@ Public Class Population(Of T)
    ''' </summary>
    Public Sub Earthquake(ByVal Algorithm As Algorithm(Of T))
       ' Retain the best individual; mutate the others
-      Dim BestIndiv As New Individual(Of T)(GetFittest.Genes.Clone)
+      Dim fittest = GetFittest()
       Dim eq_count = Size
       Individuals.Clear()
-      Individuals.Add(BestIndiv)
-      For ii As Integer = 1 To eq_count - 1
+      If fittest IsNot Nothing Then Individuals.Add(New Individual(Of T)(fittest.Genes.Clone))
+      For ii As Integer = Individuals.Count + 1 To eq_count
          Individuals.Add(Individual(Of T).Create(Algorithm))
       Next
    End Sub
