@@ -56,7 +56,7 @@ Public Class Algorithm(Of T)
          End If
       Loop
       ' AlgorithmStopped is raised before throwing, so subscribers see the stop on this path too.
-      If nn >= 10 Then
+      If nn >= 10 AndAlso (From d In Population.Individuals Where Not Double.IsInfinity(d.Fitness) AndAlso Not Double.IsNaN(d.Fitness)).Count = 0 Then
          ' Something is probably wrong with the fitness function
          RaiseEvent AlgorithmStopped(Me, New EventArgs())
          Throw New Exception("A valid population could not be created after 10 tries.")
@@ -159,7 +159,7 @@ Public Class Algorithm(Of T)
    ''' </summary>
    Public ReadOnly Property AverageGenerationTime() As Double
       Get
-         If times Is Nothing Then Return 0
+         If times Is Nothing OrElse times.Count = 0 Then Return 0
          Return times.Average
       End Get
    End Property
