@@ -122,7 +122,7 @@ Public Class clsNelderMeadSimplexFunct
                 ' worst.
                 If tempFQS < SecWorstFQS AndAlso BestFQS <= tempFQS Then
                     'Best aus deutschem Video
-                    simplex = tempSimplex
+                    tempSimplex(WorstInd).CopyTo(simplex(WorstInd), 0)
                     FQSes(WorstInd) = tempFQS
                 ElseIf tempFQS < BestFQS Then
                     'Best aus deutschem video
@@ -131,13 +131,13 @@ Public Class clsNelderMeadSimplexFunct
                     ' lower of the two is kept.
                     Dim tempFQS1 As Double = funct(tempSimplex1(WorstInd))
                     If tempFQS1 < tempFQS Then
-                        ' Assignment shares tempSimplex1's arrays instead of copying them, so
-                        ' simplex and the temp simplex point to the same storage afterwards. The
-                        ' same holds for the other temp assignments.
-                        simplex = tempSimplex1
+                        ' Only the changed vertex is copied into simplex, so simplex keeps its own
+                        ' storage apart from the temp simplex. The same holds for the other temp
+                        ' assignments.
+                        tempSimplex1(WorstInd).CopyTo(simplex(WorstInd), 0)
                         FQSes(WorstInd) = tempFQS1
                     Else
-                        simplex = tempSimplex
+                        tempSimplex(WorstInd).CopyTo(simplex(WorstInd), 0)
                         FQSes(WorstInd) = tempFQS
                     End If
                 ElseIf tempFQS >= SecWorstFQS Then
@@ -148,7 +148,7 @@ Public Class clsNelderMeadSimplexFunct
                         Reflect(simplex, tempSimplex2, WorstInd, -0.5)
                         Dim tempFQS1 As Double = funct(tempSimplex2(WorstInd))
                         If tempFQS1 <= tempFQS Then
-                            simplex = tempSimplex2
+                            tempSimplex2(WorstInd).CopyTo(simplex(WorstInd), 0)
                             FQSes(WorstInd) = tempFQS1
                         Else
                             ' Shrink: every vertex except the best moves halfway toward it. The
@@ -168,7 +168,7 @@ Public Class clsNelderMeadSimplexFunct
                         Reflect(simplex, tempSimplex2, WorstInd, 1 / 2)
                         Dim tempFQS2 As Double = funct(tempSimplex2(WorstInd))
                         If tempFQS2 < WorstFQS Then
-                            simplex = tempSimplex2
+                            tempSimplex2(WorstInd).CopyTo(simplex(WorstInd), 0)
                             FQSes(WorstInd) = tempFQS2
                         Else
                             Contract(simplex, simplex, BestInd, 1 / 2)
@@ -311,11 +311,11 @@ Public Class clsNelderMeadSimplexFunct
                 End If
 
                 ' Only the moved coordinate is checked. Below the lower bound it becomes
-                ' lower·Dist, and above the upper bound it becomes upper/Dist.
+                ' lower + |lower|·(Dist - 1), and above the upper bound it becomes upper/Dist.
                 If HasConstrains Then
                     'check Constrains underflow
                     If Simplex(i)(i - 1) < constrains(0)(i - 1) Then
-                        Simplex(i)(i - 1) = (constrains(0)(i - 1)) * Dist
+                        Simplex(i)(i - 1) = (constrains(0)(i - 1)) + Math.Abs(constrains(0)(i - 1)) * (Dist - 1)
                     End If
                     'check Constrains overflow bound
                     If Simplex(i)(i - 1) > constrains(1)(i - 1) Then
@@ -383,17 +383,32 @@ Public Class clsMinimization
 
     Private Shared Function GetHessianValue(f As Func(Of Double(), Double), ByVal params() As Double, i1 As Integer, i2 As Integer) As Double
         Dim orgVal As Double = params(i2)
-        Dim tolerance As Double = 0.00000001489966443 * Math.Max(Math.Abs(orgVal), 0.00001)
+        Dim tolerance As Double = Math.Sqrt(0.00000001489966443) * Math.Max(Math.Abs(orgVal), 1)
 
         ' Mixed second derivative taken as a central difference of central first derivatives. That
         ' is four calls of f per entry and 4n² per Hessian.
         params(i2) += tolerance
-        Dim fp As Double = GetDerivativeFinDif(f, params, i1)
+        Dim fp As Double = GetHessianInnerDerivative(f, params, i1)
 
         params(i2) = orgVal - tolerance
-        Dim fm As Double = GetDerivativeFinDif(f, params, i1)
+        Dim fm As Double = GetHessianInnerDerivative(f, params, i1)
 
         params(i2) = orgVal
+
+        Return (fp - fm) / (2 * tolerance)
+    End Function
+
+    Private Shared Function GetHessianInnerDerivative(f As Func(Of Double(), Double), ByVal params() As Double, index As Integer) As Double
+        Dim orgVal As Double = params(index)
+        Dim tolerance As Double = Math.Sqrt(0.00000001489966443) * Math.Max(Math.Abs(orgVal), 1)
+
+        params(index) += tolerance
+        Dim fp As Double = f.Invoke(params)
+
+        params(index) = orgVal - tolerance
+        Dim fm As Double = f.Invoke(params)
+
+        params(index) = orgVal
 
         Return (fp - fm) / (2 * tolerance)
     End Function
