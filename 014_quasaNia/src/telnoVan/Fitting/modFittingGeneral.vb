@@ -33,6 +33,7 @@ Namespace telnoVan.Fitting
             Dim currentX As Double = x
             ' Uses a relative central step, for example about 1.49e-6 at x = 100.
             Dim StepSize As Double = 0.00000001489966443 * Math.Abs(currentX)
+            If StepSize = 0.0 Then StepSize = 0.0000001
             x = currentX + StepSize
             Dim x1 As Double = f(x, params)
             x = currentX - StepSize
@@ -144,6 +145,7 @@ Namespace telnoVan.Fitting
             ' The start step is params(TargetIndex) * hMarg, but never below 1e-10, so a zero or
             ' negative parameter starts at 1e-10.
             Val = Math.Max(params(TargetIndex) * hMarg, 0.0000000001)
+            a(0, 0) = GetFinDif(f, x, y, IndependentIndex, params, TargetIndex, Val)
             K = 2
             Do
                 Val /= 1.4
@@ -184,7 +186,7 @@ Namespace telnoVan.Fitting
                 ' Retries with a smaller start fraction while the estimated error is above 10% of
                 ' the parameter value. The fraction goes 0.3, 0.2, 0.133 and so on, for at most 10
                 ' tries, and the last answer is returned even if it never met the limit.
-                If (err / params(TargetIndex)) > 0.1 Then
+                If (err / Math.Abs(params(TargetIndex))) > 0.1 Then
                     CurrentHMarg /= (1.5)
                 Else
                     Return ans
@@ -377,11 +379,10 @@ Namespace telnoVan.Fitting
             Dim ret As New Matrix(CovarianceMatrix.Rows, CovarianceMatrix.Columns)
             For i As Integer = 1 To ret.Rows
                 ' A zero variance gives NaN instead of a division by zero. hasZeros is set per
-                ' row, so once a zero diagonal is met, that entry and the rest of the row are NaN.
+                ' entry, so only entries whose row or column variance is zero are NaN.
                 Dim hasZeros As Boolean = False
-                If CovarianceMatrix(i, i) = 0 Then hasZeros = True
                 For k As Integer = 1 To ret.Columns
-                    If CovarianceMatrix(k, k) = 0 Then hasZeros = True
+                    hasZeros = (CovarianceMatrix(i, i) = 0 OrElse CovarianceMatrix(k, k) = 0)
                     If Not hasZeros Then
                         ret(i, k) = CovarianceMatrix(i, k) / (Math.Sqrt(CovarianceMatrix(i, i)) * Math.Sqrt(CovarianceMatrix(k, k)))
                     Else

@@ -224,10 +224,9 @@ Namespace telnoVan.Fitting.GeneralFitter.FittingShared
             For i As Integer = 1 To 10
                 err = 0
                 res = DoGetDerivativeRidder2(f, x, y, IndependentIndex, params, TargetIndex, hMarg, err)
-                ' The ratio uses the signed parameter, so for a negative parameter the first
-                ' result is always kept. Otherwise the relative error must be at most 0.1. If not,
-                ' the starting step shrinks by 1.5, for up to 10 attempts.
-                If err / params(TargetIndex) > 0.1 Then
+                ' The relative error must be at most 0.1. If not, the starting step shrinks by
+                ' 1.5, for up to 10 attempts.
+                If err / Math.Abs(params(TargetIndex)) > 0.1 Then
                     hMarg /= 1.5
                 Else
                     Exit For
