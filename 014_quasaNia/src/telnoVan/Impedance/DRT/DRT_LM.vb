@@ -27,14 +27,14 @@ Namespace telnoVan.Impedance.DRT
 		End Function
 
 		''' <summary>
-		''' Builds A + Aᵀ with the damping factor added on the diagonal, so a larger factor gives a
+		''' Builds 0.5(A + Aᵀ) with the damping factor added on the diagonal, so a larger factor gives a
 		''' shorter step. c and x are not used here.
 		''' </summary>
 		Private Shared Function GetInvHesseMatrix(ByVal A As Matrix, c As Matrix, ByVal x As Double(), factor As Double) As Matrix
 			Dim m As Matrix = New Matrix(A.Rows, A.Columns)
 			For i As Integer = 1 To A.Rows
 				For j As Integer = 1 To A.Columns
-					m(i, j) = A(i, j) + A(j, i)
+					m(i, j) = 0.5 * (A(i, j) + A(j, i))
 					If i = j Then m(i, j) += factor
 				Next
 			Next
@@ -43,7 +43,7 @@ Namespace telnoVan.Impedance.DRT
 		End Function
 
 		''' <summary>
-		''' Returns (A + Aᵀ)x + cᵀ as an N×1 column, matching the layout of the inverse it is
+		''' Returns 0.5(A + Aᵀ)x + cᵀ as an N×1 column, matching the layout of the inverse it is
 		''' multiplied with.
 		''' </summary>
 		Private Shared Function GetGradient(ByVal A As Matrix, ByVal c As Matrix, ByVal x As Double()) As Matrix
@@ -56,6 +56,7 @@ Namespace telnoVan.Impedance.DRT
 				For j As Integer = 1 To A.Rows
 					sum += A(j, i) * x(j - 1)
 				Next
+				sum *= 0.5
 				sum += c(1, i)
 
 				g(i, 1) = sum
@@ -97,6 +98,7 @@ Namespace telnoVan.Impedance.DRT
 
 				Dim d As Matrix = invhesse * Grad
 				Dim Unstable As Boolean = False
+				Dim prev As Double() = CType(x.Clone(), Double())
 				For i As Integer = 0 To N - 1
 					' Clamping right after the step keeps every value non-negative.
 					x(i) -= d(i + 1, 1)
@@ -113,9 +115,9 @@ Namespace telnoVan.Impedance.DRT
 					If Math.Abs(fc - lastfc) < Tolerance Then converged = True
 					lastfc = fc
 				Else
-					' On a rejected step, d is added back and damping rises fivefold.
+					' On a rejected step, the previous point is restored and damping rises fivefold.
 					For j As Integer = 0 To N - 1
-						x(j) += d(j + 1, 1)
+						x(j) = prev(j)
 					Next
 					factor *= 5
 				End If
