@@ -511,16 +511,16 @@ Public MustInherit Class DRTCalculatorBase
     End Function
 
     ''' <summary>
-    ''' Estimates a capacitance from Im = -1/(2πfC), using the last up to six points in collection
-    ''' order whatever the sort direction. A zero imaginary part yields an infinite term. Fewer than
-    ''' two points give the fallback 1e-8.
+    ''' Estimates a capacitance from Im = -1/(2πfC), using the up to six lowest-frequency points.
+    ''' Only points with negative imaginary part count. Fewer than two usable points give the
+    ''' fallback 1e-8.
     ''' </summary>
     Protected Shared Function GetApproximateC(ByVal data As ImpedanceValueReadOnlyCollection) As Double
         Dim count = data.Count
         Dim values As New List(Of Double)
         For i = 1 To Math.Min(6, count)
-            Dim d = data.Item(count - i)
-            values.Add(-1 / (d.Imaginary * 2 * Math.PI * d.Frequency))
+            Dim d = data.Item(If(data.Item(0).Frequency < data.Item(count - 1).Frequency, i - 1, count - i))
+            If d.Imaginary < 0 Then values.Add(-1 / (d.Imaginary * 2 * Math.PI * d.Frequency))
         Next
 
         If values.Count <= 1 Then Return 0.00000001

@@ -273,20 +273,22 @@ Namespace telnoVan.Impedance.DRTv2
 
         ''' <summary>
         ''' Capacitive reactance is -1/(omega*C), so C = -1/(Im*2*pi*f); -159.15 ohm at 1 Hz gives
-        ''' about 1e-3 F. Uses the last up to six entries in stored order, whatever the frequency
-        ''' ordering, and a zero imaginary part gives an infinite term.
+        ''' about 1e-3 F. Only up to six lowest-frequency points with a negative imaginary part
+        ''' count, and a single qualifying point still falls back to 1e-8.
         ''' </summary>
         Private Shared Function GetApproximateC(data As ImpedanceValueReadOnlyCollection) As Double
 
             Dim n = data.Count
             Dim CPI As New List(Of Double)
 
-            ' Every entry is added, so the fallback below applies only when the data holds at most
-            ' one point.
+            ' Only points with a negative imaginary part are added, taken from the low-frequency
+            ' end of the data.
             For i = 1 To Math.Min(6, n)
 
-                Dim currentIdx = n - i
-                CPI.Add(-1.0 / (data(currentIdx).Imaginary * 2.0 * Math.PI * data(currentIdx).Frequency))
+                Dim currentIdx = If(data(0).Frequency < data(n - 1).Frequency, i - 1, n - i)
+                If data(currentIdx).Imaginary < 0 Then
+                    CPI.Add(-1.0 / (data(currentIdx).Imaginary * 2.0 * Math.PI * data(currentIdx).Frequency))
+                End If
 
             Next
 
