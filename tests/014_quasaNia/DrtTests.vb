@@ -62,5 +62,13 @@ Public Class DrtTests
         Assert.True(kk.Success)
         Dim relToZ = Enumerable.Range(0, d(0).Length).Select(Function(i) Math.Abs(kk.ImagResiduals(i)) / Math.Sqrt(d(1)(i) ^ 2 + d(2)(i) ^ 2))
         Assert.True(relToZ.Max() < 0.002, String.Join(" ", relToZ))
+
+        ' R0 + (R1 || L): in auto mode the first fit already has Mu below the threshold.
+        For i = 0 To d(0).Length - 1
+            Dim z = 10.0 + 1.0 / (0.01 + 1.0 / New Numerics.Complex(0, 2 * Math.PI * d(0)(i) * 0.01))
+            d(1)(i) = z.Real : d(2)(i) = z.Imaginary
+        Next
+        Assert.True(ImpedanceKramersKronigTransformation.GetRealToImagTransformation(d, 0, True).Success)
+        Assert.InRange(ImpedanceKramersKronigTransformation.GetImagToRealTransformation(d, 0, True).UsedTimeConstants, 1, 47)
     End Sub
 End Class

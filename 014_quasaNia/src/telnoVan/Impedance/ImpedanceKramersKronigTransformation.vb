@@ -94,7 +94,7 @@ Namespace telnoVan.Impedance
                 Dim curMu As Double = 1 - neg_residual / pos_residual
 
                 'if curMu gets better set the parameters
-                If ((Not UseAuto) Or (UseAuto And curMu < j_th And iter_0 = j_0) Or tc_try >= num_data - 3) Then
+                If ((Not UseAuto) Or (UseAuto And curMu < j_th And iter_0 = j_0) Or tc_try >= num_data - 3 Or x Is Nothing) Then
                     ' The reconstruction below uses this stored fit, not the last one tried.
                     Mu = curMu : x = curX : UsedTimeConstants = tc_try : tc = omtau
                 End If
@@ -257,7 +257,7 @@ Namespace telnoVan.Impedance
                 'to validate the system check for the residuals
                 Dim pos_residual As Double = 0.0
                 Dim neg_residual As Double = 0.0
-                For n As Integer = 1 To curX.Count - 1
+                For n As Integer = 0 To curX.Count - 1
                     If (curX(n) < 0) Then
                         neg_residual += Math.Abs(curX(n))
                     Else
@@ -268,7 +268,7 @@ Namespace telnoVan.Impedance
                 Dim curMu As Double = 1 - neg_residual / pos_residual
 
                 'if curMu gets better set the parameters
-                If ((Not UseAuto) Or (UseAuto And curMu < j_th And iter_0 = j_0) Or tc_try >= num_data - 3) Then
+                If ((Not UseAuto) Or (UseAuto And curMu < j_th And iter_0 = j_0) Or tc_try >= num_data - 3 Or x Is Nothing) Then
 
                     Mu = curMu
                     x = curX
