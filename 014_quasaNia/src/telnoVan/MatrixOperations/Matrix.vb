@@ -804,33 +804,37 @@ Public Class Matrix
 
         Dim det As Matrix = New Matrix(SourceMatrix.Rows, SourceMatrix.Columns)
 
-        ' Stops at the smaller dimension so that non-square matrices can be reduced. Rows are not
-        ' normalized; only entries below each pivot are eliminated.
-        For i = 1 To Math.Min(source_matrix.Rows, source_matrix.Columns)
-            If source_matrix(i, i) = 0 And i < source_matrix.Rows Then
+        ' Moves on to the next column when a column holds no pivot, so non-square and singular
+        ' matrices are reduced to row echelon form. Rows are not normalized; only entries below
+        ' each pivot are eliminated.
+        Dim r As Integer = 1
+        For i = 1 To source_matrix.Columns
+            If r > source_matrix.Rows Then Exit For
+            If source_matrix(r, i) = 0 And r < source_matrix.Rows Then
                 'keine Null als Diagonalelement (Pivotausicht)
                 Dim mAbs As Double = Double.NegativeInfinity
-                For j = i + 1 To source_matrix.Rows
+                For j = r + 1 To source_matrix.Rows
                     If Math.Abs(source_matrix(j, i)) > mAbs Then
                         mAbs = Math.Abs(source_matrix(j, i))
                         f = j
                     End If
                 Next
-                source_matrix.SwitchRows(i, f)
+                source_matrix.SwitchRows(r, f)
                 pivot *= -1
             End If
-            If source_matrix(i, i) <> 0 Then
+            If source_matrix(r, i) <> 0 Then
                 'dieser gauss ist nicht vorhandene 0 kompatibel,
                 'tauscht also nicht aus sondern ignoriert 
-                Dim st As Double = source_matrix(i, i)
+                Dim st As Double = source_matrix(r, i)
 
-                For j = i + 1 To source_matrix.Rows
+                For j = r + 1 To source_matrix.Rows
                     Dim fact As Double = (-source_matrix(j, i)) / st
                     det(j, i) = -fact
                     For l = 1 To source_matrix.Columns
-                        source_matrix(j, l) += source_matrix(i, l) * fact
+                        source_matrix(j, l) += source_matrix(r, l) * fact
                     Next
                 Next
+                r += 1
             End If
         Next
 
@@ -1118,6 +1122,8 @@ Public Class Matrix
             ' which sets the bitmap width together with a 3-pixel margin.
             g.DrawArc(Pens.Black, maxw - DistX - 7, 1, 14, maxh - DistY, 270, 180)
         End Using
+        f.Dispose()
+        fb.Dispose()
         Return BM
     End Function
 

@@ -694,34 +694,38 @@ Public Class Matrix_1D
         ' Wechsel der Zeilen erforderlich?
         Dim spi, spimax As Integer
         Dim sp, maxwert, spa As Double
-        ' alle Spalten durchlaufen
-        For spalte = 1 To Math.Min(sourceNet.Rows, sourceNet.Columns)
-            If sourceNet(spalte, spalte) = 0 _
-                And spalte < sourceNet.Rows Then
+        ' alle Spalten durchlaufen. A column without a pivot moves on to the next column but keeps
+        ' the row r, so singular matrices reach row echelon form.
+        Dim r As Integer = 1
+        For spalte = 1 To sourceNet.Columns
+            If r > sourceNet.Rows Then Exit For
+            If sourceNet(r, spalte) = 0 _
+                And r < sourceNet.Rows Then
                 'Zeilen tauschen, um Diagonalelement auszuschalten
                 maxwert = Double.NegativeInfinity
                 ' suche max. Wert in der zu tauschenden Spalte
-                For spi = spalte + 1 To sourceNet.Rows
+                For spi = r + 1 To sourceNet.Rows
                     If Math.Abs(sourceNet(spi, spalte)) > maxwert Then
                         maxwert = Math.Abs(sourceNet(spi, spalte))
                         spimax = spi
                     End If
                 Next
                 ' getauscht wird, wenn max. Wert gefunden
-                sourceNet.SwitchRows(spalte, spimax)
+                sourceNet.SwitchRows(r, spimax)
                 vz *= -1
             End If
             ' zeilen normieren
-            If sourceNet(spalte, spalte) <> 0 Then
+            If sourceNet(r, spalte) <> 0 Then
                 ' Hauptdiagonale normalisieren
-                sp = sourceNet(spalte, spalte)
-                For spi = spalte + 1 To sourceNet.Rows
+                sp = sourceNet(r, spalte)
+                For spi = r + 1 To sourceNet.Rows
                     spa = -sourceNet(spi, spalte) / sp
                     result(spi, spalte) = -spa
                     For zeile = 1 To sourceNet.Columns
-                        sourceNet(spi, zeile) += sourceNet(spalte, zeile) * spa
+                        sourceNet(spi, zeile) += sourceNet(r, zeile) * spa
                     Next
                 Next
+                r += 1
             End If
         Next
 
