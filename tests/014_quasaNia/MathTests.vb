@@ -26,6 +26,17 @@ Public Class MathTests
                 Assert.Equal(r(i, j), back(i, j), 9)
             Next
         Next
+        Dim a As New Matrix_1D(30, 30)
+        For i = 1 To 30
+            For j = 1 To 30
+                a(i, j) = i - j / 7
+            Next
+        Next
+        Dim sq = a * a
+        For i = 1 To 30
+            Dim row = i
+            Assert.Equal(Enumerable.Range(1, 30).Sum(Function(k) a(row, k) * a(k, row)), sq(i, i), 6)
+        Next
     End Sub
 
     <Fact>

@@ -252,7 +252,8 @@ Public Class Matrix_1D
         Dim partsize As Integer = Int(m1.Rows / threads)
 
         For i = 0 To threads - 2
-            tasks(i) = Task.Factory.StartNew(Function() MultiplyParts(m1, m2, i * partsize, i * partsize + partsize - 1))
+            Dim idx As Integer = i
+            tasks(i) = Task.Factory.StartNew(Function() MultiplyParts(m1, m2, idx * partsize, idx * partsize + partsize - 1))
         Next
         tasks(threads - 1) = Task.Factory.StartNew(Function() MultiplyParts(m1, m2, (threads - 1) * partsize, m1.Rows - 1))
         Dim res As New Matrix_1D(m1.Rows, m2.Columns)
@@ -908,7 +909,7 @@ Public Class Matrix_1D
         ' This mirrors the test in Inverse. A nonzero determinant goes to Inverse and a zero one
         ' stays here, so the two functions never call each other back and forth on the same
         ' matrix.
-        If SourceMatrix_1D.Determinant <> 0.0 Then Return Inverse(SourceMatrix_1D)
+        If SourceMatrix_1D.Rows = SourceMatrix_1D.Columns AndAlso SourceMatrix_1D.Determinant <> 0.0 Then Return Inverse(SourceMatrix_1D)
         Dim m As Matrix_1D = Transpose(SourceMatrix_1D)
 
         ' This computes (Aᵀ·A + eps·I)⁻¹·Aᵀ. The small shift on the diagonal makes Aᵀ·A invertible
