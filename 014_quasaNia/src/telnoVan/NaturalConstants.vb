@@ -23,7 +23,7 @@ Public Class NaturalConstants
     ''' Atomic mass constant (kg).
     ''' </summary>
     ''' <remarks></remarks>
-    Public Const AtomicMassConstant As Double = 1.665390402E-27
+    Public Const AtomicMassConstant As Double = 1.660539040E-27
 
     ''' <summary>
     ''' Avogadro's number.
