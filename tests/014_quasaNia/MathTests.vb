@@ -56,6 +56,9 @@ Public Class MathTests
         Assert.InRange(dx(20).Y, 2 * x(20) - 0.1, 2 * x(20) + 0.1)
         Dim spec = SignalProcessing.FourierTransform.FFT(Enumerable.Range(0, 16).Select(Function(i) Math.Cos(2 * Math.PI * 3 * i / 16)).ToArray())
         Assert.Equal(3, Enumerable.Range(0, 8).OrderByDescending(Function(i) spec(i).Magnitude).First())
+        Dim dft3 = SignalProcessing.FourierTransform.DFT({1.0, 2, 3})
+        Assert.Equal(-1.5, dft3(1).Real, 9)
+        Assert.Equal(Math.Sqrt(3) / 2, dft3(1).Imaginary, 9)
         Dim peaks = SignalProcessing.PeakFinder.FindPeaks(x, x.Select(Function(v) Math.Sin(2 * v) ^ 2).ToArray(), 0.5, True)
         Assert.Equal(2, peaks.Count)
     End Sub

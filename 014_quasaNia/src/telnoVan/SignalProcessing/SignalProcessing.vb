@@ -101,10 +101,9 @@ Namespace telnoVan.SignalProcessing
         ''' </summary>
         Public Shared Function DFT(Data As quasaNia.telnoVan.ComplexNumbers.Complex()) As quasaNia.telnoVan.ComplexNumbers.Complex()
             Dim fk(Data.Count - 1) As quasaNia.telnoVan.ComplexNumbers.Complex
-            Dim nMiddle As Int32 = CInt(0.5 * Data.Count)
-            ' With nMiddle = N/2 this equals -2πi/N, the forward kernel. The direct double sum
+            ' This equals -2πi/N, the forward kernel. The direct double sum
             ' costs O(N²), and the result is not normalised.
-            Dim ShiftFactor As quasaNia.telnoVan.ComplexNumbers.Complex = (-Math.PI * quasaNia.telnoVan.ComplexNumbers.Complex.ImaginaryOne / nMiddle)
+            Dim ShiftFactor As quasaNia.telnoVan.ComplexNumbers.Complex = (-2 * Math.PI * quasaNia.telnoVan.ComplexNumbers.Complex.ImaginaryOne / Data.Count)
 
             For k As Int32 = 0 To Data.Count - 1
                 Dim sum As New quasaNia.telnoVan.ComplexNumbers.Complex(0, 0)
@@ -128,9 +127,8 @@ Namespace telnoVan.SignalProcessing
         ''' </summary>
         Public Shared Function iDFT(Data As quasaNia.telnoVan.ComplexNumbers.Complex()) As quasaNia.telnoVan.ComplexNumbers.Complex()
             Dim fk(Data.Count - 1) As quasaNia.telnoVan.ComplexNumbers.Complex
-            Dim nMiddle As Int32 = CInt(0.5 * Data.Count)
             Dim nTotal As Int32 = Data.Count
-            Dim ShiftFactor As quasaNia.telnoVan.ComplexNumbers.Complex = (Math.PI * quasaNia.telnoVan.ComplexNumbers.Complex.ImaginaryOne / nMiddle)
+            Dim ShiftFactor As quasaNia.telnoVan.ComplexNumbers.Complex = (2 * Math.PI * quasaNia.telnoVan.ComplexNumbers.Complex.ImaginaryOne / nTotal)
 
             For k As Int32 = 0 To Data.Count - 1
                 Dim sum As New quasaNia.telnoVan.ComplexNumbers.Complex(0, 0)
