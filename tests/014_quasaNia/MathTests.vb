@@ -44,6 +44,8 @@ Public Class MathTests
         Dim f = Misc.modMisc.GetFreqs(1, 1000, 4)
         Assert.Equal({1.0, 10.0, 100.0, 1000.0}, f.Select(Function(v) Math.Round(v, 9)).ToArray())
         Assert.Equal(3.0, Statistics.Median({5.0, 1, 3}))
+        Dim lx = Enumerable.Range(0, 12).Select(Function(i) CDbl(i)).ToArray()
+        Assert.Equal(23.0, SignalProcessing.Smoothing.Smooth_LOWESS({lx, lx.Select(Function(v) 2 * v + 1).ToArray()}, 0.5).Last(), 9)
         Assert.Equal(0.975, Statistics.NormCDF(1.959964, 0, 1), 5)
         Dim x = Enumerable.Range(0, 41).Select(Function(i) i * Math.PI / 40).ToArray()
         Assert.Equal(2.0, Calculus.Calculus.IntegrateAlglibDiscrete(x, x.Select(Function(v) Math.Sin(v)).ToArray()), 3)

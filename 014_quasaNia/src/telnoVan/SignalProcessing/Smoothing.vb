@@ -109,8 +109,9 @@ Namespace telnoVan.SignalProcessing
                     residuals(i) = System.Math.Abs(yArray1(i) - newY_Est)
                 Next
                 ' Six times the median absolute residual scales the bisquare re-weighting. If that
-                ' median is 0, every ratio is NaN or infinite and all weights become 0.
+                ' median is 0, the re-weighting is skipped and the tricube weights stay.
                 SqrResiduals6Sigma = 6 * Statistics.Median(residuals)
+                If SqrResiduals6Sigma > 0 Then
                 For i = 0 To FittingPts - 1
                     Dim residual6Sigma = residuals(i) / SqrResiduals6Sigma
                     If System.Math.Abs(residual6Sigma) < 1.0 Then
@@ -120,6 +121,7 @@ Namespace telnoVan.SignalProcessing
                         weights(i) = 0
                     End If
                 Next
+                End If
 
                 'do a weighted regression again
                 telnoVan.Fitting.LinearRegression.WeightedPolyLeastSquares(New Double()() {xArray1, yArray1}, weights, grade, coeff)
