@@ -187,10 +187,11 @@ Public Class frmMain
 					' Column settings are 1-based. With Freq=1, ZReal=2, ZImag=3, maxcol is 3 and
 					' parts(0) to parts(2) are read.
 					Dim maxcol As Integer = Math.Max(Math.Max(Settings.FrequencyColumn, Settings.ZRealColumn), Settings.ZImagColumn)
-					Dim separatorregex = New Regex(GetSplit)
+					Dim splitPattern = GetSplit()
+					Dim separatorregex = New Regex(splitPattern)
 					Dim newEIS As New ImpedanceSpectrum With {.SourceFilename = Path, .Datasource = "Filesystem Watcher"}
 					For i = 0 To lines.Count - 1
-						Dim parts() As String = separatorregex.Split(If(GetSplit() = "\s+", lines(i).Trim(), lines(i)))
+						Dim parts() As String = separatorregex.Split(If(splitPattern = "\s+", lines(i).Trim(), lines(i)))
 						Dim Freq, ZReal, ZImg As Double
 						' Rows with too few parts, or with any value that does not parse, are
 						' skipped without a message, so header lines drop out. And, not AndAlso,

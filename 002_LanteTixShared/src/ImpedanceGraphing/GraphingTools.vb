@@ -21,10 +21,10 @@ Public Class GraphingTools
                 ColorLookup = New Dictionary(Of Integer, Color)
                 Dim knownColorLookup As New Dictionary(Of Integer, Color)
                 Dim knownColorList = [Enum].GetValues(GetType(KnownColor)).Cast(Of KnownColor).ToList
-                ' Only this range of the KnownColor values is used. When two names share an
-                ' ARGB value, the first one added is kept.
-                For i = 27 To 167
-                    Dim adding = Color.FromKnownColor(CType(i, KnownColor))
+                ' Only this index range of the KnownColor values is used (26 = Transparent, 166 =
+                ' YellowGreen). When two names share an ARGB value, the first one added is kept.
+                For i = 26 To 166
+                    Dim adding = Color.FromKnownColor(knownColorList(i))
                     Dim colorArgb = adding.ToArgb
                     If Not ColorLookup.ContainsKey(colorArgb) Then
                         ColorLookup.Add(colorArgb, adding)

@@ -54,22 +54,9 @@ Namespace EquivalentCircuitv2
             ' plus the new row's inner half.
             For Each Element In ElementList
                 Dim rect1 As Integer = 0 - CInt(hEle / 2)
-                Dim rect2 As Integer = CInt(hEle / 2)
                 ' A description adds its measured text height to the element's lower extent, as in
                 ' ChainHeight.
-                If Not Element.ElementStyles Is Nothing Then
-                    If Not String.IsNullOrEmpty(Element.ElementStyles.Description) Then
-                        Using bm As New Bitmap(1, 1)
-                            Using gm As Graphics = Graphics.FromImage(bm)
-                                Dim str As New StyledTextRenderer
-                                Using font As New Font(Element.ElementStyles.DescriptionFontName, Element.ElementStyles.DescriptionFontSize * ScalingFactor, Element.ElementStyles.DescriptionFontStyle)
-                                    Dim rcc As RectangleF = str.MeasureStringBounds(gm, Element.ElementStyles.Description, font)
-                                    rect2 += CInt(rcc.Height)
-                                End Using
-                            End Using
-                        End Using
-                    End If
-                End If
+                Dim rect2 As Integer = CInt(hEle / 2) + DescriptionHeight(Element, ScalingFactor)
                 If iahead Then
                     Dim EleX As Integer = ActX
                     ahead = ahead - Math.Abs(lasteleahead) - dEle - Math.Abs(rect2)
@@ -220,6 +207,22 @@ Namespace EquivalentCircuitv2
         End Function
 
         ''' <summary>
+        ''' The measured height of the element's description, or 0 without one. A 1x1 bitmap
+        ''' supplies a Graphics for the measuring.
+        ''' </summary>
+        Private Shared Function DescriptionHeight(el As CircuitElement, ScalingFactor As Single) As Integer
+            If el.ElementStyles Is Nothing OrElse String.IsNullOrEmpty(el.ElementStyles.Description) Then Return 0
+            Using bm As New Bitmap(1, 1)
+                Using g As Graphics = Graphics.FromImage(bm)
+                    Dim str As New StyledTextRenderer
+                    Using font As New Font(el.ElementStyles.DescriptionFontName, el.ElementStyles.DescriptionFontSize * ScalingFactor, el.ElementStyles.DescriptionFontStyle)
+                        Return CInt(str.MeasureStringBounds(g, el.ElementStyles.Description, font).Height)
+                    End Using
+                End Using
+            End Using
+        End Function
+
+        ''' <summary>
         ''' This measures the chain argument, not Me. ToTop comes back negative (upward) and
         ''' ToBottom positive, with the same alternation as Drawchain. With hEle 20, dEle 5 and one
         ''' plain element, ToTop = -15 - 10 = -25 and ToBottom = 0.
@@ -234,23 +237,8 @@ Namespace EquivalentCircuitv2
 
             For Each el As CircuitElement In chain.ElementList
                 Dim rect1 As Integer = 0 - CInt(hEle / 2)
-                Dim rect2 As Integer = CInt(hEle / 2)
-
-                ' A description adds its measured text height to the element's lower extent. A 1x1
-                ' bitmap supplies a Graphics for the measuring.
-                If Not el.ElementStyles Is Nothing Then
-                    If Not String.IsNullOrEmpty(el.ElementStyles.Description) Then
-                        Using bm As New Bitmap(1, 1)
-                            Using g As Graphics = Graphics.FromImage(bm)
-                                Dim str As New StyledTextRenderer
-                                Using font As New Font(el.ElementStyles.DescriptionFontName, el.ElementStyles.DescriptionFontSize * ScalingFactor, el.ElementStyles.DescriptionFontStyle)
-                                    Dim rcc As RectangleF = str.MeasureStringBounds(g, el.ElementStyles.Description, font)
-                                    rect2 += CInt(rcc.Height)
-                                End Using
-                            End Using
-                        End Using
-                    End If
-                End If
+                ' A description adds its measured text height to the element's lower extent.
+                Dim rect2 As Integer = CInt(hEle / 2) + DescriptionHeight(el, ScalingFactor)
 
                 If ahead Then
                     AheadUp = CInt(AheadUp - (Math.Abs(LastHeight1) + dEle + Math.Abs(rect2)))

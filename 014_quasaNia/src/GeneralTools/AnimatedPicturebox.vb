@@ -23,13 +23,6 @@ Public Class AnimatedPicturebox
     Public Sub New(images() As Image)
         Me.New(images.ToList)
     End Sub
-    Public Overloads Sub Dispose()
-        For Each i In ImageList
-            i.Dispose()
-        Next
-        ImageList.Clear()
-        MyBase.Dispose()
-    End Sub
     Protected Overrides Sub Dispose(disposing As Boolean)
         If disposing Then
             For Each i In ImageList

@@ -149,20 +149,16 @@ Public Class DoublebufferedListView
             End If
 
         End If
-        Try
-            Select Case m.Msg
-                ' 514 is WM_LBUTTONUP. It goes straight to DefWndProc, bypassing the ListView's
-                ' own WndProc handling for that message.
-                Case 514
-                    MyBase.DefWndProc(
-                        m)
-                Case Else
-                    MyBase.WndProc(
-                        m)
-            End Select
-        Catch
-            Throw
-        End Try
+        Select Case m.Msg
+            ' 514 is WM_LBUTTONUP. It goes straight to DefWndProc, bypassing the ListView's own
+            ' WndProc handling for that message.
+            Case 514
+                MyBase.DefWndProc(
+                    m)
+            Case Else
+                MyBase.WndProc(
+                    m)
+        End Select
 
 
     End Sub

@@ -64,8 +64,7 @@ Public Class JobQueue(Of TJob, TResult)
     End Property
 
     Private Sub Run()
-        _IsRunning = True
-
+        ' Start has set _IsRunning before this runs.
         Do
 
             If Not Jobs.Count > 0 Then

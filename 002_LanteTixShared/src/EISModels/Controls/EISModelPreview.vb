@@ -118,23 +118,19 @@ Public Class EISModelPreview
             Return
         End Try
 
-        Try
-            ' Bounds use the same scale and name setting as the rendered image so they match its
-            ' pixels.
-            Dim bounds = provider.GetElementBounds(parsedModel, ImageScale, DrawNames)
-            For Each item In bounds
-                Dim rect As ModelRendering.Rectangle = item.Key
-                Dim location As Drawing.Point = args.Location
-                ' Edges count as hits; every rectangle containing the point raises the event.
-                If location.X >= rect.Left AndAlso location.X <= rect.Right AndAlso location.Y >= rect.Top AndAlso location.Y <= rect.Bottom Then
-                    Dim element As CircuitElement(Of Double) = item.Value
-                    Dim eventArgs = New ElementClickedEventArgs() With {.Element = element, .Model = parsedModel, .ModelString = Me.Model}
-                    OnCircuitElementClicked(eventArgs)
-                End If
-            Next
-        Catch ex As Exception
-            Throw
-        End Try
+        ' Bounds use the same scale and name setting as the rendered image so they match its
+        ' pixels.
+        Dim bounds = provider.GetElementBounds(parsedModel, ImageScale, DrawNames)
+        For Each item In bounds
+            Dim rect As ModelRendering.Rectangle = item.Key
+            Dim location As Drawing.Point = args.Location
+            ' Edges count as hits; every rectangle containing the point raises the event.
+            If location.X >= rect.Left AndAlso location.X <= rect.Right AndAlso location.Y >= rect.Top AndAlso location.Y <= rect.Bottom Then
+                Dim element As CircuitElement(Of Double) = item.Value
+                Dim eventArgs = New ElementClickedEventArgs() With {.Element = element, .Model = parsedModel, .ModelString = Me.Model}
+                OnCircuitElementClicked(eventArgs)
+            End If
+        Next
     End Sub
 
 End Class

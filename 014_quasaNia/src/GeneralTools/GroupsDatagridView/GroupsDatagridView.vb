@@ -302,10 +302,10 @@ Public Class GroupsDatagridView(Of T As {Class, IGroup})
 
     Public Property Items As BindingList(Of T)
         Set(value As BindingList(Of T))
+            ' Removing first unsubscribes the old list and keeps a single subscription when the same
+            ' list is assigned again.
             If _Items IsNot Nothing Then RemoveHandler _Items.ListChanged, AddressOf Items_ListChanged
             _Items = value
-            ' Removing first keeps a single subscription when the same list is assigned again.
-            RemoveHandler _Items.ListChanged, AddressOf Items_ListChanged
             AddHandler _Items.ListChanged, AddressOf Items_ListChanged
             ChangeGroup(_CurrentGroup)
             UpdateGroups()
@@ -1184,9 +1184,12 @@ Public Class GroupsDatagridView(Of T As {Class, IGroup})
         Return Await Task.Run(Function() (From i In snapshot Select i.Group).Distinct.ToList)
     End Function
 
+    ''' <summary>
+    ''' ItemsFromGroup already builds a new list, so it runs on the calling thread, where the items
+    ''' are changed, as a copy for a pool thread would.
+    ''' </summary>
     Public Async Function GetItemsFromGroupAsync(Group As String) As Task(Of List(Of T))
-        Dim snapshot = If(Items Is Nothing OrElse Group Is Nothing, New List(Of T), Items.ToList)
-        Return Await Task.Run(Function() (From i In snapshot Where i IsNot Nothing AndAlso i.Group = Group).ToList)
+        Return Await Task.FromResult(ItemsFromGroup(Group))
     End Function
 End Class
 End Namespace

@@ -380,9 +380,8 @@ Namespace telnoVan.Fitting
             For i As Integer = 1 To ret.Rows
                 ' A zero variance gives NaN instead of a division by zero. hasZeros is set per
                 ' entry, so only entries whose row or column variance is zero are NaN.
-                Dim hasZeros As Boolean = False
                 For k As Integer = 1 To ret.Columns
-                    hasZeros = (CovarianceMatrix(i, i) = 0 OrElse CovarianceMatrix(k, k) = 0)
+                    Dim hasZeros As Boolean = (CovarianceMatrix(i, i) = 0 OrElse CovarianceMatrix(k, k) = 0)
                     If Not hasZeros Then
                         ret(i, k) = CovarianceMatrix(i, k) / (Math.Sqrt(CovarianceMatrix(i, i)) * Math.Sqrt(CovarianceMatrix(k, k)))
                     Else

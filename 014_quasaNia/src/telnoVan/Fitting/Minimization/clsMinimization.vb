@@ -362,11 +362,14 @@ Public Class clsNelderMeadSimplexFunct
 End Class
 
 Public Class clsMinimization
-    Private Shared Function GetDerivativeFinDif(f As Func(Of Double(), Double), ByVal params() As Double, index As Integer) As Double
+    ' The Hessian steps by the square root of the gradient's relative step, with a floor of 1.
+    Private Shared ReadOnly HessianStep As Double = Math.Sqrt(0.00000001489966443)
+
+    Private Shared Function GetDerivativeFinDif(f As Func(Of Double(), Double), ByVal params() As Double, index As Integer, Optional relStep As Double = 0.00000001489966443, Optional minScale As Double = 0.00001) As Double
         Dim orgVal As Double = params(index)
-        ' The step is relative to |x| with a floor, so parameters near zero still move: about
-        ' 1.49e-13 at x = 0 and 1.49e-5 at x = 1000.
-        Dim tolerance As Double = 0.00000001489966443 * Math.Max(Math.Abs(orgVal), 0.00001)
+        ' The step is relative to |x| with a floor, so parameters near zero still move: with the
+        ' defaults about 1.49e-13 at x = 0 and 1.49e-5 at x = 1000.
+        Dim tolerance As Double = relStep * Math.Max(Math.Abs(orgVal), minScale)
 
         ' params is changed in place and restored before returning. f sees the caller's array, so
         ' that array must not be used concurrently.
@@ -383,32 +386,17 @@ Public Class clsMinimization
 
     Private Shared Function GetHessianValue(f As Func(Of Double(), Double), ByVal params() As Double, i1 As Integer, i2 As Integer) As Double
         Dim orgVal As Double = params(i2)
-        Dim tolerance As Double = Math.Sqrt(0.00000001489966443) * Math.Max(Math.Abs(orgVal), 1)
+        Dim tolerance As Double = HessianStep * Math.Max(Math.Abs(orgVal), 1)
 
         ' Mixed second derivative taken as a central difference of central first derivatives. That
         ' is four calls of f per entry and 4n² per Hessian.
         params(i2) += tolerance
-        Dim fp As Double = GetHessianInnerDerivative(f, params, i1)
+        Dim fp As Double = GetDerivativeFinDif(f, params, i1, HessianStep, 1)
 
         params(i2) = orgVal - tolerance
-        Dim fm As Double = GetHessianInnerDerivative(f, params, i1)
+        Dim fm As Double = GetDerivativeFinDif(f, params, i1, HessianStep, 1)
 
         params(i2) = orgVal
-
-        Return (fp - fm) / (2 * tolerance)
-    End Function
-
-    Private Shared Function GetHessianInnerDerivative(f As Func(Of Double(), Double), ByVal params() As Double, index As Integer) As Double
-        Dim orgVal As Double = params(index)
-        Dim tolerance As Double = Math.Sqrt(0.00000001489966443) * Math.Max(Math.Abs(orgVal), 1)
-
-        params(index) += tolerance
-        Dim fp As Double = f.Invoke(params)
-
-        params(index) = orgVal - tolerance
-        Dim fm As Double = f.Invoke(params)
-
-        params(index) = orgVal
 
         Return (fp - fm) / (2 * tolerance)
     End Function
