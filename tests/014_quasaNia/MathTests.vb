@@ -47,6 +47,8 @@ Public Class MathTests
         Dim lx = Enumerable.Range(0, 12).Select(Function(i) CDbl(i)).ToArray()
         Assert.Equal(23.0, SignalProcessing.Smoothing.Smooth_LOWESS({lx, lx.Select(Function(v) 2 * v + 1).ToArray()}, 0.5).Last(), 9)
         Assert.Equal(0.975, Statistics.NormCDF(1.959964, 0, 1), 5)
+        Assert.Equal({1.0, 2.0}, Statistics.GetHistogramData({0.0, 10, 10}, 2, False)(1))
+        Assert.Empty(Statistics.GetNormalDistributionData({2.0, 2, 2})(0))
         Dim x = Enumerable.Range(0, 41).Select(Function(i) i * Math.PI / 40).ToArray()
         Assert.Equal(2.0, Calculus.Calculus.IntegrateAlglibDiscrete(x, x.Select(Function(v) Math.Sin(v)).ToArray()), 3)
         Dim coeffs As Double() = Nothing

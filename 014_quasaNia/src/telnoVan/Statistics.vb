@@ -267,9 +267,9 @@ Public Class Statistics
             Plotarr(1)(i - 1) = Values.Where(Function(d) d >= V_low AndAlso d < V_high).Select(Function(d) d).Count()
         Next
 
-        ' The half-open test d < V_high leaves VMAX out of every bin, so it is counted in the last
-        ' bin here.
-        Plotarr(1)(nBins - 1) += 1
+        ' The half-open test d < V_high leaves VMAX out of every bin, so values at or above the last
+        ' upper bound are counted in the last bin here.
+        Plotarr(1)(nBins - 1) += Values.Where(Function(d) d >= VMIN + nBins * Delta).Count()
 
         If CalculateNormal Then
             Dim normal_x As New List(Of Double)
@@ -320,6 +320,7 @@ Public Class Statistics
         Dim ini = VMin
         Dim fin = VMax
         Dim stp = (Input.Max - Input.Min) / (Input.Count - 1)
+        If stp = 0 Then Return {normal_x.ToArray, normal_y.ToArray}
 
         For x = ini To fin Step stp
             normal_x.Add(x)
