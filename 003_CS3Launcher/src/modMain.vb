@@ -212,19 +212,19 @@ Module modMain
             ' Only configuration errors are reported. Any other exception is ignored.
             If TypeOf ex Is System.Configuration.ConfigurationErrorsException Then
 
-                Dim ceemsg As String = CType(ex, System.Configuration.ConfigurationErrorsException).Filename
+                Dim filename As String = CType(ex, System.Configuration.ConfigurationErrorsException).Filename
 
-                Dim iceemsg As String = ""
+                Dim innerFilename As String = ""
                 If ex.InnerException IsNot Nothing AndAlso TypeOf ex.InnerException Is System.Configuration.ConfigurationErrorsException Then
-                    iceemsg = CType(ex.InnerException, System.Configuration.ConfigurationErrorsException).Filename
+                    innerFilename = CType(ex.InnerException, System.Configuration.ConfigurationErrorsException).Filename
                 End If
                 ' Each file name gets a line break only if it is present, and " and " is inserted
                 ' only when both names are present.
-                ceemsg = If(Not String.IsNullOrEmpty(ceemsg), ceemsg & vbNewLine, "")
-                iceemsg = If(Not String.IsNullOrEmpty(iceemsg), iceemsg & vbNewLine, "")
+                filename = If(Not String.IsNullOrEmpty(filename), filename & vbNewLine, "")
+                innerFilename = If(Not String.IsNullOrEmpty(innerFilename), innerFilename & vbNewLine, "")
 
                 MessageBox.Show("The CS3 Launcher configuration file is irreversably corrupt. Please try to manually delete" & vbNewLine &
-                                ceemsg & If(Not String.IsNullOrEmpty(ceemsg) AndAlso Not String.IsNullOrEmpty(iceemsg), " and " & vbNewLine, "") & iceemsg & vbNewLine &
+                                filename & If(Not String.IsNullOrEmpty(filename) AndAlso Not String.IsNullOrEmpty(innerFilename), " and " & vbNewLine, "") & innerFilename & vbNewLine &
                                 " and try starting the CS3 Launcher again! Sorry for the inconvenience.",
                                 "CS3 Launcher is unable to start.", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End
