@@ -153,9 +153,9 @@ Module modMain
     Private Sub WriteStartupErrorLog(ByVal msg As String)
         Try
             Dim CurrentTime As DateTime = DateTime.Now
-            Dim ts2 As String = Format(CurrentTime, "[dd/MM/yyyy, HH:mm:ss:ffff]")
+            Dim timestamp As String = Format(CurrentTime, "[dd/MM/yyyy, HH:mm:ss:ffff]")
             Dim logFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "LanteTixStartupLog.txt")
-            File.AppendAllText(logFile, vbNewLine & ts2 & " (RxLauncher) " & msg)
+            File.AppendAllText(logFile, vbNewLine & timestamp & " (RxLauncher) " & msg)
         Catch ex As Exception
             Console.WriteLine(ex.ToString)
         End Try
@@ -186,17 +186,17 @@ Module modMain
             ' Only configuration errors are reported; any other exception is swallowed.
             If TypeOf ex Is ConfigurationErrorsException Then
                 Dim filename As String = CType(ex, ConfigurationErrorsException).Filename
-                Dim filename2 As String = ""
-                If ex.InnerException IsNot Nothing AndAlso TypeOf ex.InnerException Is ConfigurationErrorsException Then filename2 = CType(ex.InnerException, ConfigurationErrorsException).Filename
+                Dim innerFilename As String = ""
+                If ex.InnerException IsNot Nothing AndAlso TypeOf ex.InnerException Is ConfigurationErrorsException Then innerFilename = CType(ex.InnerException, ConfigurationErrorsException).Filename
 
                 ' A name gets a trailing newline only if present, and " and " is inserted only
                 ' when both names are present.
                 filename = If(Not String.IsNullOrEmpty(filename), filename & vbNewLine, "")
-                filename2 = If(Not String.IsNullOrEmpty(filename2), filename2 & vbNewLine, "")
+                innerFilename = If(Not String.IsNullOrEmpty(innerFilename), innerFilename & vbNewLine, "")
 
                 MessageBox.Show("The LanteTix Launcher configuration file is irreversably corrupt. Please try to manually delete" & vbNewLine &
                                 filename &
-                                If(Not String.IsNullOrEmpty(filename) AndAlso Not String.IsNullOrEmpty(filename2), " and " & vbNewLine, "") & filename2 & vbNewLine &
+                                If(Not String.IsNullOrEmpty(filename) AndAlso Not String.IsNullOrEmpty(innerFilename), " and " & vbNewLine, "") & innerFilename & vbNewLine &
                                 " and try starting the LanteTix Launcher again! Sorry for the inconvenience.", "LanteTix Launcher is unable to start.",
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End
