@@ -152,8 +152,7 @@ Module modMain
     ''' </summary>
     Private Sub WriteStartupErrorLog(ByVal msg As String)
         Try
-            Dim CurrentTime As DateTime = DateTime.Now
-            Dim timestamp As String = Format(CurrentTime, "[dd/MM/yyyy, HH:mm:ss:ffff]")
+            Dim timestamp As String = Format(DateTime.Now, "[dd/MM/yyyy, HH:mm:ss:ffff]")
             Dim logFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "LanteTixStartupLog.txt")
             File.AppendAllText(logFile, vbNewLine & timestamp & " (RxLauncher) " & msg)
         Catch ex As Exception
@@ -165,7 +164,7 @@ Module modMain
         Try
             ' Opening the per-user config makes a corrupt file throw here. Its file is then
             ' deleted so My.Settings can fall back to defaults.
-            Dim config = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.PerUserRoamingAndLocal)
+            ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.PerUserRoamingAndLocal)
         Catch cex As ConfigurationErrorsException
             Dim filename As String = cex.Filename
             If File.Exists(filename) Then File.Delete(filename)
