@@ -123,8 +123,8 @@ namespace AddCodemeterTrialServer {
         /// </summary>
         private static bool FoundCodemeter(RegistryView regview) {
             using (RegistryKey key = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, regview)) {
-                using (RegistryKey edgeKey = key.OpenSubKey($"SOFTWARE\\\\WIBU-SYSTEMS\\\\CodeMeter\\\\Server\\\\CurrentVersion")) {
-                    return edgeKey != null;
+                using (RegistryKey currentVersionKey = key.OpenSubKey($"SOFTWARE\\\\WIBU-SYSTEMS\\\\CodeMeter\\\\Server\\\\CurrentVersion")) {
+                    return currentVersionKey != null;
                 }
             }
         }
@@ -153,12 +153,12 @@ namespace AddCodemeterTrialServer {
             }
 
             using (RegistryKey key = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, view)) {
-                using (RegistryKey edgeKey = key.OpenSubKey(@"SOFTWARE\WIBU-SYSTEMS\CodeMeter\Server\CurrentVersion")) {
-                    if (edgeKey == null) {
+                using (RegistryKey currentVersionKey = key.OpenSubKey(@"SOFTWARE\WIBU-SYSTEMS\CodeMeter\Server\CurrentVersion")) {
+                    if (currentVersionKey == null) {
                         Console.WriteLine("Codemeter not found!");
                         return null;
                     }
-                    var exepath = edgeKey.GetValue("ExePath");
+                    var exepath = currentVersionKey.GetValue("ExePath");
                     if (exepath == null) {
                         Console.WriteLine("Codemeter not found!");
                         return null;
