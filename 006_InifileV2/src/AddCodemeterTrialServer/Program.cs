@@ -21,8 +21,7 @@ namespace AddCodemeterTrialServer {
 
             // Null or a missing directory stops the run with exit code 1 before anything is
             // changed.
-            var cmpath = GetCodemeterPath();
-            cmPath = cmpath;
+            cmPath = GetCodemeterPath();
             if (string.IsNullOrEmpty(cmPath) || !Directory.Exists(cmPath)) {
                 Console.ForegroundColor = ConsoleColor.Red;
                 Console.WriteLine("**************************************************************************");
@@ -46,7 +45,7 @@ namespace AddCodemeterTrialServer {
 
             Console.WriteLine("The default method to add the LanteTix Trial Server to Codemeter failed. Trying manual method...");
 
-            var inifilepath = Path.Combine(cmpath, "Codemeter.ini");
+            var inifilepath = Path.Combine(cmPath, "Codemeter.ini");
             bool hasIni = File.Exists(inifilepath);
             if (hasIni) {
                 Console.ForegroundColor = ConsoleColor.Yellow;
