@@ -52,7 +52,7 @@ Public Class frmMain
 			RichTextBox1.AppendText("[" & DateTime.Now.ToString & "] " & Text & vbNewLine)
 		End If
 	End Sub
-	Private Sub btnStart_Click(sender As Object, e As EventArgs) Handles btnStartStop.Click
+	Private Sub btnStartStop_Click(sender As Object, e As EventArgs) Handles btnStartStop.Click
 		' The same button starts watching when there is no watcher or it is stopped, and stops it
 		' otherwise.
 		If Watcher Is Nothing OrElse Not Watcher.EnableRaisingEvents Then
