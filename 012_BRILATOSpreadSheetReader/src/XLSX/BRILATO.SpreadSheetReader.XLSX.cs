@@ -180,7 +180,7 @@ namespace BRILATO.SpreadSheetReader.XLSX
             var result = 0;
             for(var i = designator.Length - 1; i >= 0; --i)
             {
-                var val = (int)designator[i] - 65;
+                var val = designator[i] - 65;
                 if(charIdx > 0)
                 {
                     val += 1;
