@@ -434,10 +434,10 @@ Public Class frmMain
         If Active IsNot Nothing Then
             Using RefForm As New frmReferences
                 RefForm.Initialize(Active)
-                Dim created As DialogResult = RefForm.ShowDialog
+                Dim result As DialogResult = RefForm.ShowDialog
                 ' References are written back to the editor only when the dialog returns OK.
                 ' Cancel leaves them untouched.
-                If created = Windows.Forms.DialogResult.OK Then RefForm.SetFromList(Active)
+                If result = Windows.Forms.DialogResult.OK Then RefForm.SetFromList(Active)
             End Using
         End If
     End Sub
