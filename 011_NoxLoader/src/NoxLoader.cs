@@ -153,8 +153,7 @@ namespace NoxLoader
             input.Seek(0, SeekOrigin.Begin);
             while (input.Position < input.Length)
             {
-                var val = formatter.Deserialize(input);
-                root.Add(val);
+                root.Add(formatter.Deserialize(input));
             }
 
             List<Spectrum> returnValue = new List<Spectrum>();
