@@ -1162,9 +1162,7 @@ Public Class frmMain
                 settingsXml = sw.ToString()
             End Using
 
-            Dim data As Byte()
-            data = System.Text.Encoding.UTF8.GetBytes(settingsXml)
-            settingsXml = Convert.ToBase64String(data)
+            settingsXml = Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(settingsXml))
 
             CollectLog("Collecting connection settings...")
             CollectLog("Connection settings will be included when this log is copied.")
