@@ -94,14 +94,14 @@ Public Class BrugComponent
             ' Omega max & Q
 
 
-            Dim YMax As Double = numQ2.Value
+            Dim Q As Double = numQ2.Value
             Select Case cbQ2dim.SelectedIndex
                 Case 1
-                    YMax *= 10 ^ -3
+                    Q *= 10 ^ -3
                 Case 2
-                    YMax *= 10 ^ -6
+                    Q *= 10 ^ -6
                 Case 3
-                    YMax *= 10 ^ -9
+                    Q *= 10 ^ -9
             End Select
             Dim alpha = numalpha2.Value
             Dim OmegaMax = numOmega.Value
@@ -113,7 +113,7 @@ Public Class BrugComponent
                     OmegaMax *= 2 * Math.PI ' (in Hz)
             End Select
             ' E.g. Q = 1e-5, α = 0.9, ω = 100 gives 1e-5 * 100^-0.1 ≈ 6.31e-6 F.
-            brugCapcitance = YMax * OmegaMax ^ (alpha - 1.0)
+            brugCapcitance = Q * OmegaMax ^ (alpha - 1.0)
         End If
 
         Dim retVal = New List(Of Result)
