@@ -11,8 +11,8 @@ Public Class CustomSizeControl
       InitializeComponent()
 
       ' Add any initialization after the InitializeComponent() call.
-      AddHandler tbWidth.Enter, AddressOf HandleARKeyDown
-      AddHandler tbHeight.Enter, AddressOf HandleARKeyDown
+      AddHandler tbWidth.Enter, AddressOf HandleSizeBoxEnter
+      AddHandler tbHeight.Enter, AddressOf HandleSizeBoxEnter
    End Sub
 
    Public Property CustomSize As System.Drawing.Size
@@ -37,7 +37,7 @@ Public Class CustomSizeControl
    ''' Runs when a box gains focus. Only that box's TextChanged is hooked, so the value written into
    ''' the other box does not trigger a recalculation in return.
    ''' </summary>
-   Private Sub HandleARKeyDown(sender As Object, e As EventArgs)
+   Private Sub HandleSizeBoxEnter(sender As Object, e As EventArgs)
       If (sender Is tbWidth) Then
          changeWidth = False
 
