@@ -186,7 +186,7 @@ Public Class Legend
     Public Function GetLegendBounds(g As IGraphics, LegendBounds As Rectangle, Series As IEnumerable(Of Series),
                                     maxWidth As Integer) As RectangleF
 
-        Dim ScalingFactor As Single = Parent.ScaleSingle(Parent.AxisThickness)
+        Dim scaledAxisThickness As Single = Parent.ScaleSingle(Parent.AxisThickness)
 
         Using LEGENDFONT = Parent.ScaleFont(Font)
 
@@ -256,7 +256,7 @@ Public Class Legend
                     End If
 
                     ' larger ScalingFactors will have larger legend text and larger scrollbars
-                    XPOSN = Parent.ScaleInt(1) + ScalingFactor ' 1 pixel at 96 dpi
+                    XPOSN = Parent.ScaleInt(1) + scaledAxisThickness ' 1 pixel at 96 dpi
 
                     'SCROLLBAR Size in points at 96 dpi
                     approximateLegendWidth = CInt(approximateTextWidth + Parent.ScaleSingle(28) + 2 * XMargin)
