@@ -187,8 +187,7 @@ Namespace GraphObjects
 
       ' Double division never throws: equal X values give an infinite or NaN slope, which is
       ' printed as such.
-      Dim d As Double = X1 - X2
-      Dim slope As Double = (Y1 - Y2) / d
+      Dim slope As Double = (Y1 - Y2) / (X1 - X2)
       Dim slope_pixels As Double = (p.Y - p2.Y) / (p.X - p2.X)
 
       g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
