@@ -36,17 +36,17 @@ Namespace telnoVan.Fitting
 		''' <param name="Grade">Grade of polynomal</param>
 		''' <returns>returns array with factors for the grades beginning with grade 0</returns>
 		Public Shared Function PolynomalFit(ByVal data()() As Double, ByVal Grade As Integer) As Double()
-			Dim my As New telnoVan.MatrixOperations.Matrix(CInt(Grade + 1), CInt(Grade + 1))
-			Dim c As New telnoVan.MatrixOperations.Matrix(CInt(Grade + 1), 1)
+			Dim my As New telnoVan.MatrixOperations.Matrix(Grade + 1, Grade + 1)
+			Dim c As New telnoVan.MatrixOperations.Matrix(Grade + 1, 1)
 			For i As Integer = 1 To my.Columns
 				For j As Integer = 1 To my.Rows
 					' Builds the normal equations: entry (j, i) is the sum of x^(i + j - 2) and
 					' c(j) the sum of x^(j - 1) * y, filled once in the first column pass. For
 					' points (0,1) and (1,3) at Grade 1 the system is [2 1; 1 1] a = [4 3], giving
 					' 1 + 2x. Fewer than Grade + 1 distinct x values make the matrix singular.
-					my(j, i) = datacount(data, CInt((i - 1) + (j - 1)), True)
+					my(j, i) = datacount(data, (i - 1) + (j - 1), True)
 					If i = 1 Then
-						c(j, 1) = datacount(data, CInt(j - 1), False)
+						c(j, 1) = datacount(data, j - 1, False)
 					End If
 				Next
 			Next
