@@ -344,11 +344,11 @@ Public Class Matrix
 
             Dim line = New Double(m2.Columns - 1) {}
             For j As Integer = 1 To m2.Columns
-                Dim rms As Double = 0
+                Dim sum As Double = 0
                 For k As Integer = 1 To m1.Columns
-                    rms += m1(i, k) * m2(k, j)
+                    sum += m1(i, k) * m2(k, j)
                 Next
-                line(j - 1) = rms
+                line(j - 1) = sum
             Next
             res.Add(line)
         Next
