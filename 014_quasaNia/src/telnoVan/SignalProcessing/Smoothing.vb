@@ -30,51 +30,50 @@ Namespace telnoVan.SignalProcessing
             If FittingPts < grade + 3 OrElse XLen < FittingPts Then Return yArray
 
             'variables
-            Dim sqrDistanceList = New List(Of Double)
+            Dim distanceList = New List(Of Double)
             Dim xList = New List(Of Double)
             Dim yList = New List(Of Double)
             Dim weights = New Double(FittingPts - 1) {}
             Dim residuals = New Double(FittingPts - 1) {}
             Dim outList = New List(Of Double)
-            Dim sqrDistance As Double
+            Dim distance As Double
             Dim newY_Est As Double
-            Dim sqrDistance3 As Double
+            Dim maxDistance As Double
             Dim SqrResiduals6Sigma As Double
             For Ptn = 0 To XLen - 1
                 'find the nearest neigbours
-                sqrDistanceList.Clear()
+                distanceList.Clear()
                 xList.Clear()
                 yList.Clear()
                 ' The point itself goes in first at distance 0, so it is always among its own
                 ' neighbours.
-                sqrDistanceList.Add(0)
+                distanceList.Add(0)
                 xList.Add(xArray(Ptn))
                 yList.Add(yArray(Ptn))
                 For i = 0 To XLen - 1
                     If i = Ptn Then Continue For
-                    ' This holds the absolute x-distance, not its square.
-                    sqrDistance = System.Math.Abs(xArray(Ptn) - xArray(i))
+                    distance = System.Math.Abs(xArray(Ptn) - xArray(i))
                     Dim inserted = False
                     ' Keeps the lists sorted by ascending distance. With the strict "<", an equal
                     ' distance goes after those already held.
-                    For j = 0 To sqrDistanceList.Count - 1
-                        If sqrDistance < sqrDistanceList(j) Then
+                    For j = 0 To distanceList.Count - 1
+                        If distance < distanceList(j) Then
                             inserted = True
-                            sqrDistanceList.Insert(j, sqrDistance)
+                            distanceList.Insert(j, distance)
                             xList.Insert(j, xArray(i))
                             yList.Insert(j, yArray(i))
                             Exit For
                         End If
                     Next
-                    If Not inserted AndAlso sqrDistanceList.Count < FittingPts Then
-                        sqrDistanceList.Add(sqrDistance)
+                    If Not inserted AndAlso distanceList.Count < FittingPts Then
+                        distanceList.Add(distance)
                         xList.Add(xArray(i))
                         yList.Add(yArray(i))
                     End If
                     ' Trims back to FittingPts, dropping the farthest. A tie with the farthest
                     ' kept point is not taken once the list is full.
-                    If sqrDistanceList.Count > FittingPts Then
-                        sqrDistanceList.RemoveAt(FittingPts)
+                    If distanceList.Count > FittingPts Then
+                        distanceList.RemoveAt(FittingPts)
                         xList.RemoveAt(FittingPts)
                         yList.RemoveAt(FittingPts)
                     End If
@@ -82,12 +81,12 @@ Namespace telnoVan.SignalProcessing
 
                 'compute smooth aka regression
                 'computing weights
-                sqrDistance3 = sqrDistanceList(FittingPts - 1)
+                maxDistance = distanceList(FittingPts - 1)
                 For i = 0 To FittingPts - 1
                     ' Tricube weight. The farthest neighbour gets 0, and half that distance gives
                     ' (1-0.125)^3 ≈ 0.67. If all neighbours share one x, this is 0/0 and the
                     ' weights are NaN.
-                    weights(i) = (1 - (sqrDistanceList(i) / sqrDistance3) ^ 3) ^ 3
+                    weights(i) = (1 - (distanceList(i) / maxDistance) ^ 3) ^ 3
                 Next
 
                 'get the arrays
