@@ -20,13 +20,11 @@ Namespace telnoVan.Calculus
         End Function
 
         Private Shared Function GetBaselineIntegral(Baseline As Double(), x1 As Double, x2 As Double) As Double
-            Dim x1_ As Double = x1
-            Dim x2_ As Double = x2
             ' Baseline is read as slope m then intercept t. Returns the area under m x + t from x1
             ' to x2.
             Dim m As Double = Baseline(0)
             Dim t As Double = Baseline(1)
-            Return -t * x1_ + t * x2_ - (x1_ ^ 2 * m) / 2 + (x2_ ^ 2 * m) / 2
+            Return -t * x1 + t * x2 - (x1 ^ 2 * m) / 2 + (x2 ^ 2 * m) / 2
         End Function
         ''' <summary>
         ''' Integrate
@@ -48,8 +46,6 @@ Namespace telnoVan.Calculus
             ' The baseline is the straight line through (first X, B1Y) and (last X, B2Y).
             LinearRegression.GetRegression({{X(0), X.Last}, {B1Y, B2Y}}, BL)
 
-            Dim X_First As Double = X(0)
-            Dim X_Last As Double = X.Last
             'polynomfunktion 2ten grades durch die peaks -> midpoints -> extremalstellen 
             'und dann integration der polynomfunktion und subtraktion der baseline intergrals
             'Ideal wäre natürlich auch eine Berechnung der peakposition, peakweite u.s.w
@@ -88,14 +84,8 @@ Namespace telnoVan.Calculus
             Dim BL As Double() = Nothing
             LinearRegression.GetRegression({{X(0), X.Last}, {B1Y, B2Y}}, BL)
 
-            Dim X_First As Double = X(0)
-            Dim X_Last As Double = X.Last
-
             Dim Sum As Double = 0.0R
             For index = 0 To X.Count - 2
-                Dim X1 As Double = X(index + 1)
-                Dim X0 As Double = X(index)
-
                 Dim XX1 As Double = X(index)
                 Dim XX2 As Double = X(index + 1)
 
