@@ -798,7 +798,6 @@ Public Class Matrix
     Public Shared Function Gauss(ByVal SourceMatrix As Matrix) As Matrix
         Dim source_matrix As New Matrix(SourceMatrix)
         Dim i, j, l, f As Integer
-        Dim gr As Double
 
         Dim pivot As Integer = 1
 
@@ -916,7 +915,6 @@ Public Class Matrix
             Throw New Exception("Incompatible matrices!")
         End If
         Dim i, j, l, f As Integer
-        Dim gr As Double
 
         Dim pivot As Integer = 1
         ' Link collects the elimination multipliers below the diagonal and, with its unit
