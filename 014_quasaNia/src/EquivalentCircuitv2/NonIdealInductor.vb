@@ -26,7 +26,7 @@ Public Class NonIdealInductor
     ''' </summary>
     Public Overrides ReadOnly Property UniqueID As Long
         Get
-            Return 1121526874
+            Return UniqueIDField
         End Get
     End Property
 
