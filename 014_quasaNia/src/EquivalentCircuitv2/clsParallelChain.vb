@@ -79,11 +79,11 @@ Namespace EquivalentCircuitv2
                     lasteleahead = rect1
                 Else
                     Dim EleX As Integer = ActX
-                    actahead = CInt(actahead + (Math.Abs(lasteleactahead) + dEle + Math.Abs(rect1)))
+                    actahead = actahead + (Math.Abs(lasteleactahead) + dEle + Math.Abs(rect1))
                     g.DrawLine(Cablepen, EleX, actahead, EleX + wCable, actahead)
                     EleX += wCable
 
-                    Dim EleRect As New Rectangle(EleX, CInt(actahead + rect1), wEle, hEle)
+                    Dim EleRect As New Rectangle(EleX, actahead + rect1, wEle, hEle)
                     Element.PaintElement(g, ScalingFactor, EleRect, Cablepen, NameFont, BackBrush)
                     DrawElementDescription(Element, g, ScalingFactor, EleRect)
                     If EleRect.Contains(CheckPoint) Then EleAtPos = EleCounter
@@ -124,7 +124,7 @@ Namespace EquivalentCircuitv2
                     End If
                     lasteleahead = rect1
                 Else
-                    actahead = CInt(actahead + (Math.Abs(lasteleactahead) + dEle + Math.Abs(rect1)))
+                    actahead = actahead + (Math.Abs(lasteleactahead) + dEle + Math.Abs(rect1))
                     subchain.Drawchain(g, Cablepen, ElementBorder, ActX, actahead, hEle, wEle, wCable, dEle, NameFont, ActLength, BackBrush, CheckPoint, EleAtPos, EleCounter, ScalingFactor)
 
                     g.DrawLine(Cablepen, ActX + cl, actahead, ActX + cl + wCable, actahead)
@@ -241,11 +241,11 @@ Namespace EquivalentCircuitv2
                 Dim rect2 As Integer = CInt(hEle / 2) + DescriptionHeight(el, ScalingFactor)
 
                 If ahead Then
-                    AheadUp = CInt(AheadUp - (Math.Abs(LastHeight1) + dEle + Math.Abs(rect2)))
+                    AheadUp = AheadUp - (Math.Abs(LastHeight1) + dEle + Math.Abs(rect2))
                     LastHeight1 = rect1
                     ahead = False
                 Else
-                    BelowDown += CInt(Math.Abs(LastHeight2) + dEle + Math.Abs(rect1))
+                    BelowDown += Math.Abs(LastHeight2) + dEle + Math.Abs(rect1)
                     LastHeight2 = rect2
                     ahead = True
                 End If
@@ -257,20 +257,20 @@ Namespace EquivalentCircuitv2
                 Dim rect2 As Integer = 0
                 If ahead Then
                     subsubchain.ChainHeight(subsubchain, rect1, rect2, hEle, dEle, ScalingFactor)
-                    AheadUp -= CInt(Math.Abs(LastHeight1) + dEle + Math.Abs(rect2))
+                    AheadUp -= Math.Abs(LastHeight1) + dEle + Math.Abs(rect2)
                     LastHeight1 = rect1
                     ahead = False
                 Else
                     subsubchain.ChainHeight(subsubchain, rect1, rect2, hEle, dEle, ScalingFactor)
-                    BelowDown += CInt(Math.Abs(LastHeight2) + dEle + Math.Abs(rect1))
+                    BelowDown += Math.Abs(LastHeight2) + dEle + Math.Abs(rect1)
                     LastHeight2 = rect2
                     ahead = True
                 End If
 
             Next
             ' The outermost row's own half height is added at the end.
-            ToTop = CInt(AheadUp - Math.Abs(LastHeight1))
-            ToBottom = CInt(BelowDown + Math.Abs(LastHeight2))
+            ToTop = AheadUp - Math.Abs(LastHeight1)
+            ToBottom = BelowDown + Math.Abs(LastHeight2)
         End Sub
         Friend Overrides Function ImpedanceRecursive(Frequency As Double, Parameters() As Double, ByRef pCount As Integer) As telnoVan.ComplexNumbers.Complex
             ' das pCount bleibt ansonsten immer dass die richtige zahl drinsteht.

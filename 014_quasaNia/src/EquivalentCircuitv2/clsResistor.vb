@@ -76,7 +76,7 @@ Namespace EquivalentCircuitv2
 			
 			'draw course line
 			Using dp As New Pen(ColorBackbone, CablePen.Width)
-				g.DrawLine(dp, CInt(TargetRect.Left), CInt(TargetRect.Height / 2) + TargetRect.Top, CInt(TargetRect.Right), CInt(TargetRect.Height / 2) + TargetRect.Top)
+				g.DrawLine(dp, TargetRect.Left, CInt(TargetRect.Height / 2) + TargetRect.Top, TargetRect.Right, CInt(TargetRect.Height / 2) + TargetRect.Top)
 			End Using
 			
 			Dim myRect As New RectangleF(rTarget.Location, New SizeF(rTarget.Width, rTarget.Height / 2))

@@ -228,7 +228,7 @@ Public Module TabbedImport
     Private Function SplitBy(ByVal data As Double()(), ByVal column As Integer, ByVal RoundTo As Integer) As List(Of Double()())
         ' Apart from -1, RoundTo goes to Math.Round as the digit count, which accepts only 0 to
         ' 15.
-        Dim toround As Boolean = CBool(Not RoundTo = -1)
+        Dim toround As Boolean = Not RoundTo = -1
         Dim ret As New List(Of Double()())
         Dim current As Double
         ' Rows are read as data(row)(column) here, not in the column-major layout that

@@ -223,7 +223,7 @@ Public Class DoublebufferedListView
                 Try
                     SendMessage(Me.Handle, DoublebufferedListView.LVM_GETGROUPINFOBYINDEX, i, _LVG)
                     lvg.iGroupId = _LVG.iGroupId
-                    SendMessage(Me.Handle, LVM_SETGROUPINFO, CInt(_LVG.iGroupId), lvg)
+                    SendMessage(Me.Handle, LVM_SETGROUPINFO, _LVG.iGroupId, lvg)
                 Catch ex As Exception
 
                 End Try
@@ -253,7 +253,7 @@ Public Class DoublebufferedListView
                 Try
                     SendMessage(Me.Handle, DoublebufferedListView.LVM_GETGROUPINFOBYINDEX, Groupindex, _LVG)
                     lvg.iGroupId = _LVG.iGroupId
-                    SendMessage(Me.Handle, LVM_SETGROUPINFO, CInt(_LVG.iGroupId), lvg)
+                    SendMessage(Me.Handle, LVM_SETGROUPINFO, _LVG.iGroupId, lvg)
                 Catch ex As Exception
 
                 End Try

@@ -42,7 +42,7 @@ Public Class ElementButtons
         If tag IsNot Nothing Then
             Dim textToenter As String = tag.TextToEnter
             If eA.Button = MouseButtons.Left Then
-                Dim connection As ConnectionType = CType(If(cbSer.Checked, ConnectionType.Series, ConnectionType.Parallel), ConnectionType)
+                Dim connection As ConnectionType = If(cbSer.Checked, ConnectionType.Series, ConnectionType.Parallel)
                 AddElement(textToenter, connection)
             Else
                 AddElement(textToenter, ConnectionType.Parallel)

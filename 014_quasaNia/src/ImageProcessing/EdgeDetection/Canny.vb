@@ -326,11 +326,11 @@ Namespace ImageProcessing.EdgeDetection
             Return pv.SobelX
         End Function
         Private Function GetSobelY(pv As PixelContent) As Double
-            Return CDbl(pv.SobelY)
+            Return pv.SobelY
         End Function
 
         Private Function GetSobel(pv As PixelContent) As Double
-            Return CDbl(pv.Sobel)
+            Return pv.Sobel
         End Function
 
         Private Sub SetGrayscale(pv As PixelContent, NewValue As Double)
@@ -546,7 +546,7 @@ Namespace ImageProcessing.EdgeDetection
                 For j As Integer = 0 To InitialImageSize.Height - 1
                     With ImageInformation(i)(j)
                         If Not .OOB Then
-                            Dim value As Double = CDbl(.SobelX)
+                            Dim value As Double = .SobelX
                             Dim grayChannel As Double
                             grayChannel = If(MaxValue > MinValue, (255.0 / (MaxValue - MinValue)) * (value - MinValue), 0.0)
                             Dim col As Color = Color.FromArgb(CInt(grayChannel), CInt(grayChannel), CInt(grayChannel))
@@ -578,7 +578,7 @@ Namespace ImageProcessing.EdgeDetection
                 For j As Integer = 0 To InitialImageSize.Height - 1
                     With ImageInformation(i)(j)
                         If Not .OOB Then
-                            Dim value As Double = CDbl(.SobelY)
+                            Dim value As Double = .SobelY
                             Dim grayChannel As Double
                             grayChannel = If(MaxValue > MinValue, (255.0 / (MaxValue - MinValue)) * (value - MinValue), 0.0)
                             Dim col As Color = Color.FromArgb(CInt(grayChannel), CInt(grayChannel), CInt(grayChannel))
@@ -613,7 +613,7 @@ Namespace ImageProcessing.EdgeDetection
                 For j As Integer = 0 To InitialImageSize.Height - 1
                     With ImageInformation(i)(j)
                         If Not .OOB Then
-                            Dim value As Double = CDbl(.Sobel)
+                            Dim value As Double = .Sobel
                             Dim grayChannel As Double
                             grayChannel = If(MaxValue > MinValue, (255.0 / (MaxValue - MinValue)) * (value - MinValue), 0.0)
                             Dim col As Color = Color.FromArgb(CInt(grayChannel), CInt(grayChannel), CInt(grayChannel))
@@ -701,7 +701,7 @@ Namespace ImageProcessing.EdgeDetection
                             .IsEdge = False
                             Continue For
                         End If
-                        Dim value As Double = CDbl(.Sobel)
+                        Dim value As Double = .Sobel
                         Dim grayChannel As Double
                         grayChannel = (255.0 / (MaxValue - MinValue)) * (value - MinValue)
                         ' Strictly greater. Example: min 0, max 510, thresh 128: a Sobel of 257
