@@ -739,7 +739,7 @@ namespace LanteTix.MathNG
                     }
 
                     // Find best and worst
-                    var (bestIdx, secondBestIdx, worstIdx) = this.GetBestWorst(ssrs);
+                    var (bestIdx, secondWorstIdx, worstIdx) = this.GetBestWorst(ssrs);
 
                     // Check for convergence
                     if (this.IsConverged(ssrs, tolerance) || run > iterations)
@@ -754,7 +754,7 @@ namespace LanteTix.MathNG
                     // Do Reflection (rho = 1), calculate centroid and detect how good it is
                     this.ReflectExpandContract(simplex[worstIdx], centroid, ref reflected, 1.0);
                     double refSSR = this.GetSSR(reflected, token);
-                    if (ssrs[bestIdx] <= refSSR && refSSR < ssrs[secondBestIdx])
+                    if (ssrs[bestIdx] <= refSSR && refSSR < ssrs[secondWorstIdx])
                     {
                         // It is good enough, so replace worst with reflected
                         ssrs[worstIdx] = refSSR;
@@ -881,45 +881,43 @@ namespace LanteTix.MathNG
             return (stdDev / avgY) < tolerance;
         }
 
-        private (int best, int secondBest, int worst) GetBestWorst(double[] ssrs)
+        private (int best, int secondWorst, int worst) GetBestWorst(double[] ssrs)
         {
-            double first = double.PositiveInfinity;
+            double lowest = double.PositiveInfinity;
             // The maximum trackers start at negative infinity so the first vertex always becomes
             // the worst; vertices set to positive infinity after clamping are therefore always
             // chosen as worst.
-            double second = double.NegativeInfinity;
-            double third = double.NegativeInfinity;
-            int firstIdx = 0;
-            int secondIdx = 0;
-            int thirdIdx = 0;
+            double highest = double.NegativeInfinity;
+            double secondHighest = double.NegativeInfinity;
+            int lowestIdx = 0;
+            int highestIdx = 0;
+            int secondHighestIdx = 0;
             for (int i = 0; i <= this.parameterCount; i++)
             {
-                if (ssrs[i] < first)
+                if (ssrs[i] < lowest)
                 {
-                    first = ssrs[i];
-                    firstIdx = i;
+                    lowest = ssrs[i];
+                    lowestIdx = i;
                 }
 
                 // The running maximum and its runner-up are tracked together; when a new maximum
                 // is found, the old maximum moves down to become the runner-up.
-                if (ssrs[i] > second)
+                if (ssrs[i] > highest)
                 {
-                    third = second;
-                    thirdIdx = secondIdx;
-                    second = ssrs[i];
-                    secondIdx = i;
+                    secondHighest = highest;
+                    secondHighestIdx = highestIdx;
+                    highest = ssrs[i];
+                    highestIdx = i;
                 }
-                else if (ssrs[i] > third && i != secondIdx)
+                else if (ssrs[i] > secondHighest && i != highestIdx)
                 {
-                    third = ssrs[i];
-                    thirdIdx = i;
+                    secondHighest = ssrs[i];
+                    secondHighestIdx = i;
                 }
             }
 
-            // The tuple is returned as (lowest, second highest, highest). The FitNM local named
-            // secondBestIdx therefore holds the second worst vertex, which is the index the
-            // reflection test compares against.
-            return (firstIdx, thirdIdx, secondIdx);
+            // The tuple is returned as (lowest, second highest, highest).
+            return (lowestIdx, secondHighestIdx, highestIdx);
         }
 
         private void Centroid(double[][] simplex, ref double[] centroid, int worstIdx)
