@@ -211,12 +211,12 @@ namespace LanteTix.MathNG
                 for (int i = ts.StartIndex; i <= ts.EndIndex; i++)
                 {
                     Complex fitValue = this.fit(this.x[i], p);
-                    double fy = this.y[i].Real - fitValue.Real;
-                    double fx = this.y[i].Imaginary - fitValue.Imaginary;
+                    double diffReal = this.y[i].Real - fitValue.Real;
+                    double diffImag = this.y[i].Imaginary - fitValue.Imaginary;
                     // Each thread writes only its own indices, so entries never overlap between
                     // threads.
-                    Interlocked.Exchange(ref this.values[i], fy * fy * this.w[i].Real);
-                    Interlocked.Exchange(ref this.values[this.dataCount + i], fx * fx * this.w[i].Imaginary);
+                    Interlocked.Exchange(ref this.values[i], diffReal * diffReal * this.w[i].Real);
+                    Interlocked.Exchange(ref this.values[this.dataCount + i], diffImag * diffImag * this.w[i].Imaginary);
                 }
 
                 ts.FinishHandle.Set();
