@@ -131,10 +131,8 @@ namespace LanteTix.MathNG.EISModels
 
             if (this.availableUserElements.TryGetValue(abbreviation, out impl))
             {
-                var ret = new UserElement<T>(
+                return new UserElement<T>(
                     string.Empty, parser, this, impl);
-
-                return ret;
             }
 
             return null;

@@ -44,14 +44,12 @@ namespace LanteTix.MathNG.EISModels
         /// </summary>
         public CircuitElementCollection<T> GetCircuitElements()
         {
-            var zack = CollectParametersIterator<T>.Collect(this);
-            return zack.Item1;
+            return CollectParametersIterator<T>.Collect(this).Item1;
         }
 
         public ElementParameterCollection<T> GetCircuitElementParameters()
         {
-            var zack = CollectParametersIterator<T>.Collect(this);
-            return zack.Item2;
+            return CollectParametersIterator<T>.Collect(this).Item2;
         }
 
         public (CircuitElementCollection<T>, ElementParameterCollection<T>)

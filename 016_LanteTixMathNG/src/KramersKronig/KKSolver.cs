@@ -42,9 +42,7 @@ namespace LanteTix.MathNG.KramersKronig {
                 }
                 solver.Prepare(inputData, settings);
 
-                var r = CalculateResult(inputData, settings, solver, cancel);
-
-                return r;
+                return CalculateResult(inputData, settings, solver, cancel);
             } finally {
                 if (solver != null) solver.Cleanup();
             }

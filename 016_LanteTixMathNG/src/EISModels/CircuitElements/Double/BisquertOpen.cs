@@ -54,9 +54,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 
             // coth diverges as its argument tends to 0, so at a very small L the result grows very
             // large.
-            Complex result = Complex.Sqrt(Z_L * R_ion) * Complex.Coth(T * Complex.Sqrt(R_ion / Z_L));
-
-            return result;
+            return Complex.Sqrt(Z_L * R_ion) * Complex.Coth(T * Complex.Sqrt(R_ion / Z_L));
         }
 
         public override Complex InverseImpedance(double frequency, double[] parameters, ref int pIndex)
@@ -74,9 +72,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 
             // The reciprocal of the impedance above, with coth replaced by tanh, which avoids
             // dividing by coth.
-            Complex result = (1.0 / Complex.Sqrt(Z_L * R_ion)) * Complex.Tanh(T * Complex.Sqrt(R_ion / Z_L));
-
-            return result;
+            return (1.0 / Complex.Sqrt(Z_L * R_ion)) * Complex.Tanh(T * Complex.Sqrt(R_ion / Z_L));
         }
     }
 }

@@ -49,9 +49,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             Complex jw = new Complex(0.0, angularFrequency);
             // With alpha = 1 this reduces to (1 + jωτ)/(jωC), a capacitor in series with a
             // resistor of value τ/C.
-            Complex result = (1.0 + Complex.Pow(jw * tau, alpha)) / (jw * C);
-
-            return result;
+            return (1.0 + Complex.Pow(jw * tau, alpha)) / (jw * C);
         }
 
         public override Complex InverseImpedance(double frequency, double[] parameters, ref int pIndex)
@@ -65,9 +63,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             Complex jw = new Complex(0.0, angularFrequency);
             // The exact reciprocal of the impedance expression, used to avoid a second division
             // when elements are combined.
-            Complex result = jw * C / (1.0 + Complex.Pow(jw * tau, alpha));
-
-            return result;
+            return jw * C / (1.0 + Complex.Pow(jw * tau, alpha));
         }
     }
 }

@@ -48,9 +48,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
             Complex jw = new Complex(0.0, angularFrequency);
             // With beta = 1 this reduces to (1 + jωτ)/(jωC). A smaller beta flattens the
             // high-frequency rise.
-            Complex result = Complex.Pow(1.0 + jw * tau, beta) / (jw * C);
-
-            return result;
+            return Complex.Pow(1.0 + jw * tau, beta) / (jw * C);
         }
 
         public override Complex InverseImpedance(double frequency, double[] parameters, ref int pIndex)
@@ -63,9 +61,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 
             Complex jw = new Complex(0.0, angularFrequency);
             // The exact reciprocal of the impedance expression.
-            Complex result = jw * C / Complex.Pow(1.0 + jw * tau, beta);
-
-            return result;
+            return jw * C / Complex.Pow(1.0 + jw * tau, beta);
         }
     }
 }

@@ -50,9 +50,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 
             Complex jw = new Complex(0.0, angularFrequency);
             // With beta = 1 this reduces to Cole-Cole. With alpha = 1 it reduces to Cole-Davidson.
-            Complex result = Complex.Pow(1.0 + Complex.Pow(jw * tau, alpha), beta) / (jw * C);
-
-            return result;
+            return Complex.Pow(1.0 + Complex.Pow(jw * tau, alpha), beta) / (jw * C);
         }
 
         public override Complex InverseImpedance(double frequency, double[] parameters, ref int pIndex)
@@ -66,9 +64,7 @@ namespace LanteTix.MathNG.EISModels.CircuitElements.Double
 
             Complex jw = new Complex(0.0, angularFrequency);
             // The exact reciprocal of the impedance expression.
-            Complex result = jw * C / Complex.Pow(1.0 + Complex.Pow(jw * tau, alpha), beta);
-
-            return result;
+            return jw * C / Complex.Pow(1.0 + Complex.Pow(jw * tau, alpha), beta);
         }
     }
 }
