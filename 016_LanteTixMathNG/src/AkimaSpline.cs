@@ -61,10 +61,9 @@ namespace LanteTix.MathNG
 
             // mVals[i] is the slope of the segment from point i to i+1; the last entry repeats the
             // one before it so the array has one value per node.
-            int lastIndex = dataCount;
-            for (int i = 0; i < lastIndex; i++)
+            for (int i = 0; i < dataCount; i++)
             {
-                if (i < lastIndex - 1)
+                if (i < dataCount - 1)
                 {
                     // Use i + 1 - i
                     mVals[i] = (lst[i + 1].y - lst[i].y) / (lst[i + 1].x - lst[i].x);
@@ -75,7 +74,7 @@ namespace LanteTix.MathNG
                 }
             }
 
-            for ( int i = 0; i < lastIndex; i++ )
+            for ( int i = 0; i < dataCount; i++ )
             {
                 if ( i == 0 )
                 {
@@ -90,11 +89,11 @@ namespace LanteTix.MathNG
                 }
                 else if ( i == dataCount - 2 )
                 {
-                    tVals[i] = FindCornerSlope(x[lastIndex - 2], x[lastIndex - 3], y[lastIndex - 3], x[lastIndex - 2], y[lastIndex - 2], x[lastIndex - 1], y[lastIndex - 1]);
+                    tVals[i] = FindCornerSlope(x[dataCount - 2], x[dataCount - 3], y[dataCount - 3], x[dataCount - 2], y[dataCount - 2], x[dataCount - 1], y[dataCount - 1]);
                 }
                 else if (i == dataCount - 1)
                 {
-                    tVals[i] = FindCornerSlope(x[lastIndex - 1], x[lastIndex - 3], y[lastIndex - 3], x[lastIndex - 2], y[lastIndex - 2], x[lastIndex - 1], y[lastIndex - 1]);
+                    tVals[i] = FindCornerSlope(x[dataCount - 1], x[dataCount - 3], y[dataCount - 3], x[dataCount - 2], y[dataCount - 2], x[dataCount - 1], y[dataCount - 1]);
                 }
                 else
                 {
