@@ -94,7 +94,7 @@ namespace LanteTix.MathNG.KramersKronig
             var rCol = dV.Count;
 
             // Time constants are the reciprocals of the frequency grid between wmin and wmax.
-            var freqs = modMisc.GetFreqs(wmin, wmax, nTimeConstants).Select(f => 1 / f).ToArray();
+            var taus = modMisc.GetFreqs(wmin, wmax, nTimeConstants).Select(f => 1 / f).ToArray();
 
             // The buffers are reused across calls, so they must be reset before accumulating.
             Array.Clear(a, 0, a.Length);
@@ -104,7 +104,7 @@ namespace LanteTix.MathNG.KramersKronig
             // real-part and imaginary-part residual terms.
             for (var i = 0; i < nTimeConstants; i++)
             {
-                var tauk = freqs[i];
+                var tauk = taus[i];
                 for (var k = 0; k < rCol; k++)
                 {
                     var wiK = wi[k];
@@ -114,7 +114,7 @@ namespace LanteTix.MathNG.KramersKronig
 
                     for (var kj = 0; kj < nTimeConstants; kj++)
                     {
-                        a[i, kj] += wiWsK / (1 + (freqs[kj] * freqs[kj] * wsK * wsK));
+                        a[i, kj] += wiWsK / (1 + (taus[kj] * taus[kj] * wsK * wsK));
                     }
 
                     a[i, nTimeConstants] += wiWsK;
@@ -135,7 +135,7 @@ namespace LanteTix.MathNG.KramersKronig
 
                     for (var j = 0; j < nTimeConstants; j++)
                     {
-                        a[i, j] += ((wiWsK * tauk * wsK * wsK * freqs[j]) / (1 + (freqs[j] * freqs[j] * wsK * wsK)));
+                        a[i, j] += ((wiWsK * tauk * wsK * wsK * taus[j]) / (1 + (taus[j] * taus[j] * wsK * wsK)));
                     }
 
                     a[i, nTimeConstants] += 0;
@@ -167,7 +167,7 @@ namespace LanteTix.MathNG.KramersKronig
 
                 for (var kj = 0; kj < nTimeConstants; kj++)
                 {
-                    a[count, kj] += wiK / (1 + (freqs[kj] * freqs[kj] * wsK * wsK));
+                    a[count, kj] += wiK / (1 + (taus[kj] * taus[kj] * wsK * wsK));
                 }
 
                 a[count, nTimeConstants] += wiK;
@@ -191,7 +191,7 @@ namespace LanteTix.MathNG.KramersKronig
 
                     for (var kj = 0; kj < nTimeConstants; kj++)
                     {
-                        a[count, kj] -= wiK * freqs[kj] / (1 + (freqs[kj] * freqs[kj] * wsK * wsK));
+                        a[count, kj] -= wiK * taus[kj] / (1 + (taus[kj] * taus[kj] * wsK * wsK));
                     }
 
                     var fPart = nTimeConstants;
@@ -225,7 +225,7 @@ namespace LanteTix.MathNG.KramersKronig
 
                     for (var kj = 0; kj < nTimeConstants; kj++)
                     {
-                        a[count, kj] -= (wiK * wsK * wsK * freqs[kj]) / (1 + (freqs[kj] * freqs[kj] * wsK * wsK));
+                        a[count, kj] -= (wiK * wsK * wsK * taus[kj]) / (1 + (taus[kj] * taus[kj] * wsK * wsK));
                     }
 
                     var fPart = nTimeConstants;
@@ -321,7 +321,7 @@ namespace LanteTix.MathNG.KramersKronig
                 for (var jRc = 0; jRc < nTimeConstants; jRc++)
                 {
                     var partC = c[jRc];
-                    dU += partC / (1 + (jValue * tFreq * freqs[jRc]));
+                    dU += partC / (1 + (jValue * tFreq * taus[jRc]));
                 }
 
                 var point = new KKDatapoint(w, dV1.Y, dU);

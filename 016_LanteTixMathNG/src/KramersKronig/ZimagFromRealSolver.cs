@@ -36,7 +36,7 @@ namespace LanteTix.MathNG.KramersKronig {
             int nParams = nTimeConstants + 1;
 
             // Taus are the reciprocals of frequencies from GetFreqs between wmin and wmax.
-            double[] freqs = modMisc.GetFreqs(wmin, wmax, nTimeConstants).Select(f => 1 / f).ToArray();
+            double[] taus = modMisc.GetFreqs(wmin, wmax, nTimeConstants).Select(f => 1 / f).ToArray();
 
             // The buffers are reused across search steps; unused columns have to be zero.
             Array.Clear(M, 0, M.Length);
@@ -50,7 +50,7 @@ namespace LanteTix.MathNG.KramersKronig {
                 M[i, 0] = 1;
 
                 for (int k = 0; k < nTimeConstants; k++) {
-                    double t = freqs[k];
+                    double t = taus[k];
                     double dd = 1 / (1 + w * w * t * t);
                     M[i, k + 1] = dd;
                 }
@@ -94,7 +94,7 @@ namespace LanteTix.MathNG.KramersKronig {
 
                 for (int k = 0; k < nTimeConstants; k++) {
 
-                    double t = freqs[k];
+                    double t = taus[k];
                     double d1 = 1 / (1 + w * w * t * t);
                     RealSum = RealSum + z[k + 1] * d1;
                     ImagSum = ImagSum + w * t * z[k + 1] * d1;

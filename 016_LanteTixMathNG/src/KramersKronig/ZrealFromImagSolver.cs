@@ -34,7 +34,7 @@ namespace LanteTix.MathNG.KramersKronig {
 
             int nParams = nTimeConstants;
 
-            double[] freqs = modMisc.GetFreqs(wmin, wmax, nTimeConstants).Select(f => 1 / f).ToArray();
+            double[] taus = modMisc.GetFreqs(wmin, wmax, nTimeConstants).Select(f => 1 / f).ToArray();
 
             Array.Clear(M, 0, M.Length);
             Array.Clear(y, 0, y.Length);
@@ -44,11 +44,11 @@ namespace LanteTix.MathNG.KramersKronig {
                 double w = ws[i];
 
                 for (int j = 0; j < nTimeConstants; j++) {
-                    double freq = freqs[j];
-                    double wf = w * freq;
+                    double tau = taus[j];
+                    double wf = w * tau;
                     // Column value is -wt/(1+(wt)²), the imaginary part of a relaxation element
                     // with unit weight.
-                    double term = -w * freq / (1 + wf * wf);
+                    double term = -w * tau / (1 + wf * wf);
                     M[i, j] = term;
 
                 }
@@ -89,7 +89,7 @@ namespace LanteTix.MathNG.KramersKronig {
                 RealSum = 0;
 
                 for (int k = 0; k < nTimeConstants; k++) {
-                    double t = freqs[k];
+                    double t = taus[k];
                     RealSum += z[k] / (1 + w * w * t * t);
                 }
 
@@ -118,7 +118,7 @@ namespace LanteTix.MathNG.KramersKronig {
                 var w = ws[i];
 
                 for (int k = 0; k < nTimeConstants; k++) {
-                    double t = freqs[k];
+                    double t = taus[k];
                     ImagSum += w * z[k] * t / (1 + w * w * t * t);
                 }
 

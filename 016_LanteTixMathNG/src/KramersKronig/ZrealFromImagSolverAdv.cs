@@ -44,7 +44,7 @@ namespace LanteTix.MathNG.KramersKronig {
             // This guards against nParams exceeding the square buffer width.
             if (nParams > count) throw new KKSolverException("Too many parameters resulted from the settings.");
 
-            double[] freqs = modMisc.GetFreqs(wmin, wmax, nTimeConstants).Select(f => 1 / f).ToArray();
+            double[] taus = modMisc.GetFreqs(wmin, wmax, nTimeConstants).Select(f => 1 / f).ToArray();
 
             Array.Clear(M, 0, M.Length);
             Array.Clear(y, 0, y.Length);
@@ -54,8 +54,8 @@ namespace LanteTix.MathNG.KramersKronig {
                 double w = ws[i];
 
                 for (int j = 0; j < nTimeConstants; j++) {
-                    double freq = freqs[j];
-                    double term = -w * freq / (1 + w * w * freq * freq);
+                    double tau = taus[j];
+                    double term = -w * tau / (1 + w * w * tau * tau);
                     M[i, j] = term;
                 }
 
@@ -110,7 +110,7 @@ namespace LanteTix.MathNG.KramersKronig {
                 RealSum = 0;
 
                 for (int k = 0; k < nTimeConstants; k++) {
-                    double t = freqs[k];
+                    double t = taus[k];
                     RealSum += z[k] / (1 + w * w * t * t);
                 }
 
@@ -151,7 +151,7 @@ namespace LanteTix.MathNG.KramersKronig {
                 var w = ws[i];
 
                 for (int k = 0; k < nTimeConstants; k++) {
-                    double t = freqs[k];
+                    double t = taus[k];
                     ImagSum += w * z[k] * t / (1 + w * w * t * t);
                 }
 
