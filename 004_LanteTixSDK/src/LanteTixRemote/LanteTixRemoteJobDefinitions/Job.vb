@@ -171,7 +171,7 @@ Public Class Job
                     Return New InvalidOperationException("The job was not sent successfully due to unknown reasons.")
                 End If
             Finally
-                CloseChannel(TryCast(CObj(Proxy), ICommunicationObject))
+                CloseChannel(Proxy)
             End Try
         Catch ex As Exception
             Return ex
