@@ -389,7 +389,7 @@ Namespace libMath
             ' tanh(300) is 1 to double precision, and this cutoff keeps the 2·c.re used below
             ' under the point near 710 where Math.Cosh overflows. The imaginary part returned here
             ' is always 0. Math.Sign throws ArithmeticException when c.Imaginary is NaN.
-            If Math.Abs(c.re) > 300 Then Return New Complex(CType(Math.Sign(c.Real), Double), CType(Math.Sign(c.Imaginary) * 0, Double))
+            If Math.Abs(c.re) > 300 Then Return New Complex(Math.Sign(c.Real), Math.Sign(c.Imaginary) * 0)
 
             ' tanh(x + iy) = (sinh 2x + i·sin 2y) / (cosh 2x + cos 2y). For c = (1, 0) this is
             ' 3.6269 / (1 + 3.7622), about 0.7616.
@@ -437,7 +437,7 @@ Namespace libMath
             ' Same cutoff as in Tanh, since coth(300) is 1 to double precision. The imaginary part
             ' returned here is always 0.
             If Math.Abs(c.re) > 300 Then
-                Return New Complex(CType(Math.Sign(c.Real), Double), CType(Math.Sign(c.Imaginary) * 0, Double))
+                Return New Complex(Math.Sign(c.Real), Math.Sign(c.Imaginary) * 0)
             End If
 
             Dim tx As Double = 2.0 * c.Real
