@@ -664,7 +664,7 @@ Namespace libMath
             I = 1.0 / rho
             R = c.Real
             A = c.Imaginary
-            Dim real_part As Double = (1.0 - R) * (1.0 - R)
+            Dim square_of_one_minus_r As Double = (1.0 - R) * (1.0 - R)
             Dim imaginary_part As Double = Math.Abs(A)
 
             ' For large |z|, atanh(z) ≈ 1/z ± i·PI/2, with the sign taken from c.Imaginary. A zero
@@ -683,14 +683,14 @@ Namespace libMath
                     I = Copysign(Math.Atan2(2.0, -imaginary_part) / 2.0, A)
                 End If
             Else
-                Dim r_col As Double
+                Dim shifted_imaginary As Double
 
-                r_col = imaginary_part + I
-                Dim z As New Complex((1.0 - R) * (1.0 + R) - r_col * r_col, 2.0 * A)
+                shifted_imaginary = imaginary_part + I
+                Dim z As New Complex((1.0 - R) * (1.0 + R) - shifted_imaginary * shifted_imaginary, 2.0 * A)
                 ' Re(atanh z) = ¼·ln(((1+x)² + y²)/((1-x)² + y²)), which equals ¼·Log1p(4x/((1-x)²
                 ' + y²)). For z = 0.5: 4·0.5/0.25 = 8, Log1p(8) = ln 9 ≈ 2.1972, and 2.1972/4 ≈
                 ' 0.5493.
-                R = Log1p(4.0 * R / (real_part + imaginary_part * imaginary_part)) / 4.0
+                R = Log1p(4.0 * R / (square_of_one_minus_r + imaginary_part * imaginary_part)) / 4.0
                 ' Im(atanh z) is half the argument of ((1 - x)(1 + x) - y², 2y). For z = 0.5 that
                 ' point is (0.75, 0), so the imaginary part is 0.
                 I = z.Argument / 2.0
