@@ -147,8 +147,8 @@ namespace LanteTix.MathNG.EISModels
             var middlePoints = new List<Point>();
             // The last child placed on each side; it does not reserve its lower or upper half, so
             // the outer vertical wires end at its centre line.
-            int lastUnderIndex = (children.Count % 2 == 0) ? this.children.Count - 2 : this.children.Count - 1;
-            int lastAboveIndex = (children.Count % 2 == 0) ? this.children.Count - 1 : this.children.Count - 2;
+            int lastAboveIndex = (children.Count % 2 == 0) ? this.children.Count - 2 : this.children.Count - 1;
+            int lastUnderIndex = (children.Count % 2 == 0) ? this.children.Count - 1 : this.children.Count - 2;
             var lines = new List<Line>();
             var elements = new List<ElementToPaint<T>>();
 
@@ -202,7 +202,7 @@ namespace LanteTix.MathNG.EISModels
 
                     middlePoints.Add(new Point(cableSize + size.Width + cableSize, aboveSize));
 
-                    if (index != lastUnderIndex)
+                    if (index != lastAboveIndex)
                     {
                         // Subtracting what's left of `current` so that in next
                         // iteration we move by the full height
@@ -238,7 +238,7 @@ namespace LanteTix.MathNG.EISModels
 
                     middlePoints.Add(new Point(cableSize + size.Width + cableSize, underSize));
 
-                    if (index != lastAboveIndex)
+                    if (index != lastUnderIndex)
                     {
                         underSize += current;
                     }
