@@ -22,7 +22,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
             Try
                 ' Seeks to the start because the stream may already have been read. Disposing the
                 ' reader also closes input.
-                input.Seek(0, 0)
+                input.Seek(0, SeekOrigin.Begin)
                 Using srb As BinaryReader = New BinaryReader(input)
                     ' Short files are rejected before any read.
                     If input.Length < 27 Then
@@ -35,7 +35,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
                     'Check the filetype(Term "NOVOCONTROL DC-RESULTS")
                     If Encoding.Default.GetString(b) = "NOVOCONTROL DC-RESULTS" Then
-                        input.Seek(22, 0)
+                        input.Seek(22, SeekOrigin.Begin)
                         'Check the version
                         If srb.ReadByte = &HDE Then
                             If srb.ReadByte = 2 Then
@@ -55,7 +55,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
         Private Function GetAddiOffset(br As BinaryReader) As Integer
             ' Returns 0, so every Seek offset below acts as an absolute position.
-            br.BaseStream.Seek(22, 0)
+            br.BaseStream.Seek(22, SeekOrigin.Begin)
             br.ReadByte()
             br.ReadByte()
             Return 0
@@ -67,20 +67,20 @@ Namespace PremadePlugins.ImpedanceFileFormats
             ' automatic splitting.
             Try
                 'Get the constants of the measurement setup
-                br.BaseStream.Seek(50 + AddiOffset, 0)
+                br.BaseStream.Seek(50 + AddiOffset, SeekOrigin.Begin)
                 res.Add("ACVoltage", br.ReadSingle)
 
-                br.BaseStream.Seek(132 + AddiOffset, 0)
+                br.BaseStream.Seek(132 + AddiOffset, SeekOrigin.Begin)
                 res.Add("DCVoltage", br.ReadSingle)
 
-                br.BaseStream.Seek(116 + AddiOffset, 0)
+                br.BaseStream.Seek(116 + AddiOffset, SeekOrigin.Begin)
                 ' The value is halved before squaring, so it is treated as a diameter. For
                 ' example, 20 gives radius 10 and an area of about 314.16.
                 Dim rad As Double = br.ReadSingle / 2.0
                 Dim area As Double = rad ^ 2 * PI
                 res.Add("Area", area)
 
-                br.BaseStream.Seek(120 + AddiOffset, 0)
+                br.BaseStream.Seek(120 + AddiOffset, SeekOrigin.Begin)
                 res.Add("Thickness", br.ReadSingle)
 
                 res.Add("NDataPoints", GetNFreqs(br, AddiOffset))
@@ -97,7 +97,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
             Dim Steps As Integer
             Try
 
-                br.BaseStream.Seek(170 + AddiOffset, 0)
+                br.BaseStream.Seek(170 + AddiOffset, SeekOrigin.Begin)
                 Dim sibe As Int16 = br.ReadInt16
                 ' The Int16 at 170 shifts where the list chain begins. For example, sibe 10 gives
                 ' start 188.
@@ -106,7 +106,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 'Get the Pointerlists of the Chained Lists
                 'Get the schemes of the index-Control data
                 Dim Bigbro As New List(Of List(Of Single))
-                br.BaseStream.Seek(start, 0)
+                br.BaseStream.Seek(start, SeekOrigin.Begin)
                 Dim iccount As Integer
                 Dim Value As Single
                 Dim iccount2 As Integer
@@ -134,7 +134,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 Loop
 
                 Dim tmp = br.BaseStream.Position
-                br.BaseStream.Seek(156 + AddiOffset, 0)
+                br.BaseStream.Seek(156 + AddiOffset, SeekOrigin.Begin)
                 Steps = 0
                 Dim str As New List(Of Integer)
 
@@ -216,14 +216,14 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
 
                 'Get the pointerlist
-                input.Seek(170 + addioffset, 0)
+                input.Seek(170 + addioffset, SeekOrigin.Begin)
                 Dim sibe As Int16 = readbin.ReadInt16
                 Dim start As Integer = 176 + addioffset + sibe + 2
 
                 'Get the pointerlists of the chained lists
                 'Get the schemes of the index-Control data
                 Dim Bigbro As New List(Of List(Of Single))
-                input.Seek(start, 0)
+                input.Seek(start, SeekOrigin.Begin)
                 Dim iccount As Integer
                 Dim Value As Single
                 Dim iccount2 As Integer
@@ -248,7 +248,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 ' tmp marks the end of the list chain. Reading the code table does not change it,
                 ' and the blocks below are located from it.
                 Dim tmp = input.Position
-                input.Seek(156 + addioffset, 0)
+                input.Seek(156 + addioffset, SeekOrigin.Begin)
 
                 For i = 1 To Bigbro.Count
                     Dim curr As Integer = readbin.ReadInt16
@@ -295,7 +295,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 If Not str.Contains("Frequency") Then Return New FileFormatResult
 
                 ' The blocks read below begin 130 bytes past the end of the list chain.
-                input.Seek(tmp + 130, 0)
+                input.Seek(tmp + 130, SeekOrigin.Begin)
 
                 Dim prim As Int16 = readbin.ReadInt16()
                 ' Blocks tagged 385 are skipped whole: an Int32 length, an Int16, then that many
