@@ -79,7 +79,7 @@ Public Class clsCapacitanceConverter
     ''' result. Example: C = 8.854e-12 F, d = 1e-3 m and A = 1e-4 m² give ε = 10.
     ''' </summary>
     Public Overrides Function NormalizeValue(Frequency As Double, Real As Double, Imaginary As Double, Area As Double, Thickness As Double) As LanteTix_SDK.libMath.Complex
-        Return New LanteTix_SDK.libMath.Complex(Real * Thickness / Area / 8.854187817E-12, Imaginary * Thickness / Area / 8.854187817E-12)
+        Return New LanteTix_SDK.libMath.Complex(Real * Thickness / Area / quasaNia.telnoVan.NaturalConstants.Eps0, Imaginary * Thickness / Area / quasaNia.telnoVan.NaturalConstants.Eps0)
     End Function
 
     Public Overrides ReadOnly Property SuitableForEpsOnlyData As Boolean

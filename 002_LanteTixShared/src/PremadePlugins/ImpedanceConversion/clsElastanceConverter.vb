@@ -76,7 +76,7 @@ Public Class clsElastanceConverter
     ''' M = E·A·ε0/d, the exact inverse of the ε scaling. A thickness of zero gives infinity.
     ''' </summary>
     Public Overrides Function NormalizeValue(Frequency As Double, Real As Double, Imaginary As Double, Area As Double, Thickness As Double) As LanteTix_SDK.libMath.Complex
-        Return New LanteTix_SDK.libMath.Complex(Real * Area * 8.854187817E-12 / Thickness, Imaginary * Area * 8.854187817E-12 / Thickness)
+        Return New LanteTix_SDK.libMath.Complex(Real * Area * quasaNia.telnoVan.NaturalConstants.Eps0 / Thickness, Imaginary * Area * quasaNia.telnoVan.NaturalConstants.Eps0 / Thickness)
     End Function
 
     Public Overrides ReadOnly Property SuitableForEpsOnlyData As Boolean
