@@ -269,7 +269,7 @@ Public Class SemiCircleWizard
 
     Private Function GetInductivity(Spectrum As ImpedanceSpectrum, ByRef EndIndex As Integer, ByRef Inductance As Double) As Boolean
 
-        EndIndex = CType(Spectrum.Data, SortedEISDatapointList).Count - 1
+        EndIndex = Spectrum.Data.Count - 1
         Dim iCounter As Integer = 0
 
         Dim cL As New List(Of Tuple(Of Double, Double))
@@ -299,7 +299,7 @@ Public Class SemiCircleWizard
 
         Dim data = Spectrum.Data.Select(Function(d) d.Impedance)
 
-        Dim iArrayEnd As Integer = CType(Spectrum.Data, SortedEISDatapointList).Count - 1
+        Dim iArrayEnd As Integer = Spectrum.Data.Count - 1
 
         ' Get rid of any low-frequency rise
         Dim tMaxRealValue As Double, tAngle As Double
@@ -337,7 +337,7 @@ Public Class SemiCircleWizard
         Dim dWidths As List(Of Double) = GetCircleWidths(circles, If(bOffset, dOffset, 0.0))
 
         ' If an inductive tail was found, the search for apex points starts below it.
-        Dim dCapacities As List(Of Tuple(Of Double, Double)) = GetCircleCapacities(Spectrum, circles, dWidths, If(bInductivity, iHighFrequencyOffset, CType(Spectrum.Data, SortedEISDatapointList).Count - 1))
+        Dim dCapacities As List(Of Tuple(Of Double, Double)) = GetCircleCapacities(Spectrum, circles, dWidths, If(bInductivity, iHighFrequencyOffset, Spectrum.Data.Count - 1))
 
         ' Write everything together
         Dim tFitString As New System.Text.StringBuilder
@@ -452,7 +452,7 @@ Public Class SemiCircleWizard
         Dim tConv As New clsCapacitanceConverter
         Dim data = tConv.ConvertData(Spectrum.Data.Select(Function(d) d.Impedance))
 
-        Dim iArrayEnd As Integer = CType(Spectrum.Data, SortedEISDatapointList).Count - 1
+        Dim iArrayEnd As Integer = Spectrum.Data.Count - 1
 
         ' Get rid of any low-frequency rise
         Dim tMaxRealValue As Double, tAngle As Double
@@ -577,7 +577,7 @@ Public Class SemiCircleWizard
         Dim tConv As New clsAdmittanceConverter
         Dim data = tConv.ConvertData(Spectrum.Data.Select(Function(d) d.Impedance))
 
-        Dim iArrayEnd As Integer = CType(Spectrum.Data, SortedEISDatapointList).Count - 1
+        Dim iArrayEnd As Integer = Spectrum.Data.Count - 1
 
         ' Get rid of any low-frequency rise
         Dim tMaxRealValue As Double, tAngle As Double

@@ -508,7 +508,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
         End Property
 
         Private Shared Function GetMetadataValueList(name As String, values As IList(Of Double)) As MetadataValueList
-            Return New MetadataValueList(name, DirectCast(values, IEnumerable(Of Double)))
+            Return New MetadataValueList(name, values)
         End Function
 
         Private Shared Function GetMetadataValueList(name As String, value As Double, count As Integer) As MetadataValueList

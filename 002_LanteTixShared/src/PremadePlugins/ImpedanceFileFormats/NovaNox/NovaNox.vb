@@ -139,9 +139,9 @@ Public Class NovaNox
 		Dim afterDoubleSequence As New List(Of Byte)
 		' The byte form of doubles 1.0, 2.0, 3.0 in a row marks the point-index column of a
 		' spectrum.
-		afterDoubleSequence.AddRange(BitConverter.GetBytes(CType(1, Double)))
-		afterDoubleSequence.AddRange(BitConverter.GetBytes(CType(2, Double)))
-		afterDoubleSequence.AddRange(BitConverter.GetBytes(CType(3, Double)))
+		afterDoubleSequence.AddRange(BitConverter.GetBytes(1.0))
+		afterDoubleSequence.AddRange(BitConverter.GetBytes(2.0))
+		afterDoubleSequence.AddRange(BitConverter.GetBytes(3.0))
 		Dim afterDoubleSequenceArray = afterDoubleSequence.ToArray
 		Do
 			FilePosition = SearchFor(bytes, afterDoubleSequenceArray, FilePosition)
