@@ -172,9 +172,9 @@ Public Class BatteryWizard
         If doInductivity Then
             circuitBuilder.Append("-(R)(I)")
 
-            Dim izi As Integer = dat(0).Count - 1
-            Dim l1 As Double = dat(2)(izi) / (2 * Math.PI * dat(0)(izi))
-            Dim l2 As Double = dat(2)(izi - 1) / (2 * Math.PI * dat(0)(izi - 1))
+            Dim lastIndex As Integer = dat(0).Count - 1
+            Dim l1 As Double = dat(2)(lastIndex) / (2 * Math.PI * dat(0)(lastIndex))
+            Dim l2 As Double = dat(2)(lastIndex - 1) / (2 * Math.PI * dat(0)(lastIndex - 1))
 
             parVals.Add(2 * Math.Abs(dat(1)(izero) - dat(1)(ri)))
             names.Add("Inductive resistance")

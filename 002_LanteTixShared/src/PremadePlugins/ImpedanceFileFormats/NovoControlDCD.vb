@@ -98,20 +98,20 @@ Namespace PremadePlugins.ImpedanceFileFormats
             Try
 
                 br.BaseStream.Seek(170 + AddiOffset, SeekOrigin.Begin)
-                Dim sibe As Int16 = br.ReadInt16
-                ' The Int16 at 170 shifts where the list chain begins. For example, sibe 10 gives
-                ' start 188.
-                Dim start As Integer = 176 + AddiOffset + sibe + 2
+                Dim chainOffset As Int16 = br.ReadInt16
+                ' The Int16 at 170 shifts where the list chain begins. For example,
+                ' chainOffset 10 gives start 188.
+                Dim start As Integer = 176 + AddiOffset + chainOffset + 2
 
                 'Get the Pointerlists of the Chained Lists
                 'Get the schemes of the index-Control data
-                Dim Bigbro As New List(Of List(Of Single))
+                Dim chainedLists As New List(Of List(Of Single))
                 br.BaseStream.Seek(start, SeekOrigin.Begin)
                 Dim iccount As Integer
                 Dim Value As Single
                 Dim iccount2 As Integer
                 Do
-                    Dim Smallbro As New List(Of Single)
+                    Dim chainValues As New List(Of Single)
                     iccount = br.ReadInt32
                     iccount2 = br.ReadInt32
                     ' Rejects a count larger than the remaining 4-byte values, so a corrupt count
@@ -122,9 +122,9 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     End If
                     For i = 1 To iccount
                         Value = br.ReadSingle
-                        Smallbro.Add(Value)
+                        chainValues.Add(Value)
                     Next
-                    Bigbro.Add(Smallbro)
+                    chainedLists.Add(chainValues)
                     ' Lists are chained. After each list an Int16 marker must equal 400 for
                     ' another to follow. The chain also stops once at most one byte remains. Or
                     ' evaluates both sides, so the marker is always consumed.
@@ -138,7 +138,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 Steps = 0
                 Dim str As New List(Of Integer)
 
-                For i = 1 To Bigbro.Count
+                For i = 1 To chainedLists.Count
                     ' Variable codes are Int16 values from 156 onward, one per list in chain
                     ' order. Only code 1 becomes 0, the value searched for below. GetData maps the
                     ' same code 1 to "Frequency".
@@ -190,7 +190,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     freqCode += 1
                 Loop
                 ' The length of the frequency list becomes the number of points per spectrum.
-                Dim tmplist As List(Of Single) = Bigbro(freqCode)
+                Dim tmplist As List(Of Single) = chainedLists(freqCode)
                 Dim VardataListSize As Integer = tmplist.Count
                 Steps = VardataListSize
             Catch
@@ -217,18 +217,18 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
                 'Get the pointerlist
                 input.Seek(170 + addioffset, SeekOrigin.Begin)
-                Dim sibe As Int16 = readbin.ReadInt16
-                Dim start As Integer = 176 + addioffset + sibe + 2
+                Dim chainOffset As Int16 = readbin.ReadInt16
+                Dim start As Integer = 176 + addioffset + chainOffset + 2
 
                 'Get the pointerlists of the chained lists
                 'Get the schemes of the index-Control data
-                Dim Bigbro As New List(Of List(Of Single))
+                Dim chainedLists As New List(Of List(Of Single))
                 input.Seek(start, SeekOrigin.Begin)
                 Dim iccount As Integer
                 Dim Value As Single
                 Dim iccount2 As Integer
                 Do
-                    Dim Smallbro As New List(Of Single)
+                    Dim chainValues As New List(Of Single)
                     iccount = readbin.ReadInt32
                     iccount2 = readbin.ReadInt32
                     ' The same guard applies here, but the exception propagates out of GetData.
@@ -237,9 +237,9 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     End If
                     For i = 1 To iccount
                         Value = readbin.ReadSingle
-                        Smallbro.Add(Value)
+                        chainValues.Add(Value)
                     Next
-                    Bigbro.Add(Smallbro)
+                    chainedLists.Add(chainValues)
                     If Not readbin.ReadInt16 = 400 Or input.Position >= input.Length - 1 Then
                         Exit Do
                     End If
@@ -250,7 +250,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 Dim tmp = input.Position
                 input.Seek(156 + addioffset, SeekOrigin.Begin)
 
-                For i = 1 To Bigbro.Count
+                For i = 1 To chainedLists.Count
                     Dim curr As Integer = readbin.ReadInt16
                     If curr = 0 Then
                         str.Add("Temperature")
@@ -360,7 +360,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 'import it as global as well the local arrays
                 Dim readindex As Integer = 0
                 'At first
-                For i = 0 To Bigbro.Count - 1
+                For i = 0 To chainedLists.Count - 1
                     ' One array per variable, keyed by its name and sized to the rows read.
                     Dim lst(allreadlines.Count - 1) As Double
 
@@ -375,15 +375,15 @@ Namespace PremadePlugins.ImpedanceFileFormats
                 res.Add("CReal", fl3)
                 Dim fl4(allreadlines.Count - 1) As Double
                 res.Add("CImag", fl4)
-                Dim indexer(Bigbro.Count - 1) As Integer
+                Dim indexer(chainedLists.Count - 1) As Integer
                 'read each matV-line
                 '
                 ' Loop over all spectra to extract frequency dependent data (Temperature/Frequency/DC Voltage/ etc.)
                 '
                 Do
                     'at first read the values of the index-dependend campaign data
-                    For i As Integer = 0 To Bigbro.Count - 1
-                        res(str(i))(readindex) = Bigbro(i)(indexer(i))
+                    For i As Integer = 0 To chainedLists.Count - 1
+                        res(str(i))(readindex) = chainedLists(i)(indexer(i))
                     Next
 
                     ' Get correct (negative) capacitance 
@@ -409,7 +409,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
                     For i = 0 To maxindex - 1
                         'at first, check if the lowest index is full
-                        If indexer(i) = Bigbro(i).Count Then
+                        If indexer(i) = chainedLists(i).Count Then
                             'if so, set it to 0 and increment the next one
                             indexer(i + 1) += 1
                             indexer(i) = 0
@@ -423,7 +423,7 @@ Namespace PremadePlugins.ImpedanceFileFormats
                     Dim fullCycle As Boolean = True
                     ' Only the last list decides completion. The loop therefore ends after the
                     ' product of all list counts or after matvSize rows, whichever comes first.
-                    If indexer(maxindex) < Bigbro(Bigbro.Count - 1).Count Then
+                    If indexer(maxindex) < chainedLists(chainedLists.Count - 1).Count Then
                         fullCycle = False
                     End If
 

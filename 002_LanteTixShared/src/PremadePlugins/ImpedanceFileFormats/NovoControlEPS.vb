@@ -393,11 +393,11 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
                     'lets create a new dict:
 
-                    Dim hexempt As New Dictionary(Of String, Double())
+                    Dim reordered As New Dictionary(Of String, Double())
 
                     For Each tKey In varlist.Keys
 
-                        hexempt.Add(tKey, New Double(varlist(tKey).Count - 1) {})
+                        reordered.Add(tKey, New Double(varlist(tKey).Count - 1) {})
 
                     Next
 
@@ -417,12 +417,12 @@ Namespace PremadePlugins.ImpedanceFileFormats
 
                         For Each tKey In varlist.Keys
 
-                            hexempt(tKey)(i) = varlist(tKey)(idx)
+                            reordered(tKey)(i) = varlist(tKey)(idx)
                         Next
 
                     Next
 
-                    varlist = hexempt
+                    varlist = reordered
 
 
                 End If
