@@ -79,11 +79,10 @@ Public Class KnownPluginLoading
     ''' does it keep its earlier IsActive.
     ''' </summary>
     Public Shared Function ValidatePlugins(AllPlugins As List(Of KnownPlugin), DoValidateInUI As Action(Of PluginListTrifecta), KeyIn As String, Path As String, DoLog As Action(Of String)) As List(Of KnownPlugin)
-        Dim PreviousPluginsPath = Path
         If AllPlugins Is Nothing OrElse AllPlugins.Count = 0 Then
             Try
-                If IO.File.Exists(PreviousPluginsPath) Then
-                    IO.File.Delete(PreviousPluginsPath)
+                If IO.File.Exists(Path) Then
+                    IO.File.Delete(Path)
                 End If
             Catch ex As Exception
                 DoLog.Invoke("Validate plugins: Failed to delete previous plugin list")
@@ -160,13 +159,11 @@ Public Class KnownPluginLoading
 
         ' Convert the text key to a byte array
         Dim key As Byte() = Convert.FromBase64String(keyIn)
-        ' Define the file path
         ' Read all bytes from the file
         Dim allBytes As Byte() = Nothing
-        Dim filepath = Path
 
         ' Read the file
-        If File.Exists(filepath) Then
+        If File.Exists(Path) Then
             Try
                 allBytes = File.ReadAllBytes(Path)
             Catch ex As Exception
@@ -227,8 +224,6 @@ Public Class KnownPluginLoading
     Public Shared Sub SavePreviousPlugins(Path As String, keyIn As String, Plugins As List(Of KnownPlugin), DoLog As Action(Of String))
         ' Convert the text key to a byte array
         Dim key As Byte() = Convert.FromBase64String(keyIn)
-        ' Define the file path
-        Dim filepath = Path
         ' Encrypt the data
         Dim serializer = New System.Xml.Serialization.XmlSerializer(GetType(List(Of KnownPlugin)))
         Try
@@ -238,7 +233,7 @@ Public Class KnownPluginLoading
                 Using encryptor = aes.CreateEncryptor()
                     ' File.Create overwrites the old record. If a write fails partway, the next
                     ' read logs it and treats the list as empty.
-                    Using fs As FileStream = File.Create(filepath)
+                    Using fs As FileStream = File.Create(Path)
                         ' Write the IV to the start of the file
                         fs.Write(aes.IV, 0, aes.IV.Length)
                         ' Create a crypto stream for encryption
