@@ -206,7 +206,7 @@ Public Class BatteryWizardEmpiric : Inherits LanteTixPlugin_Wizard
             slopeAt0 = Math.Max(slopeAt0, 0.3)
 
 
-            Dim end1Freq As Double
+            Dim end1Real As Double
             Dim end1Idx As Integer
 
             If PolarizationDetected Then
@@ -230,12 +230,11 @@ Public Class BatteryWizardEmpiric : Inherits LanteTixPlugin_Wizard
 
                 Loop
 
-                ' end1Freq holds Z' at end1Idx, not a frequency.
-                end1Freq = data(1)(i)
+                end1Real = data(1)(i)
                 end1Idx = i
             Else
                 'no linear slope at Z'=0. Hence the first semicircle will be a DL.
-                end1Freq = data(1)(0)
+                end1Real = data(1)(0)
                 end1Idx = 0
             End If
 
@@ -243,7 +242,7 @@ Public Class BatteryWizardEmpiric : Inherits LanteTixPlugin_Wizard
             ' Arc height over arc width: the most negative Z'' between end1Idx and p - 1, divided
             ' by the Z' span. One ideal semicircle gives 0.5. Two equal adjacent ones give 0.25,
             ' e.g. span 10 with height 2.5. 0.375 lies between.
-            Dim _delta As Double = Math.Abs(data(2).Skip(end1Idx).Take(data(2).Count - ((data(2).Count) - p) - end1Idx).Min / (data(1)(p) - end1Freq))
+            Dim _delta As Double = Math.Abs(data(2).Skip(end1Idx).Take(data(2).Count - ((data(2).Count) - p) - end1Idx).Min / (data(1)(p) - end1Real))
 
 
             Dim myPValues As New List(Of Double)

@@ -509,17 +509,17 @@ Namespace PremadePlugins.MultifitModels
             Dim T As Double = 293.15
             Dim E0 As Double
 
-            'find E0 from max of current values
-            Dim currentMax As Double = Double.PositiveInfinity
-            Dim currentMaxIndex As Double = 0
+            'find E0 from min of current values
+            Dim currentMin As Double = Double.PositiveInfinity
+            Dim currentMinX As Double = 0
             Dim currentValueAsD0 As Double = 0
 
             For i As Integer = 0 To XValues.Count - 1
-                ' Despite the names, this keeps the smallest Y and its X; strict "<" keeps the
+                ' This keeps the smallest Y and its X; strict "<" keeps the
                 ' first of equal minima, and empty input returns E0 = 0 and D = 0.
-                If (YValues(i) < currentMax) Then
-                    currentMax = YValues(i)
-                    currentMaxIndex = XValues(i)
+                If (YValues(i) < currentMin) Then
+                    currentMin = YValues(i)
+                    currentMinX = XValues(i)
                     ' At E = E0 with DRed = DOx = D, Phi_BV = 2*k0/Sqrt(2*D), so D = 2*k0^2/Y^2
                     ' with 0.0002 = 2*k0; Y = 0.01 gives D = 2e-4, and Y = 0 gives infinity.
                     currentValueAsD0 = (0.0002 / (Math.Sqrt(2) * YValues(i))) ^ 2
@@ -527,7 +527,7 @@ Namespace PremadePlugins.MultifitModels
             Next
 
             'assume that the two Ds are the same at t=0, so set to current as "0" current at E=E0
-            E0 = currentMaxIndex
+            E0 = currentMinX
             Dim DRed As Double = currentValueAsD0
             Dim DOx As Double = currentValueAsD0
 
