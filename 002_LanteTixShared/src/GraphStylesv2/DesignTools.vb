@@ -32,7 +32,6 @@ Public Class DesignTools
         SyncLock ColorLock
             If ColorLookup Is Nothing Then
                 ColorLookup = New Dictionary(Of Integer, Color)
-                Dim lookupExclusions As New Dictionary(Of Integer, Color)
                 Dim kcall = [Enum].GetValues(GetType(KnownColor))
                 Dim klist = kcall.Cast(Of KnownColor).ToList
                 ' These bounds are positions in the list of KnownColor values, not the enum values

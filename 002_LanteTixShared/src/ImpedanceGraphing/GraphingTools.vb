@@ -19,7 +19,6 @@ Public Class GraphingTools
             If ColorLookup Is Nothing Then
 
                 ColorLookup = New Dictionary(Of Integer, Color)
-                Dim knownColorLookup As New Dictionary(Of Integer, Color)
                 Dim knownColorList = [Enum].GetValues(GetType(KnownColor)).Cast(Of KnownColor).ToList
                 ' Only this index range of the KnownColor values is used (26 = Transparent, 166 =
                 ' YellowGreen). When two names share an ARGB value, the first one added is kept.

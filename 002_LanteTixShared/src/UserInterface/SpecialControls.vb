@@ -90,7 +90,6 @@ Public Class TitledToolstripSeparator
         Dim state As GraphicsContainer = e.Graphics.BeginContainer()
         Dim f As Font = Parent.Font
         Dim sz As SizeF = e.Graphics.MeasureString(Title, f)
-        Dim bcolor As Color = BackColor
         Dim x As Integer = Padding.Left
         ' Centers the caption vertically, then shifts it by the top padding, e.g. Height 20 and
         ' text 14 give 3 + Padding.Top.

@@ -138,7 +138,6 @@ Public Class StyleLibraryControl
 
         Dim col As DataGridViewColumn = dgv.Columns(e.ColumnIndex)
         If col.DataPropertyName = NameOf(GraphStyleDefinition.IsPremade) Then
-            Dim icol = CType(col, DataGridViewImageColumn)
             If model.IsPremade Then
                 e.Value = smallLock
             Else

@@ -159,7 +159,6 @@ Public Class DisplayModel
             End If
             Dim animFactor As Double = timeDeltaMS / animationDurationMS
             animFactor = Math.Max(Math.Min(animFactor, 1.0), 0.0)
-            Dim animPortion As Integer = CInt(animFactor * Height)
             Using attr As New Imaging.ImageAttributes, image As Bitmap = My.Resources.ItemOK
 
                 'scale checkmark to 16x16

@@ -145,7 +145,6 @@ Public Class MonochromeSeriesStyle
             ' background.
             .CyclePlotStyles = True
             .StackColorList = New ImpedancePlotStyle.ColorList
-            Dim ColorArray As List(Of Color) = New List(Of Color)
 
             For i As Integer = 0 To 225 Step 25
                 .StackColorList.Add(Color.FromArgb(i, i, i))
