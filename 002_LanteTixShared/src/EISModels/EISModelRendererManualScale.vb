@@ -185,8 +185,7 @@ Namespace EISModels
                         Using sf = New StringFormat(StringFormat.GenericTypographic)
                             sf.Alignment = StringAlignment.Center
                             sf.LineAlignment = StringAlignment.Center
-                            Dim r = b
-                            Dim moved = r.Offset(0, b.Height)
+                            Dim moved = b.Offset(0, b.Height)
                             Dim rr = New Rectangle(moved.X, moved.Y, moved.Width, moved.Height)
                             Dim s2 = element.Element.GetType().Name
 
