@@ -195,8 +195,8 @@ Namespace EISModels
                                 s2 = $"{s2.Substring(0, 5)}."
 
                             End If
-                            Using pen2 As New SolidBrush(style.Tint)
-                                g.DrawString(s2, fnt, pen2, rr, sf)
+                            Using textBrush As New SolidBrush(style.Tint)
+                                g.DrawString(s2, fnt, textBrush, rr, sf)
                             End Using
 
                         End Using
@@ -384,8 +384,8 @@ Namespace EISModels
                     End Using
 
                     'draw abbreviation
-                    Using pen2 As New SolidBrush(style.Tint)
-                        g.DrawString(e.Abbreviation, fnt, pen2, rr, sf)
+                    Using textBrush As New SolidBrush(style.Tint)
+                        g.DrawString(e.Abbreviation, fnt, textBrush, rr, sf)
                     End Using
 
                 End Using

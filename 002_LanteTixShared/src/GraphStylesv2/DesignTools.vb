@@ -354,17 +354,17 @@ Public Class DesignTools
     ''' </summary>
     Public Shared Function EditAssignments(factory As GraphStyleControlFactory, parent As IWin32Window,
                                             graphNames As GraphNameCollection, plotStyles As PlotStyleCollection,
-                                            ByRef asses As PlotAssignmentCollection) As Boolean
+                                            ByRef assignments As PlotAssignmentCollection) As Boolean
         Using Designer As New AssignmentDesigner
-            Designer.Initialize(graphNames, plotStyles, asses)
+            Designer.Initialize(graphNames, plotStyles, assignments)
             Using Form = factory.GetControlDisplayForm
                 Form.SetHeaderText("Plot Style Assignment")
                 Form.ShowControl(Designer)
                 If Form.ShowDialog(parent) = DialogResult.OK Then
                     Dim Res = Designer.GetPlotAssignments
-                    asses.Clear()
+                    assignments.Clear()
                     For Each item In Res
-                        asses.Add(item)
+                        assignments.Add(item)
                     Next
                     Return True
                 Else
