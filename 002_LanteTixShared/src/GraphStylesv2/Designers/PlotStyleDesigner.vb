@@ -131,7 +131,7 @@ Public Class PlotStyleDesigner
         Dim style As New PlotStyle(areaStyle)
         style.Identifier = TbIdentifier.Text
         ' e.g. 12 becomes 10 and 0.05 becomes 0.1.
-        style.ScalingFactor = Math.Min(10.0F, Math.Max(0.1F, CSng(NumScalingFactor.Value)))
+        style.ScalingFactor = Math.Min(PlotStyle.MAXSCALINGFACTOR, Math.Max(PlotStyle.MINSCALINGFACTOR, CSng(NumScalingFactor.Value)))
 
         For Each ser In y1Series
             style.SeriesStylesY1.Add(ser.Duplicate)

@@ -92,7 +92,7 @@ Namespace GraphStylesv2.Designers
             Me.overallStyle = overallStyle
             ' The scaling factor is clamped to 0.1 to 10. For example, 0.05 becomes 0.1, 25
             ' becomes 10, and 1.5 stays as it is.
-            Me.overallScalingFactor = Math.Min(Math.Max(scalingFactor, 0.1F), 10.0F)
+            Me.overallScalingFactor = Math.Min(Math.Max(scalingFactor, PlotStyle.MINSCALINGFACTOR), PlotStyle.MAXSCALINGFACTOR)
 
         End Sub
 
