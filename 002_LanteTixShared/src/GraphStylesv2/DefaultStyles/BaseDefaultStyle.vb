@@ -13,7 +13,7 @@ Namespace GraphStylesv2.DefaultStyles
         Inherits GraphStyleDefinition
 
         Sub New()
-            MyBase.New(2)
+            MyBase.New(CurrentVersion)
             Me.IsPremade = True
 
             'Create the basic assignments for the used plots

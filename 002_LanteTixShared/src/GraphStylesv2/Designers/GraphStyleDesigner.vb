@@ -162,7 +162,7 @@ Public Class GraphStyleDesigner : Implements IGraphStyleDesigner
 
     Private Function GetCurrentStyle() As GraphStyleDefinition
 
-        Dim style As New GraphStyleDefinition(2)
+        Dim style As New GraphStyleDefinition(GraphStyleDefinition.CurrentVersion)
         style.ChangedOn = changeTime
         ' baseStyle is only assigned in SetCurrentStyle, so SelectedStyle must be set before this
         ' runs, or reading baseStyle throws NullReferenceException.
