@@ -119,7 +119,7 @@ Namespace GraphObjects
                         Dim txtBoundingRect As RectangleF
                         Dim ts = Text.Trim(Chr(10))
                         Dim tb As RectangleF = tr.MeasureStringBounds(g, ts, sFont)
-                        Dim ts2 = tb.Size
+                        Dim textSize = tb.Size
 
                         ' Padding between text and box is 5 px at scale 1 and 10 px at scale 2.
                         ' The box is the text size plus 2 * margin in each direction.
@@ -129,15 +129,15 @@ Namespace GraphObjects
                         ' goes left of the start. Between 0.5 and PI - 0.5 is up or down, and
                         ' anything beyond is leftward.
                         If phi >= -0.5 AndAlso phi <= 0.5 Then 'Nach rechts
-                            txtBoundingRect = New RectangleF(pStartX - ts2.Width - 2 * margin, pStartY - ts2.Height / 2 - margin, ts2.Width + 2 * margin, ts2.Height + 2 * margin)
+                            txtBoundingRect = New RectangleF(pStartX - textSize.Width - 2 * margin, pStartY - textSize.Height / 2 - margin, textSize.Width + 2 * margin, textSize.Height + 2 * margin)
                         ElseIf phi < -0.5 AndAlso phi >= -(PI - 0.5) Then 'nach oben
                             ' A negative phi points up the screen, so the box hangs below the
                             ' start point.
-                            txtBoundingRect = New RectangleF(pStartX - ts2.Width / 2 - margin, pStartY, ts2.Width + 2 * margin, ts2.Height + 2 * margin)
+                            txtBoundingRect = New RectangleF(pStartX - textSize.Width / 2 - margin, pStartY, textSize.Width + 2 * margin, textSize.Height + 2 * margin)
                         ElseIf phi > 0.5 AndAlso phi <= PI - 0.5 Then 'nach unten
-                            txtBoundingRect = New RectangleF(pStartX - ts2.Width / 2 - margin, pStartY - ts2.Height - 2 * margin, ts2.Width + 2 * margin, ts2.Height + 2 * margin)
+                            txtBoundingRect = New RectangleF(pStartX - textSize.Width / 2 - margin, pStartY - textSize.Height - 2 * margin, textSize.Width + 2 * margin, textSize.Height + 2 * margin)
                         Else 'nach links
-                            txtBoundingRect = New RectangleF(pStartX, pStartY - ts2.Height / 2 - margin, ts2.Width + 2 * margin, ts2.Height + 2 * margin)
+                            txtBoundingRect = New RectangleF(pStartX, pStartY - textSize.Height / 2 - margin, textSize.Width + 2 * margin, textSize.Height + 2 * margin)
                         End If
 
                         ' The box is drawn without antialiasing, and high-quality smoothing is
@@ -150,7 +150,7 @@ Namespace GraphObjects
                         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
                         ' Centres the measured text in the box, leaving the margin on every side.
-                        Dim txtRec = New RectangleF(txtBoundingRect.X + txtBoundingRect.Width / 2 - ts2.Width / 2, txtBoundingRect.Y + txtBoundingRect.Height / 2 - ts2.Height / 2, ts2.Width, ts2.Height)
+                        Dim txtRec = New RectangleF(txtBoundingRect.X + txtBoundingRect.Width / 2 - textSize.Width / 2, txtBoundingRect.Y + txtBoundingRect.Height / 2 - textSize.Height / 2, textSize.Width, textSize.Height)
                         tr.DrawString(g, ts, sFont, txtRec.Location)
                     End Using
                 End Using
