@@ -342,4 +342,16 @@ Public Class GraphTests
             Assert.True(IsColor(c.GetPixel(50, 50), Color.Red))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub MultiLineTextMeasuresTheSameWidthAtAnyLocation()
+        Dim r As New prilarix.Tools.StyledTextRenderer.TextStyledRenderer()
+        Using bmp As New Bitmap(10, 10), gr = Graphics.FromImage(bmp), f As New Font(FontFamily.GenericSansSerif, 12)
+            Dim g As New SvgNet.SvgGdi.GdiGraphics(gr)
+            ' The second line is the widest, so its width is the text's width wherever it stands.
+            Dim atZero = r.MeasureStringBounds(g, "W" & vbLf & "WWWW", f, New PointF(0, 0))
+            Dim atFifty = r.MeasureStringBounds(g, "W" & vbLf & "WWWW", f, New PointF(50, 0))
+            Assert.Equal(atZero.Width, atFifty.Width, 2)
+        End Using
+    End Sub
 End Class

@@ -145,7 +145,7 @@ Public Class TextStyledRenderer
                     Bounds = New RectangleF(Location.X + LineBounds.Left, Location.Y + LineBounds.Top, LineBounds.Width, LineBounds.Height)
                 Else
                     ' Lines stack downward: heights add up and the width is the widest line.
-                    Bounds = New RectangleF(Bounds.Left, Bounds.Top, Math.Max(Bounds.Width, LineBounds.Width - LineBounds.Left), Bounds.Height + LineBounds.Height)
+                    Bounds = New RectangleF(Bounds.Left, Bounds.Top, Math.Max(Bounds.Width, LineBounds.Width), Bounds.Height + LineBounds.Height)
                 End If
 
                 offset = New PointF(Location.X, offset.Y + LineBounds.Height)
