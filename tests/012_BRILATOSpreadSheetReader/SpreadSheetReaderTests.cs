@@ -92,6 +92,29 @@ namespace BRILATO.SpreadSheetReader.Tests
         }
 
         [Fact]
+        public void ReadXlsx_SheetsGetTheNamesTheirRelationshipsGive()
+        {
+            const string ns = "xmlns=\"http://schemas.openxmlformats.org/spreadsheetml/2006/main\"";
+            const string sheetType = "ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml\"";
+            var stream = Zip(
+                ("[Content_Types].xml", "<Types xmlns=\"http://schemas.openxmlformats.org/package/2006/content-types\">" +
+                    $"<Override PartName=\"/xl/worksheets/sheet2.xml\" {sheetType}/><Override PartName=\"/xl/worksheets/sheet1.xml\" {sheetType}/></Types>"),
+                ("xl/workbook.xml", $"<workbook {ns} xmlns:r=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships\"><sheets>" +
+                    "<sheet name=\"First\" sheetId=\"1\" r:id=\"rId1\"/><sheet name=\"Second\" sheetId=\"2\" r:id=\"rId2\"/></sheets></workbook>"),
+                ("xl/_rels/workbook.xml.rels", "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\">" +
+                    "<Relationship Id=\"rId1\" Type=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships/worksheet\" Target=\"worksheets/sheet1.xml\"/>" +
+                    "<Relationship Id=\"rId2\" Type=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships/worksheet\" Target=\"worksheets/sheet2.xml\"/></Relationships>"),
+                ("xl/worksheets/sheet1.xml", $"<worksheet {ns}><sheetData><row r=\"1\"><c r=\"A1\" t=\"str\"><v>first</v></c></row></sheetData></worksheet>"),
+                ("xl/worksheets/sheet2.xml", $"<worksheet {ns}><sheetData><row r=\"1\"><c r=\"A1\" t=\"str\"><v>second</v></c></row></sheetData></worksheet>"));
+
+            var book = DocumentReader.Read(stream, DocumentType.XLSX);
+
+            Assert.Equal(2, book.Worksheets.Count());
+            foreach (var sheet in book.Worksheets)
+                Assert.Equal(sheet.Name.ToLowerInvariant(), sheet.Rows[0].Cells[0].GetText());
+        }
+
+        [Fact]
         public void NoWorkbook_IsUnknownAndFailsToRead()
         {
             var text = new MemoryStream(Encoding.ASCII.GetBytes("Freq;Z\n1;2\n"));

@@ -46,8 +46,9 @@ namespace BRILATO.SpreadSheetReader.XLSX
                 foreach (var entry in worksheetEntries)
                 {
                     var worksheetIndex = worksheetIdx++;
-                    var worksheetName = (
-                        worksheetIndex < workbookDetails.WorksheetNames.Count
+                    var worksheetName = workbookDetails.WorksheetNamesByPart.TryGetValue(entry, out var partName)
+                        ? partName
+                        : (worksheetIndex < workbookDetails.WorksheetNames.Count
                             ? workbookDetails.WorksheetNames[worksheetIndex]
                             : ("Sheet" + (worksheetIndex + 1)));
 
@@ -362,12 +363,49 @@ namespace BRILATO.SpreadSheetReader.XLSX
             {
                 return result;
             }
+            var sheetParts = GetWorkbookRelationshipTargets(archive);
             var idx = 0;
             foreach (var sheet in details.Sheets)
             {
                 result.WorksheetNames.Add(sheet.Name ?? $"Sheet{idx++}");
+                if (sheetParts.TryGetValue(sheet.RelationshipId, out var part))
+                {
+                    result.WorksheetNamesByPart[part] = result.WorksheetNames.Last();
+                }
             }
 
+            return result;
+        }
+
+        static Dictionary<string, string> GetWorkbookRelationshipTargets(ZipArchive archive)
+        {
+            var result = new Dictionary<string, string>();
+            var entry = archive.GetEntry("xl/_rels/workbook.xml.rels");
+            if(entry == null)
+            {
+                return result;
+            }
+
+            using var stream = entry.Open();
+            SerializedRelationships relationships;
+            try
+            {
+                var serializer = new XmlSerializer(typeof(SerializedRelationships));
+                relationships = (SerializedRelationships)serializer.Deserialize(stream);
+            }
+            catch(Exception ex)
+            {
+                throw new BRILATOSpreadSheetException("Failed to deserialize workbook relationships", ex);
+            }
+            if(relationships.Relationships != null)
+            {
+                foreach (var relationship in relationships.Relationships)
+                {
+                    result[relationship.Id] = relationship.Target.StartsWith("/")
+                        ? relationship.Target.Substring(1)
+                        : "xl/" + relationship.Target;
+                }
+            }
             return result;
         }
     }
@@ -377,9 +415,12 @@ namespace BRILATO.SpreadSheetReader.XLSX
         public XLSXWorkbookDetails()
         {
             WorksheetNames = new List<string>();
+            WorksheetNamesByPart = new Dictionary<string, string>();
         }
 
         public List<string> WorksheetNames { get; }
+
+        public Dictionary<string, string> WorksheetNamesByPart { get; }
     }
 }
 
@@ -435,6 +476,27 @@ namespace BRILATO.SpreadSheetReader.XLSX.SerializationObjects
     {
         [XmlAttribute(AttributeName="name")]
         public string Name { get; set; } = string.Empty;
+
+        [XmlAttribute(AttributeName="id", Namespace="http://schemas.openxmlformats.org/officeDocument/2006/relationships")]
+        public string RelationshipId { get; set; } = string.Empty;
+    }
+
+    [XmlRoot(ElementName = "Relationship")]
+    public class SerializedRelationship
+    {
+        [XmlAttribute(AttributeName = "Id")]
+        public string Id { get; set; } = string.Empty;
+
+        [XmlAttribute(AttributeName = "Target")]
+        public string Target { get; set; } = string.Empty;
+    }
+
+    [XmlRoot(ElementName = "Relationships", Namespace = "http://schemas.openxmlformats.org/package/2006/relationships")]
+    [XmlType(TypeName = "Relationships")]
+    public class SerializedRelationships
+    {
+        [XmlElement("Relationship")]
+        public SerializedRelationship[] Relationships { get; set; } = Array.Empty<SerializedRelationship>();
     }
 
     [XmlRoot("worksheet", Namespace = "http://schemas.openxmlformats.org/spreadsheetml/2006/main")]
