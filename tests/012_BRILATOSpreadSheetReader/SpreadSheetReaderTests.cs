@@ -115,6 +115,22 @@ namespace BRILATO.SpreadSheetReader.Tests
         }
 
         [Fact]
+        public void ReadXlsx_RichTextKeepsTheTextOfAllItsRuns()
+        {
+            const string ns = "xmlns=\"http://schemas.openxmlformats.org/spreadsheetml/2006/main\"";
+            var stream = Zip(
+                ("[Content_Types].xml", "<Types xmlns=\"http://schemas.openxmlformats.org/package/2006/content-types\">" +
+                    "<Override PartName=\"/xl/worksheets/sheet1.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml\"/></Types>"),
+                ("xl/workbook.xml", $"<workbook {ns}><sheets><sheet name=\"Messung\" sheetId=\"1\"/></sheets></workbook>"),
+                ("xl/sharedStrings.xml", $"<sst {ns} uniqueCount=\"1\"><si><r><rPr><b/></rPr><t>Freq</t></r><r><t xml:space=\"preserve\"> (Hz)</t></r></si></sst>"),
+                ("xl/worksheets/sheet1.xml", $"<worksheet {ns}><sheetData><row r=\"1\"><c r=\"A1\" t=\"s\"><v>0</v></c></row></sheetData></worksheet>"));
+
+            var row = DocumentReader.Read(stream, DocumentType.XLSX).Worksheets.Single().Rows[0];
+
+            Assert.Equal("Freq (Hz)", row.Cells[0].GetText());
+        }
+
+        [Fact]
         public void NoWorkbook_IsUnknownAndFailsToRead()
         {
             var text = new MemoryStream(Encoding.ASCII.GetBytes("Freq;Z\n1;2\n"));

@@ -101,10 +101,15 @@ namespace BRILATO.SpreadSheetReader.XLSX
             {
                 for(var i = 0; i < sharedStrings.Strings.Length; ++i)
                 {
-                    result.Add(i, sharedStrings.Strings[i].Value);
+                    result.Add(i, GetText(sharedStrings.Strings[i]));
                 }
             }
             return result;
+        }
+
+        static string GetText(SerializedSharedString text)
+        {
+            return text.Value + string.Concat((text.Runs ?? Array.Empty<SerializedSharedStringRun>()).Select(r => r.Value));
         }
 
         static List<string> GetWorksheetEntries(ZipArchive archive)
@@ -444,11 +449,21 @@ namespace BRILATO.SpreadSheetReader.XLSX.SerializationObjects
         public SerializedContentTypeOverride[] Overrides { get; set; } = Array.Empty<SerializedContentTypeOverride>();
     }
 
+    [XmlRoot(ElementName = "r")]
+    public class SerializedSharedStringRun
+    {
+        [XmlElement(ElementName = "t")]
+        public string Value { get; set; } = string.Empty;
+    }
+
     [XmlRoot(ElementName = "si")]
     public class SerializedSharedString
     {
         [XmlElement(ElementName = "t")]
         public string Value { get; set; } = string.Empty;
+
+        [XmlElement(ElementName = "r")]
+        public SerializedSharedStringRun[] Runs { get; set; } = Array.Empty<SerializedSharedStringRun>();
     }
 
     [XmlRoot(ElementName = "sst", Namespace = "http://schemas.openxmlformats.org/spreadsheetml/2006/main")]
