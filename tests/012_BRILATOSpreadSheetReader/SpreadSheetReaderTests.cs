@@ -115,7 +115,7 @@ namespace BRILATO.SpreadSheetReader.Tests
         }
 
         [Fact]
-        public void ReadXlsx_RichTextKeepsTheTextOfAllItsRuns()
+        public void ReadXlsx_RichAndInlineStringsKeepTheirText()
         {
             const string ns = "xmlns=\"http://schemas.openxmlformats.org/spreadsheetml/2006/main\"";
             var stream = Zip(
@@ -123,11 +123,12 @@ namespace BRILATO.SpreadSheetReader.Tests
                     "<Override PartName=\"/xl/worksheets/sheet1.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml\"/></Types>"),
                 ("xl/workbook.xml", $"<workbook {ns}><sheets><sheet name=\"Messung\" sheetId=\"1\"/></sheets></workbook>"),
                 ("xl/sharedStrings.xml", $"<sst {ns} uniqueCount=\"1\"><si><r><rPr><b/></rPr><t>Freq</t></r><r><t xml:space=\"preserve\"> (Hz)</t></r></si></sst>"),
-                ("xl/worksheets/sheet1.xml", $"<worksheet {ns}><sheetData><row r=\"1\"><c r=\"A1\" t=\"s\"><v>0</v></c></row></sheetData></worksheet>"));
+                ("xl/worksheets/sheet1.xml", $"<worksheet {ns}><sheetData><row r=\"1\"><c r=\"A1\" t=\"s\"><v>0</v></c><c r=\"B1\" t=\"inlineStr\"><is><t>Z</t></is></c></row></sheetData></worksheet>"));
 
             var row = DocumentReader.Read(stream, DocumentType.XLSX).Worksheets.Single().Rows[0];
 
             Assert.Equal("Freq (Hz)", row.Cells[0].GetText());
+            Assert.Equal("Z", row.Cells[1].GetText());
         }
 
         [Fact]

@@ -233,7 +233,7 @@ namespace BRILATO.SpreadSheetReader.XLSX
                     var columnDesignator = matchResult.Groups[1].Value;
                     var columnIndex = ColumnDesignatorToInt(columnDesignator);
 
-                    var raw = icell.Value ?? string.Empty;
+                    var raw = (icell.CellType == "inlineStr" ? GetText(icell.InlineString) : icell.Value) ?? string.Empty;
                     if (string.IsNullOrEmpty(icell.CellType) && string.IsNullOrEmpty(raw))
                     {
                         //Empty Cell
@@ -540,6 +540,9 @@ namespace BRILATO.SpreadSheetReader.XLSX.SerializationObjects
 
         [XmlElement("v")]
         public string Value { get; set; } = string.Empty;
+
+        [XmlElement("is")]
+        public SerializedSharedString InlineString { get; set; } = new SerializedSharedString();
 
         [XmlElement("f")]
         public string Formula { get; set; } = string.Empty;
