@@ -123,7 +123,7 @@ namespace BRILATO.SpreadSheetReader.Tests
                     "<Override PartName=\"/xl/worksheets/sheet1.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml\"/></Types>"),
                 ("xl/workbook.xml", $"<workbook {ns}><sheets><sheet name=\"Messung\" sheetId=\"1\"/></sheets></workbook>"),
                 ("xl/sharedStrings.xml", $"<sst {ns} uniqueCount=\"1\"><si><r><rPr><b/></rPr><t>Freq</t></r><r><t xml:space=\"preserve\"> (Hz)</t></r></si></sst>"),
-                ("xl/worksheets/sheet1.xml", $"<worksheet {ns}><sheetData><row r=\"1\"><c r=\"A1\" t=\"s\"><v>0</v></c><c r=\"B1\" t=\"inlineStr\"><is><t>Z</t></is></c></row></sheetData></worksheet>"));
+                ("xl/worksheets/sheet1.xml", $"<worksheet {ns}><sheetData><row r=\"1\"><c r=\"A1\" t=\"s\"><v>0</v></c><c r=\"B1\" t=\"inlineStr\"><is><t>Z</t></is></c></row><row r=\"2\" ht=\"20\" customHeight=\"1\"/></sheetData></worksheet>"));
 
             var row = DocumentReader.Read(stream, DocumentType.XLSX).Worksheets.Single().Rows[0];
 

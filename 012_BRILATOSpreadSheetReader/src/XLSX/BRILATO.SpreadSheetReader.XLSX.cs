@@ -222,7 +222,7 @@ namespace BRILATO.SpreadSheetReader.XLSX
             {
                 var rowIndex = irow.Reference - 1;
                 var cells = new List<SpreadsheetCell>();
-                foreach (var icell in irow.Cells)
+                foreach (var icell in irow.Cells ?? Array.Empty<SerializedWorksheetCell>())
                 {
                     var matchResult = RxReference.Match(icell.Reference);
                     if (!matchResult.Success)
