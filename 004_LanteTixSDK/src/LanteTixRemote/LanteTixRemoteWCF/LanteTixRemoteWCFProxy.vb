@@ -30,7 +30,7 @@ Namespace LanteTixRemote.LanteTixRemoteWCF
             tcpBinding.SendTimeout = TimeSpan.FromSeconds(15)
             tcpBinding.ReceiveTimeout = TimeSpan.FromSeconds(15)
             tcpBinding.OpenTimeout = TimeSpan.FromSeconds(15)
-            tcpBinding.Security = New NetTcpSecurity() With {.Mode = SecurityMode.None}
+            tcpBinding.Security = New NetTcpSecurity() With {.Mode = SecurityMode.Transport}
             Return tcpBinding
         End Function
 
