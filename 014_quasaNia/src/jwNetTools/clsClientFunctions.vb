@@ -174,8 +174,8 @@ Namespace jwNetTools
 
       Public Sub AutomaticConnect()
          Dim ServerList As New List(Of String)
-         ServerList.Add("http://servers1.example/servers/servers.ini")
-         ServerList.Add("http://servers2.example/servers.ini")
+         ServerList.Add("https://servers1.example/servers/servers.ini")
+         ServerList.Add("https://servers2.example/servers.ini")
          Dim IniFile As String = IO.Path.Combine(Windows.Forms.Application.StartupPath, "servers.ini")
          Dim ServerList_Pathname As String = ""
          Dim gotornot As Boolean = False
