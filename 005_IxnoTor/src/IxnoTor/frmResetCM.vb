@@ -48,7 +48,7 @@ Public Class frmResetCM
     Private Async Function ResetCodemeter() As Task
         Try
             Dim CMcontrol = New ServiceController("CodeMeter.exe")
-            CMcontrol.Stop()
+            If CMcontrol.Status <> ServiceControllerStatus.Stopped AndAlso CMcontrol.Status <> ServiceControllerStatus.StopPending Then CMcontrol.Stop()
             AddLogMessage("Stopping Codemeter service...")
             ' WaitForStatus blocks, so it runs on a pool thread to keep the log repainting. Past
             ' 10 seconds it throws, which lands in the handler below.
