@@ -61,7 +61,9 @@ Public Class NetTests
                     Threading.Thread.Sleep(100)
                 Next
                 Assert.Null(ex)
-                Dim ms As New MailSender("async body", "Async 014", "to@example.org", "from@example.org", "user", "pw")
+                Dim attached = IO.Path.Combine(IO.Path.GetTempPath(), "att014" & Guid.NewGuid().ToString("N") & ".txt")
+                IO.File.WriteAllText(attached, "attached text")
+                Dim ms As New MailSender("async body", "Async 014", "to@example.org", "from@example.org", "user", "pw") With {.Attachments = New List(Of String) From {attached}}
                 Dim id = ms.SendGeneric("127.0.0.1", port, False, 5000)
                 For i = 1 To 100
                     If Not ms.IsSending Then Exit For
@@ -72,7 +74,9 @@ Public Class NetTests
                 SyncLock output
                     Assert.Contains("Subject 014", output.ToString())
                     Assert.Contains("Async 014", output.ToString())
+                    Assert.Contains(IO.Path.GetFileName(attached), output.ToString())
                 End SyncLock
+                IO.File.Delete(attached)
             Finally
                 p.Kill()
             End Try

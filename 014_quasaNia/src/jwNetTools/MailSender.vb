@@ -170,6 +170,11 @@ Namespace jwNetTools
             Messages.Add(DTmIDENT, msg)
             msg.Subject = Topic
             msg.Body = Message
+            If Attachments IsNot Nothing Then
+               For Each file In Attachments
+                  msg.Attachments.Add(New Attachment(file))
+               Next
+            End If
             smtp.SendAsync(msg, DTmIDENT)
          Catch ex As Exception
             SetError(DTmIDENT, ex)
