@@ -142,4 +142,14 @@ Public Class MathTests
         quasaNia.MergeSort.modMergeSort.SortAofAofDoubleDown(aa)
         Assert.Equal({30.0, 20, 10}, aa(1))
     End Sub
+
+    <Theory>
+    <InlineData(-5.0, 0.0)>
+    Public Sub NextLogRandomOldStaysInRange(min As Double, max As Double)
+        quasaNia.GeneralTools.StaticRandom.SetSeed(1)
+        Dim draws = Enumerable.Range(0, 2000).Select(Function(i) quasaNia.GeneralTools.StaticRandom.NextLogRandomOld(min, max)).ToList()
+        quasaNia.GeneralTools.StaticRandom.ResetSeed()
+        Assert.All(draws, Sub(d) Assert.InRange(d, min, max))
+        If max = 0 Then Assert.Contains(0.0, draws)
+    End Sub
 End Class

@@ -214,8 +214,8 @@ Public Class StaticRandom
         End If
 
         If Min <> 0 AndAlso Max = 0 Then
-            If NextDouble() < 1 / (10 ^ Math.Abs(Math.Log10(Min))) Then Return 0
-            Max = Math.Min(0.0000000000000001, Min * 10000000000000000)
+            If NextDouble() < 1 / (10 ^ Math.Abs(Math.Log10(-Min))) Then Return 0
+            Max = Math.Max(-0.0000000000000001, Min / 10000000000000000)
 
         End If
 
