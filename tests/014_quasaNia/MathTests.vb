@@ -145,6 +145,9 @@ Public Class MathTests
 
     <Theory>
     <InlineData(-5.0, 0.0)>
+    <InlineData(1.0, 100.0)>
+    <InlineData(-100.0, -1.0)>
+    <InlineData(-1.0, 10.0)>
     Public Sub NextLogRandomOldStaysInRange(min As Double, max As Double)
         quasaNia.GeneralTools.StaticRandom.SetSeed(1)
         Dim draws = Enumerable.Range(0, 2000).Select(Function(i) quasaNia.GeneralTools.StaticRandom.NextLogRandomOld(min, max)).ToList()

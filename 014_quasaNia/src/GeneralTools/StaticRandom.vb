@@ -236,7 +236,7 @@ Public Class StaticRandom
 
             If step1 = 0 Then Return Double.NaN
 
-            For i As Double = min To max Step step1
+            For i As Double = min To max - step1 / 2 Step step1
 
                 Dim exponent As Double = NextDouble() * ((i + step1) - i) + i
                 vals.Add(10 ^ exponent)
@@ -265,7 +265,7 @@ Public Class StaticRandom
 
             If step1 = 0 Then Return Double.NaN
 
-            For i As Double = min To max Step step1
+            For i As Double = min To max - step1 / 2 Step step1
 
                 Dim exponent As Double = (NextDouble() * ((i + step1) - i)) + i
                 vals.Add(10 ^ exponent)
@@ -274,11 +274,11 @@ Public Class StaticRandom
 
             Dim picked As Double = vals([Next](0, vals.Count)) * sign
 
-            ' A draw outside the original bounds is returned with its sign flipped.
+            ' A draw outside the original bounds is returned as the nearer bound.
             If picked > savedmax Then
-                Return -picked
+                Return savedmax
             ElseIf picked < savedmin Then
-                Return -picked
+                Return savedmin
             Else
                 Return picked
             End If
@@ -296,7 +296,7 @@ Public Class StaticRandom
 
         If Kstep1 = 0 Then Return Double.NaN
 
-        For i As Double = min To max Step Kstep1
+        For i As Double = min To max - Kstep1 / 2 Step Kstep1
 
             Dim exponent As Double = (NextDouble() * ((i + Kstep1) - i)) + i
             retVals.Add(10 ^ exponent)
