@@ -59,6 +59,18 @@ Public Class FileAndControlTests
     End Sub
 
     <Fact>
+    Public Sub RtfWriterKeepsBackslashesAndBracesAsText()
+        Dim w As New RTFWriter()
+        w.AppendLine("C:\temp\{a}")
+        w.AppendBullet("}")
+        Using rtb As New RichTextBox()
+            rtb.Rtf = w.RTF
+            Assert.Equal("C:\temp\{a}", rtb.Text.Split({vbLf}, StringSplitOptions.None)(0))
+        End Using
+        Assert.Contains("C:\\temp\\\{a\}", w.RTF)
+    End Sub
+
+    <Fact>
     Public Sub MarkedDgvCopiesAndPastesCellBlocks()
         Using f As New Form()
             Dim dgv As New MarkedDGV.MarkedDGV() With {.AllowUserToAddRows = False}

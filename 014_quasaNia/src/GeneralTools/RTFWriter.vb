@@ -181,8 +181,9 @@ Namespace GeneralTools
             rtfSB.AppendLine(String.Format("\cf{0}", colorIdx + 1))
         End Sub
         Private Function SplitStringToLines(s As String) As String
-            ' Only CR LF pairs become line breaks; a lone CR or LF passes through unchanged.
-            Return s.Replace(vbCrLf, "\line ")
+            ' \ { } are escaped so the text is not read as RTF. Only CR LF pairs become line
+            ' breaks; a lone CR or LF passes through unchanged.
+            Return s.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}").Replace(vbCrLf, "\line ")
         End Function
 
         Public Sub AppendImage(img As Image)
