@@ -461,6 +461,9 @@ gotstart:
             For Each p As KeyValuePair(Of Integer, String) In invalidelements
                 errors = errors & "Invalid element found at position: " & (p.Key + 1).ToString() & " (" & p.Value & ")" & vbCrLf
             Next
+            For Each p As Integer In CorruptedElements
+                errors = errors & "Element without a leading uppercase letter found at position: " & (p + 1).ToString() & vbCrLf
+            Next
             Return errors
         End Function
 
