@@ -16,6 +16,16 @@ Public Class CircuitTests
     End Sub
 
     <Fact>
+    Public Sub ParameterValuesAndErrorsFollowTheInput()
+        Dim c = provider.ChainFromString("R-C")
+        Dim r As New clsResistor()
+        Dim lookup As New Dictionary(Of Long, CircuitElementParameterSettings) From {{r.UniqueID, New CircuitElementParameterSettings With {.Values = {42.0}}}}
+        Assert.Equal({42.0, New clsCapacitor().StandardParameterValues(0)}, c.GetParameterValuesWithLookup(lookup))
+        ' A lowercase letter with no element letter before it is reported.
+        Assert.Contains("position: 1", provider.CheckForErrors("w-R"))
+    End Sub
+
+    <Fact>
     Public Sub ListsContainedElementsOnce()
         Assert.Equal({"R", "C", "I"}, clsChainProvider.GetContainedElements("R-(R)(C)-I"))
     End Sub

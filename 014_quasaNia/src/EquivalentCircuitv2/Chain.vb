@@ -317,7 +317,7 @@ Namespace EquivalentCircuitv2
                     plist.AddRange(ele.StandardParameterValues)
                 Else
                     For e As Integer = 0 To ele.ParameterCount - 1
-                        plist.Add(ele.StandardParameterValues(e))
+                        plist.Add(Lookup(ele.UniqueID).Values(e))
                     Next
                 End If
             Next
