@@ -824,6 +824,10 @@ Public Class Matrix_1D
         ''' </summary>
         ''' <remarks></remarks>
         Dim L As Matrix_1D
+        ''' <summary>
+        ''' Row permutation of the source matrix: L * U = P * A
+        ''' </summary>
+        Dim P As Matrix_1D
     End Structure
     ''' <summary>
     ''' Performs an LU-Decomposition of a matrix
@@ -840,6 +844,7 @@ Public Class Matrix_1D
         Dim vz As Integer = 1
         Dim result As New Matrix_1D(SourceMatrix_1D.Rows, _
                                  SourceMatrix_1D.Columns)
+        Dim perm As Matrix_1D = GetIdentityMatrix_1D(SourceMatrix_1D.Rows)
 
         ' Wechsel der Zeilen erforderlich?
         Dim spi, spimax As Integer
@@ -860,6 +865,8 @@ Public Class Matrix_1D
                 ' getauscht wird, wenn max. Wert gefunden
                 If spimax > 0 Then
                     sourceNet.SwitchRows(spalte, spimax)
+                    result.SwitchRows(spalte, spimax)
+                    perm.SwitchRows(spalte, spimax)
                     vz *= -1
                 End If
             End If
@@ -897,6 +904,7 @@ Public Class Matrix_1D
         Dim lu As LUDecompositionResult
         lu.L = result
         lu.U = res
+        lu.P = perm
         Return lu
     End Function
 
