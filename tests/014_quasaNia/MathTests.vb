@@ -40,6 +40,27 @@ Public Class MathTests
     End Sub
 
     <Fact>
+    Public Sub LUDecompositionWithZeroPivotReproducesMatrixAndSolves()
+        Dim vals = New Double(,) {{0, 1, 2}, {1, 0, 3}, {4, -3, 8}}
+        Dim a As New Matrix(vals), a1 As New Matrix_1D(3, 3)
+        For i = 1 To 3
+            For j = 1 To 3
+                a1(i, j) = vals(i - 1, j - 1)
+            Next
+        Next
+        Dim lu = Matrix.LUDecomposition(a), lu1 = Matrix_1D.LUDecomposition(a1)
+        Dim lhs = lu.L * lu.U, rhs = lu.P * a, lhs1 = lu1.L * lu1.U, rhs1 = lu1.P * a1
+        Dim x = Matrix.SolveLinearEquationsLU(a, New Matrix(New Double(,) {{3}, {4}, {9}}))
+        For i = 1 To 3
+            For j = 1 To 3
+                Assert.Equal(rhs(i, j), lhs(i, j), 9)
+                Assert.Equal(rhs1(i, j), lhs1(i, j), 9)
+            Next
+            Assert.Equal(1.0, x(i, 1), 9)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub NumericsUtilities()
         Dim f = Misc.modMisc.GetFreqs(1, 1000, 4)
         Assert.Equal({1.0, 10.0, 100.0, 1000.0}, f.Select(Function(v) Math.Round(v, 9)).ToArray())

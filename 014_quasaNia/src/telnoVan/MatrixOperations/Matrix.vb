@@ -907,6 +907,8 @@ Public Class Matrix
     Public Structure LUDecompositionResult
         Dim U As Matrix
         Dim L As Matrix
+        ' Row permutation of the source: L * U = P * A.
+        Dim P As Matrix
     End Structure
 
     Public Shared Function LUDecomposition(ByVal SourceMatrix As Matrix) As LUDecompositionResult
@@ -921,6 +923,7 @@ Public Class Matrix
         ' diagonal, becomes L. Example: {{2,1},{4,3}} gives L = {{1,0},{2,1}} and U =
         ' {{2,1},{0,1}}.
         Dim Link As New Matrix(SourceMatrix.Rows, SourceMatrix.Columns)
+        Dim Perm As Matrix = GetIdentityMatrix(SourceMatrix.Rows)
         Dim Rechts As Matrix
 
         For i = 1 To source_matrix.Columns
@@ -933,7 +936,7 @@ Public Class Matrix
                         f = j
                     End If
                 Next
-                If f > 0 Then source_matrix.SwitchRows(i, f) : pivot *= -1
+                If f > 0 Then source_matrix.SwitchRows(i, f) : Link.SwitchRows(i, f) : Perm.SwitchRows(i, f) : pivot *= -1
             End If
             If source_matrix(i, i) <> 0 Then
                 'dieser gauss ist nicht vorhandene 0 kompatibel,
@@ -962,6 +965,7 @@ Public Class Matrix
         Dim erg As New LUDecompositionResult
         erg.L = Link
         erg.U = Rechts
+        erg.P = Perm
         Return erg
 
     End Function
@@ -1137,6 +1141,8 @@ Public Class Matrix
         'Daraus folgt dann, das die Lösung x durch rekursives Einsetzen in die y - Matrix gefunden werden kann. Und zwar : x= U^-1 * y
 
         Dim ludec As Matrix.LUDecompositionResult = Matrix.LUDecomposition(A)
+        ' The rows of A were swapped as P * A = L * U, so b takes the same swaps.
+        b = ludec.P * b
 
         Dim n As Integer = A.Rows
         Dim m As Integer = b.Columns
