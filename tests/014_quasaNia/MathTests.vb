@@ -61,6 +61,14 @@ Public Class MathTests
     End Sub
 
     <Fact>
+    Public Sub InductivityIsImaginaryPartOverAngularFrequency()
+        Dim f = {1000.0, 2000.0, 4000.0}
+        Dim r = Impedance.Misc.DetermineInductivity({f, New Double() {0, 0, 0}, f.Select(Function(v) 2 * Math.PI * v * 0.000001).ToArray()})
+        Assert.True(r.Item1)
+        Assert.Equal(0.000001, r.Item2, 12)
+    End Sub
+
+    <Fact>
     Public Sub NumericsUtilities()
         Dim f = Misc.modMisc.GetFreqs(1, 1000, 4)
         Assert.Equal({1.0, 10.0, 100.0, 1000.0}, f.Select(Function(v) Math.Round(v, 9)).ToArray())

@@ -33,8 +33,8 @@ Namespace telnoVan.Impedance
 		Public Function DetermineInductivity(ByVal data As Double()()) As Tuple(Of Boolean, Double)
 			Dim Points As Integer = data(0).Count
 			' Among the 10 highest frequencies, more than two points with positive Z'' make it
-			' inductive. The value is the average of 2π·f·Z'', e.g. 62.83 for f=1000, Z''=0.01, or
-			' 0 when no point qualifies.
+			' inductive. The value is the average inductance Z''/(2π·f), e.g. 1.59e-6 for f=1000,
+			' Z''=0.01, or 0 when no point qualifies.
 			Dim Ind As List(Of Double) = (From n In data(0) Order By n Descending Take Math.Min(10, Points)).ToList()
 			Dim l As List(Of Double) = data(0).ToList()
 			Dim count As Integer = 0
@@ -43,7 +43,7 @@ Namespace telnoVan.Impedance
 				Dim im = data(2)(l.IndexOf(Ind(i)))
 				If im > 0 Then
 					count += 1
-					ind_vals.Add(2 * Math.PI * Ind(i) * im)
+					ind_vals.Add(im / (2 * Math.PI * Ind(i)))
 				End If
 			Next
 			Return Tuple.Create(count > 2, If(ind_vals.Count > 0, ind_vals.Average(), 0.0))
